@@ -1,0 +1,56 @@
+Partial Class ModifyBlockNew
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SplitContainer1 As SplitContainer
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents Panel1 As Panel
+    Public WithEvents FindXSectionNewBlock As Button
+    Public WithEvents Frame5 As GroupBox
+    Public WithEvents ComboDimension As ComboBox
+    Public WithEvents Label18 As Label
+    Public WithEvents ComboMaterialSize As ComboBox
+    Public WithEvents lblCrossSection As Label
+    Public WithEvents ComboMaterialName As ComboBox
+    Public WithEvents Label19 As Label
+    Public WithEvents Frame2 As GroupBox
+    Public WithEvents ComboMountingFace As ComboBox
+    Public WithEvents Frame1 As GroupBox
+    Public WithEvents LabelUnitName As Label
+    Public WithEvents lbRawStockValue As Label
+    Public WithEvents lblRawStock As Label
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents ScrollBarW As HScrollBar
+    Public WithEvents Label1 As Label
+    Public WithEvents optRemoveW As RadioButton
+    Public WithEvents optAddW As RadioButton
+    Friend WithEvents Label3 As Label
+    Friend WithEvents GroupBox7 As GroupBox
+    Friend WithEvents GroupBox8 As GroupBox
+    Friend WithEvents ScrollBarL As HScrollBar
+    Friend WithEvents Label8 As Label
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents GroupBox6 As GroupBox
+    Friend WithEvents ScrollBarH As HScrollBar
+    Public WithEvents Label4 As Label
+    Public WithEvents optRemoveH As RadioButton
+    Public WithEvents optAddH As RadioButton
+    Friend WithEvents Label5 As Label
+    Public WithEvents chkDepth As CheckBox
+    Friend WithEvents NumericUpDownW As NumericUpDown
+    Friend WithEvents NumericUpDownH As NumericUpDown
+    Friend WithEvents NumericUpDownL As NumericUpDown
+    Friend WithEvents Label6 As Label
+    Friend WithEvents GroupBox1 As GroupBox
+    Public WithEvents CmdAppIncement As Button
+    Friend WithEvents TextIncreamentValue As NumericUpDown
+    Public WithEvents Label2 As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents txtPosL As TextBox
+    Friend WithEvents optRemoveL As RadioButton
+    Friend WithEvents optAddL As RadioButton
+    Friend WithEvents txtPosW As TextBox
+    Friend WithEvents txtPosH As TextBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents btnOK As Button
+    Friend WithEvents PnlPicture As Panel
+End Class
