@@ -43,6 +43,17 @@ Partial Public Module CommonFunctions
 
     End Sub
 
+    ''' <summary>
+    ''' Forces a redraw of the model's active view, also while its updates are suspended: turning
+    ''' EnableGraphicsUpdate on refreshes the view. The view's update setting is left as it was.
+    ''' </summary>
+    Public Sub UpdatedSolidworksGraphicRedraw(ByVal Model As Object)
+        Dim bEnabled As Boolean = Model.ActiveView.EnableGraphicsUpdate
+        Model.ActiveView.EnableGraphicsUpdate = False
+        Model.ActiveView.EnableGraphicsUpdate = True
+        Model.ActiveView.EnableGraphicsUpdate = bEnabled
+    End Sub
+
     Private Function GetRGB(ByRef RGBval As Integer, ByRef Num As Short) As [Byte]
         ' Returns 0 when Num is outside 1 to 3 or the value does not fit in three bytes. A bad
         ' preference value therefore gives black rather than an error.

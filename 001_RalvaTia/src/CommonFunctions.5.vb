@@ -5,7 +5,7 @@ Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
 Imports VESTReadCavityData985.Extensions.classes
 
-Public Module CommonFunctions
+Partial Public Module CommonFunctions
     ' attribute store in virtual components
     Public Const ATTB_SET_VESTMDTOOLSVIRTUAL As String = "VESTVIRTUALFEATRUE"
     Public Const ATTB_SET_VESTMDTOOLSVIRTUALPART As String = "VESTVIRTUALPART"

@@ -227,9 +227,9 @@ Partial Public Module CommonFunctions
                 DimValue = InValue.Replace("$DIA", StrTemp)
             ElseIf InStr(InValue, "$WIDTH") > 0 Then
                 If ShowTrailingZero = 1 Then
-                    StrTemp = Format(Math.Round(GetSlotWidth(PartDocumentObj, oCavityData), Decimalvalue), FormattedString)
+                    StrTemp = Format(Math.Round(CDbl(GetSlotWidth(PartDocumentObj, oCavityData)), Decimalvalue), FormattedString)
                 Else
-                    StrTemp = Math.Round(GetSlotWidth(PartDocumentObj, oCavityData), Decimalvalue)
+                    StrTemp = Math.Round(CDbl(GetSlotWidth(PartDocumentObj, oCavityData)), Decimalvalue)
                 End If
                 DimValue = InValue.Replace("$WIDTH", StrTemp)
             End If

@@ -5,11 +5,11 @@ Imports System
 Imports System.Collections.Generic
 Imports System.Windows.Forms
 
-Imports WELRITOCreateSlot985
-Imports WELRITODatabaseutility985
-Imports WELRITOLockCheck985
-Imports WELRITOColorCavity985
-Imports WelritoLocalization
+Imports VESTCreateSlot985
+Imports VESTDatabaseutility985
+Imports VESTLockCheck985
+Imports VESTColorCavity985
+Imports VestLocalization
 
 
 Partial Public Class FManifoldResize
@@ -77,13 +77,13 @@ Partial Public Class FManifoldResize
                     swSelMgr = oModel.SelectionManager
 
                     swSelData = swSelMgr.CreateSelectData
-                    oUtil = New WELRITOReadCavityData985.Extensions.classes.Utility
-                    Dim oLayoutTable As New WELRITOReadCavityData985.Extensions.classes.LayoutVariables(swApp, oModel)
+                    oUtil = New VESTReadCavityData985.Extensions.classes.Utility
+                    Dim oLayoutTable As New VESTReadCavityData985.Extensions.classes.LayoutVariables(swApp, oModel)
                     LengthUnit = oLayoutTable.getMDToolsUnitOfMeasurement(swApp, oModel, True)
                     ' The trailing backslash is removed from the library path, so "Lib\" becomes
                     ' "Lib".
-                    If Right(Trim(oLayoutTable.LibraryPath), 1) = "\" Then
-                        databasePath = Left(Trim(oLayoutTable.LibraryPath), Len(Trim(oLayoutTable.LibraryPath)) - 1)
+                    If Strings.Right(Trim(oLayoutTable.LibraryPath), 1) = "\" Then
+                        databasePath = Strings.Left(Trim(oLayoutTable.LibraryPath), Len(Trim(oLayoutTable.LibraryPath)) - 1)
                     Else
                         databasePath = Trim(oLayoutTable.LibraryPath)
                     End If
@@ -93,10 +93,10 @@ Partial Public Class FManifoldResize
                     ' unset.
                     Try
                         If LengthUnit = swLengthUnit_e.swINCHES Then
-                            oMaterialLib = New WELRITODatabaseutility985.MaterialLibrary(databasePath, "INCH")
+                            oMaterialLib = New VESTDatabaseutility985.MaterialLibrary(databasePath, "INCH")
 
                         Else
-                            oMaterialLib = New WELRITODatabaseutility985.MaterialLibrary(databasePath, "MM")
+                            oMaterialLib = New VESTDatabaseutility985.MaterialLibrary(databasePath, "MM")
 
                         End If
                     Catch ex As Exception

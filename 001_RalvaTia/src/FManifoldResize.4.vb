@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports SolidWorks.Interop.swconst
 Imports SolidWorks.Interop.sldworks
-Imports WelritoLocalization
+Imports VestLocalization
 
 Partial Public Class FManifoldResize
     Inherits System.Windows.Forms.Form
@@ -236,7 +236,7 @@ Partial Public Class FManifoldResize
         Dim FeatItem As Feature
         Dim RevSubFeat As Feature
 
-        Dim CavityData As WELRITOReadCavityData985.Extensions.classes.CavityData
+        Dim CavityData As VESTReadCavityData985.Extensions.classes.CavityData
 
         Dim CavityCount As Integer
 
@@ -281,7 +281,7 @@ Partial Public Class FManifoldResize
                     If Not RevSubFeat Is Nothing Then
                         CavityCount = CavityCount + 1
 
-                        CavityData = New WELRITOReadCavityData985.Extensions.classes.CavityData(swApp, FeatItem, oModel, LengthUnit)
+                        CavityData = New VESTReadCavityData985.Extensions.classes.CavityData(swApp, FeatItem, oModel, LengthUnit)
 
                         If CavityData.PrepareCavityForRead = True Then
                             ' Returns at the first older cavity. Cavities earlier in the tree keep
@@ -392,7 +392,7 @@ Partial Public Class FManifoldResize
         Try
             ' Creating the coloring object is the whole call. Any failure is ignored so the resize
             ' still finishes.
-            Dim TMpColoringObj As New WELRITOColorCavity985.Coloring(swApp, oModel, LengthUnit)
+            Dim TMpColoringObj As New VESTColorCavity985.Coloring(swApp, oModel, LengthUnit)
         Catch ex As Exception
         End Try
 

@@ -171,6 +171,25 @@ Partial Public Class FManifoldResize
     End Sub
 
     ''' <summary>
+    ''' Deepens a cavity on the face the block grows from by that size change (YOffset for H, XOffset
+    ''' for L, ZOffset for W, in LengthUnit), as StretchManifold does for the stretched face: faces A,
+    ''' D and B when the Left boxes are checked, C, E and F otherwise. An inclined cavity gets the
+    ''' change divided by the cosine of its beta angle.
+    ''' </summary>
+    Private Sub UpdateCavityForDrillDepth(ByRef oCavityData As VESTReadCavityData985.Extensions.classes.CavityData, ByVal YOffset As Double, ByVal XOffset As Double, ByVal ZOffset As Double)
+        Dim DeltaDimension As Double
+        Select Case UCaseN(Trim(oCavityData.FaceLocation))
+            Case If(CheckHLeft.CheckState = CheckState.Checked, "A", "C") : DeltaDimension = YOffset
+            Case If(CheckLLeft.CheckState = CheckState.Checked, "D", "E") : DeltaDimension = XOffset
+            Case If(CheckWLeft.CheckState = CheckState.Checked, "B", "F") : DeltaDimension = ZOffset
+            Case Else : Exit Sub
+        End Select
+        If Val(oCavityData.AngleBeta) <> 0 Then DeltaDimension = DeltaDimension / Math.Cos(Val(oCavityData.AngleBeta) * Math.PI / 180)
+        UpdateCavityDepth(oCavityData, DeltaDimension, LengthUnit, True)
+        If oCavityData.IsVirtual Or oCavityData.IsAdvanceHoleCavity Then oCavityData.Update(False)
+    End Sub
+
+    ''' <summary>
     ''' Draws a see-through box sized from the Delta labels as a preview of the resized block. No
     ''' preview is drawn for a new block.
     ''' </summary>

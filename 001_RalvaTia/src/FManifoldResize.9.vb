@@ -291,6 +291,16 @@ Partial Public Class FManifoldResize
 
 #End Region
 
+    ''' <summary>
+    ''' The raw stock label, L x W x H from the stock boxes at 3 decimals, as ModifyBlockNew's
+    ''' getRawStackLabel gives it; empty while a box is empty or zero.
+    ''' </summary>
+    Private Function getRowStackLabel() As String
+        If Not (IsNumeric(txtRStockL.Text) And IsNumeric(txtRStockW.Text) And IsNumeric(txtRStockH.Text)) Then Return ""
+        If CDbl(txtRStockL.Text) = 0 Or CDbl(txtRStockW.Text) = 0 Or CDbl(txtRStockH.Text) = 0 Then Return ""
+        Return FormatNumberVal(txtRStockL.Text, 3) & " x " & FormatNumberVal(txtRStockW.Text, 3) & " x " & FormatNumberVal(txtRStockH.Text, 3)
+    End Function
+
 #Region "Public Methods"
     ''' <summary>
     ''' Must be called before the dialog validates any input, because every message text comes from

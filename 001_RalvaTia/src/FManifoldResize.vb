@@ -67,8 +67,6 @@ Partial Class FManifoldResize
 	Private initialDeltaW As Double
 	Private initialDeltaH As Double
 	Private initialDeltaL As Double
-	Private BlockDeltaH As Double
-	Private BlockDeltaL As Double
 	Private initialMAW As Double
 	Private initialMAH As Double
 	Private initialMAL As Double

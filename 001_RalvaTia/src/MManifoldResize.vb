@@ -415,7 +415,7 @@ Module MManifoldResize
     ''' With DigitsAfterDecimalIfZero False, the formatted text goes through CDbl and back to
     ''' String, which drops trailing zeros: 2.5 with 3 digits gives "2.5" instead of "2.500".
     ''' </summary>
-    Public Function FormatNumberVal(ByVal expression As Double, ByVal NoOfDigits As Short, Optional ByVal DigitsAfterDecimalIfZero As Boolean = False) As String
+    Public Function FormatNumberVal(ByVal expression As Double, Optional ByVal NoOfDigits As Short = 3, Optional ByVal DigitsAfterDecimalIfZero As Boolean = False) As String
 
         If DigitsAfterDecimalIfZero Then
             FormatNumberVal = FormatNumber(expression, NoOfDigits)
@@ -1709,5 +1709,35 @@ Module MManifoldResize
             Return ""
         End If
     End Function
+
+    ''' <summary>
+    ''' The location of an engraving is the first point of its sketch, in model coordinates, as the
+    ''' cavity selection sketches are read. SheetOrPlane (the sketch's segments) is not needed for it.
+    ''' </summary>
+    Public Function GetLocation(ByVal swApp As SldWorks, ByRef SheetOrPlane As Object, ByRef Sketch As Sketch) As MathPoint
+        Dim oSkPoint As SketchPoint = Sketch.GetSketchPoints()(0)
+        GetLocation = mdlUCS.CreatePoint(swApp.GetMathUtility, oSkPoint.X, oSkPoint.Y, oSkPoint.Z)
+        GetLocation = GetLocation.MultiplyTransform(Sketch.ModelToSketchTransform.Inverse())
+    End Function
+
+    ''' <summary>
+    ''' Moves the engraving so that its location (see GetLocation) becomes Point: every point of its
+    ''' sketch is shifted by the same offset. Feature is the engraving's sketch or a feature made
+    ''' from it, as GetUnAttachedEmbossFeature returns.
+    ''' </summary>
+    Public Sub UpdateLocation(ByVal swApp As SldWorks, ByVal Model As ModelDoc2, ByVal Feature As Feature, ByVal Point As MathPoint)
+        Dim swSketchFeat As Feature = Feature
+        If Feature.GetTypeName <> "ProfileFeature" Then swSketchFeat = Feature.GetParents()(0)
+        Dim oSketch As Sketch = swSketchFeat.GetSpecificFeature2
+        Dim oXform As MathTransform = oSketch.ModelToSketchTransform
+        Dim oOld As MathPoint = GetLocation(swApp, Nothing, oSketch).MultiplyTransform(oXform)
+        Point = Point.MultiplyTransform(oXform)
+        swSketchFeat.Select2(False, 0)
+        Model.EditSketch()
+        For Each oSkPoint As SketchPoint In oSketch.GetSketchPoints()
+            oSkPoint.SetCoords(oSkPoint.X + Point.ArrayData(0) - oOld.ArrayData(0), oSkPoint.Y + Point.ArrayData(1) - oOld.ArrayData(1), oSkPoint.Z + Point.ArrayData(2) - oOld.ArrayData(2))
+        Next
+        Model.InsertSketch2(False)
+    End Sub
 
 End Module

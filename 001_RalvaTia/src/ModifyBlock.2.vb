@@ -132,8 +132,9 @@ Partial Public Class ModifyBlock
         Dim myModelView As ModelViewManager = oModel.ModelViewManager
         swMathUtil = swApp.GetMathUtility
         oManip = myModelView.CreateManipulator(0, swManipHandler)
-        oManip.DoNotShow = 1008
-        oManip.Cursor = CType(1, swManipulatorCursor_e)
+        Dim oTriad As TriadManipulator = oManip.GetSpecificManipulator()
+        oTriad.DoNotShow = 1008
+        oTriad.Cursor = CType(1, swManipulatorCursor_e)
         Dim oXVect, oYvect, oZVect As MathVector
         Dim oPt As MathPoint = mdlUCS.CreatePoint(swMathUtil, 0, 0, 0)
         oXVect = mdlUCS.CreateVector(swMathUtil, 1, 0, 0)
@@ -141,13 +142,13 @@ Partial Public Class ModifyBlock
         ' (0,0,-1), which is the Z given. This is the model frame turned 180 degrees about X.
         oYvect = mdlUCS.CreateVector(swMathUtil, 0, -1, 0)
         oZVect = mdlUCS.CreateVector(swMathUtil, 0, 0, -1)
-        oManip.Origin = oPt
-        oManip.XAxis = oXVect
-        oManip.YAxis = oYvect
-        oManip.ZAxis = oZVect
+        oTriad.Origin = oPt
+        oTriad.XAxis = oXVect
+        oTriad.YAxis = oYvect
+        oTriad.ZAxis = oZVect
         ' Origin and axes must all be set before UpdatePosition, and UpdatePosition must run
         ' before Show.
-        oManip.UpdatePosition()
+        oTriad.UpdatePosition()
         oManip.Show(oModel)
         ' Only locals are released here; oManip stays held in the field.
         swManipHandler = Nothing

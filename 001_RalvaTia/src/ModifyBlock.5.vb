@@ -1,7 +1,7 @@
 Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
 Imports SolidWorks.Interop.swpublished
-Imports ZalveTra.Extensions
+Imports VESTReadCavityData985.Extensions
 
 Partial Public Class ModifyBlock
     Inherits System.Windows.Forms.Form
@@ -9,6 +9,22 @@ Partial Public Class ModifyBlock
 #Region "Fields"
 
 #End Region
+
+    ''' <summary>
+    ''' Hides rather than deletes, as ModifyBlockNew's DeleteBody does. Temporary bodies need Hide
+    ''' with the model, permanent ones HideBody. ByRef clears the caller's field too, and Nothing is
+    ''' ignored.
+    ''' </summary>
+    Private Sub DeleteBody(ByRef oBody As Body2)
+        If Not oBody Is Nothing Then
+            If oBody.IsTemporaryBody Then
+                oBody.Hide(oModel)
+            Else
+                oBody.HideBody(True)
+            End If
+            oBody = Nothing
+        End If
+    End Sub
 
     Private Function CreateDeltaBody(Direction As ManifoldDirection, ByVal DistanceFromOrigin As Double, ByVal Width As Double, ByVal currentL As Double, ByVal currentW As Double, ByVal currentH As Double, Optional skipUpdate As Boolean = False) As Body2
         Dim Modeler As Modeler

@@ -6,11 +6,11 @@ Imports SolidWorks.Interop.swpublished
 Imports Microsoft.VisualBasic.Compatibility.VB6
 Imports IxmeMex
 Imports Microsoft.VisualBasic
-Imports ZalveTra.Extensions
-Imports ZalveTra.Extensions.classes
-Imports ZalveTra.Extensions.cavity
-Imports ZalveTra.Extensions.search
-Imports ZalveTra.Extensions.property
+Imports VESTReadCavityData985.Extensions
+Imports VESTReadCavityData985.Extensions.classes
+Imports VESTReadCavityData985.Extensions.cavity
+Imports VESTReadCavityData985.Extensions.search
+Imports VESTReadCavityData985.Extensions.property
 Imports VeldeRo
 Imports FenleVio
 Imports System.Windows.Forms

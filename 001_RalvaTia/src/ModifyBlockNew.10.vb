@@ -2,8 +2,8 @@ Option Strict Off
 Imports System.Collections.Generic
 Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
-Imports WELRITOReadCavityData985.Extensions.classes
-Imports WELRITOReadCavityData985.Extensions
+Imports VESTReadCavityData985.Extensions.classes
+Imports VESTReadCavityData985.Extensions
 
 Partial Public Class ModifyBlockNew
     Inherits System.Windows.Forms.Form

@@ -1,7 +1,7 @@
 Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
 Imports RalvaTia.Extensions.classes
-Imports WELRITOReadCavityData985.Extensions.classes
+Imports VESTReadCavityData985.Extensions.classes
 
 Partial Public Class ModifyBlockNew
     Inherits System.Windows.Forms.Form

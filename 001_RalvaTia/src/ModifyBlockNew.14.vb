@@ -10,7 +10,7 @@ Imports ZALRARIO.mdlUCS
 
 Imports FenleVio.MCreateSlot
 
-Imports ZalveTra.Extensions.classes
+Imports VESTReadCavityData985.Extensions.classes
 Imports IxmeMex.MVESTDATABasecommand
 Imports RalvaTia.MManifoldResize
 

@@ -1,11 +1,11 @@
 #Region "Imports"
-Imports WELRITOCavityGraphics985
-Imports WELRITODatabaseutility985
-Imports WELRITOColorCavity985
+Imports VESTCavityGraphics985
+Imports VESTDatabaseutility985
+Imports VESTColorCavity985
 Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
-Imports WELRITOReadCavityData985
-Imports WELRITOLocalization
+Imports VESTReadCavityData985
+Imports VestLocalization
 #End Region
 
 Partial Public Class ModifyBlockNew
@@ -129,7 +129,7 @@ Partial Public Class ModifyBlockNew
     ''' opened, the ByRef outputs are left as passed in.
     ''' </summary>
     Private Sub GetAllowanceofXSection(ByVal MaterialName As String, ByVal XSection1 As String, ByVal XSection2 As String, ByRef MachAllowance1 As String, ByRef MachAllowance2 As String)
-        Dim objLayout As WELRITOReadCavityData985.Extensions.classes.LayoutVariables = New WELRITOReadCavityData985.Extensions.classes.LayoutVariables(Nothing, Nothing)
+        Dim objLayout As VESTReadCavityData985.Extensions.classes.LayoutVariables = New VESTReadCavityData985.Extensions.classes.LayoutVariables(Nothing, Nothing)
         Dim strDatabase As String
         strDatabase = objLayout.GetDatabaseUnit(swApp, Nothing, True)
 
@@ -145,10 +145,10 @@ Partial Public Class ModifyBlockNew
             MsgBox("Library path could not be found", , DIALOGBOXCAPTION1)
             Exit Sub
         End If
-        Dim pobjMaterialLibrary As WELRITODatabaseutility985.MaterialLibrary
+        Dim pobjMaterialLibrary As VESTDatabaseutility985.MaterialLibrary
 
         Try
-            pobjMaterialLibrary = New WELRITODatabaseutility985.MaterialLibrary(DBName, strDatabase)
+            pobjMaterialLibrary = New VESTDatabaseutility985.MaterialLibrary(DBName, strDatabase)
         Catch ex As Exception
             MsgBox("Invalid library path." & vbNewLine & "Specify the correct value of database path", , DIALOGBOXCAPTION1)
             Exit Sub

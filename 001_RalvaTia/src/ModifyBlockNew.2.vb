@@ -159,12 +159,12 @@ Partial Class ModifyBlockNew
 
             If ComboMaterialName.Items.Count > 0 Then
                 If My.Settings.MaterialName = "" Then
-                    ComboMaterialName.Text = GetItemString(ComboMaterialName, 0)
+                    ComboMaterialName.Text = Microsoft.VisualBasic.Compatibility.VB6.GetItemString(ComboMaterialName, 0)
                 Else
                     If ComboMaterialName.Items.Contains(My.Settings.MaterialName) Then
                         ComboMaterialName.Text = My.Settings.MaterialName
                     Else
-                        ComboMaterialName.Text = GetItemString(ComboMaterialName, 0)
+                        ComboMaterialName.Text = Microsoft.VisualBasic.Compatibility.VB6.GetItemString(ComboMaterialName, 0)
                     End If
                 End If
                 GetMaterialTypeByName(Trim(ComboMaterialName.Text), MaterialType, AllowanceFromLibrary)

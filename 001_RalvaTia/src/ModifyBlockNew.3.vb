@@ -31,10 +31,11 @@ Partial Public Class ModifyBlockNew
         swModelViewMgr = oModel.ModelViewManager()
         swMathUtil = swApp.GetMathUtility
         oManip = swModelViewMgr.CreateManipulator(0, ManipHndlr)
+        Dim oTriad As SolidWorks.Interop.sldworks.TriadManipulator = oManip.GetSpecificManipulator()
 
-        oManip.DoNotShow = 1008
+        oTriad.DoNotShow = 1008
 
-        oManip.Cursor = CType(1, SolidWorks.Interop.swconst.swManipulatorCursor_e)
+        oTriad.Cursor = CType(1, SolidWorks.Interop.swconst.swManipulatorCursor_e)
 
         Dim X As SolidWorks.Interop.sldworks.MathVector
         Dim Y As SolidWorks.Interop.sldworks.MathVector
@@ -47,11 +48,11 @@ Partial Public Class ModifyBlockNew
         Y = mdlUCS.CreateVector(swMathUtil, 0, -1, 0)
         Z = mdlUCS.CreateVector(swMathUtil, 0, 0, -1)
 
-        oManip.Origin = oOrigin
-        oManip.XAxis = X
-        oManip.YAxis = Y
-        oManip.ZAxis = Z
-        oManip.UpdatePosition()
+        oTriad.Origin = oOrigin
+        oTriad.XAxis = X
+        oTriad.YAxis = Y
+        oTriad.ZAxis = Z
+        oTriad.UpdatePosition()
         oManip.Show(oModel)
 
         ManipHndlr = Nothing

@@ -102,7 +102,7 @@ Partial Public Class ModifyBlockNew
         ' A part with no sketch at all gets a new block. A part that carries the block attribute
         ' gets its stored dimensions resized. Any other part gets a new block, drawn without
         ' fixing Point1.
-        If IsSomeSketchExistsInPart(oModel) = False Then
+        If FManifoldResize.IsSomeSketchExistsInPart(oModel) = False Then
             oModel.ClearSelection2(True)
             XYPlane.Select2(False, 0)
             oModel.InsertSketch2(True)
@@ -169,7 +169,7 @@ Partial Public Class ModifyBlockNew
             strBlockHeightDimnName, strBlockWidthDimnName, Trim(ComboMaterialSize.Text), _
             Trim(ComboDimension.Text), IsAllowanceFromLibrary, MaterialType)
 
-        ElseIf IsPartComponentDefAttributExist(oModel) = True Then
+        ElseIf FManifoldResize.IsPartComponentDefAttributExist(oModel) = True Then
 
             ' The attribute feature with the "_1" suffix is tried first, then the unsuffixed name.
             swFeature = CObj(oModel).featurebyname("VESTSWMDTOOLSBLOCKATTRIBUTESET_1")

@@ -706,7 +706,7 @@ Public Class StretchManifold
 
         PreviewBody = S1.CreateBodyFromBox(Box)
         If Not PreviewBody Is Nothing Then
-            PreviewBody.Display2(oModelDoc, RGB(Red:=255, Green:=255, Blue:=0), swTransparencyOption_e.swTransparencyOptionDefault)
+            PreviewBody.Display2(oModelDoc, RGB(Red:=255, Green:=255, Blue:=0), swTempBodySelectOptions_e.swTempBodySelectOptionNone)
             Dim MatPropArr As Object
             MatPropArr = PreviewBody.MaterialPropertyValues2
             ' Index 7 of the material values is transparency, so the preview is almost

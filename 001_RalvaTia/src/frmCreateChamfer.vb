@@ -351,7 +351,7 @@ Public Class frmCreateChamfer
     ''' Runs for every selection in the part while the form is open. Only picks made with the Edge
     ''' or Face button down are used, and the button is released after a valid pick.
     ''' </summary>
-    Private Function objPartDoc_NewSelectionNotify() As Integer
+    Private Function objPartDoc_NewSelectionNotify() As Integer Handles objPartDoc.NewSelectionNotify
         If chkEdge.Checked = True Then
             If SelectedFace IsNot Nothing Then CommonFunctions.HighLightFace(SWApplication, SelectedFace, True)
             If ProcessEdgeSelection() = True Then
@@ -399,6 +399,31 @@ Public Class frmCreateChamfer
                 End If
             End If
 
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "MDTools")
+        End Try
+        Return retval
+    End Function
+
+    ''' <summary>
+    ''' Takes the last selected object as the chamfer's first face. It must be one of the two faces
+    ''' of the selected edge; any other pick is cleared silently.
+    ''' </summary>
+    Private Function ProcessFaceSelection() As Boolean
+        Dim retval As Boolean = False
+        Try
+            If swSelMgr.GetSelectedObjectCount > 0 And SelectedEdge IsNot Nothing Then
+                ' Type 2 is a face.
+                If swSelMgr.GetSelectedObjectType2(swSelMgr.GetSelectedObjectCount) = 2 Then
+                    Dim swFace As Face2 = swSelMgr.GetSelectedObject5(swSelMgr.GetSelectedObjectCount)
+                    Dim vFaces As Object = SelectedEdge.GetTwoAdjacentFaces2
+                    If swFace.IsSame(vFaces(0)) Or swFace.IsSame(vFaces(1)) Then
+                        SelectedFace = swFace
+                        retval = True
+                    End If
+                End If
+                objPartDoc.ClearSelection2(True)
+            End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "MDTools")
         End Try

@@ -391,7 +391,7 @@ Public Class frmCreateCutout
                         oCoordinateSystem.GetCoordinateSystemFromFace(swFace, Nothing, True)
                     End If
 
-                    oCoordinateSystem.DoNotShow(swDocumentTypes_e.swDocSKETCH)
+                    oCoordinateSystem.DoNotShow(SolidWorks.Interop.swconst.swDocumentTypes_e.swDocSKETCH)
 
                     'find face normale , it will be Z axis of box
                     Dim XDirection As SolidWorks.Interop.sldworks.MathVector, YDirection As SolidWorks.Interop.sldworks.MathVector
@@ -1330,6 +1330,38 @@ jmp1:
 
 
     ''' <summary>
+    ''' Takes the last selected object as the face of the cutout. It must be planar. The reference
+    ''' edges are reset, the frame is built from the face and shown, and the edge and distance
+    ''' controls are enabled.
+    ''' </summary>
+    Private Function ProcessFaceSelection() As Boolean
+        Dim ret = False
+        Try
+            If swSelMgr.GetSelectedObjectCount() > 0 Then
+                If swSelMgr.GetSelectedObjectType2(swSelMgr.GetSelectedObjectCount) = SolidWorks.Interop.swconst.swSelectType_e.swSelFACES Then
+                    Dim ptrFace As SolidWorks.Interop.sldworks.Face2 = swSelMgr.GetSelectedObject5(swSelMgr.GetSelectedObjectCount)
+                    If ptrFace.GetSurface.IsPlane Then
+                        SelectedFace = ptrFace
+                        SelectedEdge1 = Nothing
+                        SelectedEdge2 = Nothing
+                        UpdateCoordinateSystem(SelectedFace, SWApplication.GetMathUtility, True)
+                        oCoordinateSystem.showTriad()
+                        chkDir1.Enabled = True : chkDir2.Enabled = True : lblDir1R.Enabled = True : lblDir2R.Enabled = True
+                        txtDist1.Enabled = True : txtDist2.Enabled = True : lblDist1.Enabled = True : lblDist2.Enabled = True
+                        ret = True
+                    Else
+                        MsgBox(resManager.GetString("SelectAPlanarFace"), MsgBoxStyle.Information, "MDTools")
+                    End If
+                End If
+                CObj(objPartDoc).ClearSelection2(True)
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "MDTools")
+        End Try
+        Return ret
+    End Function
+
+    ''' <summary>
     ''' Builds the frame from the face, or by face name when DecideActualFaceSide returns one, and
     ''' sets Z to the face normal. When both edges are set and ProcessSelectedEdges is True, the
     ''' origin and axes come from the edges instead.
@@ -1352,7 +1384,7 @@ jmp1:
             Me.CurrentFaceDefaultXAxis = oCoordinateSystem.XAxis
             Me.CurrentFaceDefaultYAxis = oCoordinateSystem.YAxis
 
-            oCoordinateSystem.DoNotShow(swDocumentTypes_e.swDocSKETCH)
+            oCoordinateSystem.DoNotShow(SolidWorks.Interop.swconst.swDocumentTypes_e.swDocSKETCH)
 
             'If default then find out correct reference, and share again
             If ProcessSelectedEdges = True Then
@@ -1437,7 +1469,7 @@ jmp1:
     ''' Routes a pick to whichever picker button is active. On success the button is unchecked and
     ''' the preview refreshed.
     ''' </summary>
-    Private Function objPartDoc_NewSelectionNotify() As Integer
+    Private Function objPartDoc_NewSelectionNotify() As Integer Handles objPartDoc.NewSelectionNotify
         If chkSelectFace.Checked = True Then
             If ProcessFaceSelection() = True Then chkSelectFace.Checked = False : CreatePreview()
         ElseIf chkDir1.Checked = True Then

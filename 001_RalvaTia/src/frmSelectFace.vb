@@ -10,6 +10,10 @@ Public Class frmSelectFace
     Private Shared resourceManager As VestLocalization.ResManager
 
     Public objMDToolsBrowser As Object
+    ''' <summary>
+    ''' The access code GetInstance was given; the stretch dialog is opened with it.
+    ''' </summary>
+    Private AccessCode As String
 
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
         Me.Close()
@@ -101,6 +105,7 @@ Public Class frmSelectFace
         ' exists. Nothing is returned while one is open or the operation is refused.
         If myInstance Is Nothing And IsOperationAllowed(_swApp, _AccessCode) Then
             myInstance = New frmSelectFace(_swApp, _PartDoc)
+            myInstance.AccessCode = _AccessCode
             Return myInstance
         Else
             Return Nothing
@@ -116,6 +121,25 @@ Public Class frmSelectFace
         Catch ex As Exception
             Dim e As Exception = ex
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Takes the last selected face, if it faces one of the block sides A to F, and opens the
+    ''' stretch dialog for it; this dialog then closes. The face filter is reset first, so the
+    ''' stretch dialog saves and restores the user's own filters.
+    ''' </summary>
+    Private Function ProcessFaceSelection() As Boolean
+        If swSelectionMgr.GetSelectedObjectCount < 1 Then Return False
+        Dim swFace As Face2 = TryCast(swSelectionMgr.GetSelectedObject5(swSelectionMgr.GetSelectedObjectCount), Face2)
+        If swFace Is Nothing OrElse DecideFaceSide(swFace) = "" Then Return False
+        chkFace.Checked = False
+        Dim oStretch As StretchManifold = StretchManifold.GetInstance(swApp, PartDoc, swFace, AccessCode)
+        If Not oStretch Is Nothing Then
+            oStretch.objMDToolsBrowser = objMDToolsBrowser
+            oStretch.Show()
+        End If
+        Me.Close()
+        Return True
     End Function
 
     Private Sub frmSelectFace_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load

@@ -108,16 +108,17 @@ Friend Class frmSelectFace
                 If swSelMgr.GetSelectedObjectCount > 0 Then
                     ' The newest pick sits at index GetSelectedObjectCount, because selection
                     ' indices start at 1; only a face is taken from it.
+                    Dim oPicked As SW.Face2 = Nothing
                     If swSelMgr.GetSelectedObjectType2(swSelMgr.GetSelectedObjectCount) = SWCONST.swSelectType_e.swSelFACES Then
-
-                        oSelFace = swSelMgr.GetSelectedObject5(swSelMgr.GetSelectedObjectCount)
-                        oSelPt = swMathUtil.CreatePoint(swSelMgr.GetSelectionPoint(swSelMgr.GetSelectedObjectCount))
+                        oPicked = swSelMgr.GetSelectedObject5(swSelMgr.GetSelectedObjectCount)
                     End If
 
-                    If oSelFace IsNot Nothing Then
+                    If oPicked IsNot Nothing Then
                         ' OK is enabled and the preview drawn only for a planar face; other faces
                         ' leave the previous choice in place.
-                        If oSelFace.GetSurface.IsPlane Then
+                        If oPicked.GetSurface.IsPlane Then
+                            oSelFace = oPicked
+                            oSelPt = swMathUtil.CreatePoint(swSelMgr.GetSelectionPoint(swSelMgr.GetSelectedObjectCount))
                             cmdOK.Enabled = True
                             ' Clearing the selection makes the outer loop wait for a fresh pick,
                             ' while oSelFace and oSelPt keep the accepted face for the preview and

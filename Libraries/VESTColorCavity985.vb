@@ -1,0 +1,92 @@
+' VESTColorCavity985: the maker's cavity colouring library, written for this project (the original
+' is not in the repo).
+'
+' A cavity feature gets the colour of its cavity type (the CavityType of its cavity attribute, read
+' with VESTReadCavityData985.Extensions.classes.CavityData) as the feature's material colour
+' (Feature.SetMaterialPropertyValues2: red, green, blue 0-1, ambient, diffuse, specular,
+' shininess, transparency, emission).
+Imports SolidWorks.Interop.sldworks
+Imports SolidWorks.Interop.swconst
+Imports VESTReadCavityData985.Extensions.classes
+
+Namespace VESTColorCavity985
+
+    ''' <summary>Colours cavity features by their cavity type.</summary>
+    Public Class Coloring
+
+        ''' <summary>The colour of a cavity whose type has none of its own, or of a feature that is no cavity.</summary>
+        Private Shared ReadOnly DefaultColor As Color = Color.FromArgb(120, 140, 255)
+
+        ''' <summary>Cavity type → colour.</summary>
+        Private Shared ReadOnly TypeColors As New Dictionary(Of String, Color)(StringComparer.OrdinalIgnoreCase) From {
+            {"CV", Color.FromArgb(0, 110, 255)},
+            {"PORT", Color.FromArgb(0, 170, 60)},
+            {"BH", Color.FromArgb(255, 140, 0)},
+            {"DH", Color.FromArgb(150, 150, 255)},
+            {"LP", Color.FromArgb(0, 190, 190)},
+            {"SLOT", Color.FromArgb(200, 0, 200)},
+            {"UNDERCUT", Color.FromArgb(170, 90, 20)},
+            {"ORING", Color.FromArgb(240, 200, 0)}}
+
+        Private swApp As SldWorks
+        Private swModel As ModelDoc2
+        Private LengthUnit As swLengthUnit_e
+
+        Public Sub New(ByVal swApp As SldWorks, ByVal model As ModelDoc2, ByVal lengthUnit As swLengthUnit_e)
+            Me.swApp = swApp
+            swModel = model
+            Me.LengthUnit = lengthUnit
+        End Sub
+
+        ''' <summary>
+        ''' Colours the cavity Feature. ColorValue: "" for the colour of the cavity's type, or a
+        ''' colour "R,G,B" (0-255). Cavity: the feature's CavityData when the caller has read it
+        ''' (Nothing: read here). ConfigNames: the configurations to colour when AllConfigurations
+        ''' is False (Nothing: the active one).
+        ''' </summary>
+        Public Sub ColorCavityWithCavityObject(ByVal Feature As Feature, ByVal ColorValue As String, ByVal Cavity As Object, ByVal ConfigNames As Object, ByVal AllConfigurations As Boolean)
+            If Feature Is Nothing Then Exit Sub
+            Dim oColor As Color
+            If Not TryParseColor(ColorValue, oColor) Then oColor = ColorOfType(CavityTypeOf(Feature, Cavity))
+
+            Dim dValues() As Double = {oColor.R / 255.0, oColor.G / 255.0, oColor.B / 255.0, 1.0, 1.0, 0.5, 0.4, 0.0, 0.0}
+            Dim nConfig As Integer = If(AllConfigurations, swInConfigurationOpts_e.swAllConfiguration, swInConfigurationOpts_e.swThisConfiguration)
+            Feature.SetMaterialPropertyValues2(dValues, nConfig, If(AllConfigurations, Nothing, ConfigNames))
+        End Sub
+
+        ''' <summary>The cavity type of the feature ("" when it is no cavity).</summary>
+        Private Function CavityTypeOf(ByVal Feature As Feature, ByVal Cavity As Object) As String
+            Try
+                Dim oCavity As CavityData = TryCast(Cavity, CavityData)
+                If oCavity Is Nothing Then
+                    oCavity = New CavityData(swApp, Feature, swModel, LengthUnit)
+                    If Not oCavity.PrepareCavityForRead() Then Return ""
+                End If
+                Return Trim(oCavity.CavityType)
+            Catch ex As Exception
+                Return ""
+            End Try
+        End Function
+
+        Private Shared Function ColorOfType(ByVal strType As String) As Color
+            Dim oColor As Color
+            If strType IsNot Nothing AndAlso TypeColors.TryGetValue(strType, oColor) Then Return oColor
+            Return DefaultColor
+        End Function
+
+        ''' <summary>Reads "R,G,B" (0-255 each).</summary>
+        Private Shared Function TryParseColor(ByVal strValue As String, ByRef oColor As Color) As Boolean
+            If strValue Is Nothing Then Return False
+            Dim strParts() As String = strValue.Split(","c)
+            If strParts.Length <> 3 Then Return False
+            Dim n(2) As Integer
+            For i As Integer = 0 To 2
+                If Not Integer.TryParse(strParts(i).Trim, n(i)) OrElse n(i) < 0 OrElse n(i) > 255 Then Return False
+            Next
+            oColor = Color.FromArgb(n(0), n(1), n(2))
+            Return True
+        End Function
+
+    End Class
+
+End Namespace
