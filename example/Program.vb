@@ -9,7 +9,7 @@ Module Program
     Function Main(ByVal args() As String) As Integer
         If args.Length < 1 Then
             Console.WriteLine("usage: example TOOL [PART.xml] [--code ACCESSCODE] [--face A-F]")
-            Console.WriteLine("tools: select-face")
+            Console.WriteLine("tools: select-face, manifold-resize, modify-block, modify-block-new, stretch (--face A-F), stretch-pick-face, chamfer, cutout")
             Return 2
         End If
         Dim tool As String = args(0)
@@ -47,10 +47,53 @@ Module Program
                     Dim p As Object = pt.ArrayData
                     Console.WriteLine("face of {0}, normal ({1}, {2}, {3}), point ({4}, {5}, {6})", picked.GetFeature().Name, n(0), n(1), n(2), p(0), p(1), p(2))
                 End If
+            Case "manifold-resize"
+                RalvaTia.FManifoldResize.SetResourceManager(New VestLocalization.ResManager())
+                Dim f = RalvaTia.FManifoldResize.GetInstance(app, doc, accessCode)
+                If f IsNot Nothing Then f.ShowForm()
+            Case "modify-block"
+                RalvaTia.ModifyBlock.SetResourceManager(New VestLocalization.ResManager())
+                Dim f = RalvaTia.ModifyBlock.GetInstance(app, doc, accessCode)
+                If f IsNot Nothing Then f.Show()
+            Case "modify-block-new"
+                RalvaTia.ModifyBlockNew.SetResourceManager(New VestLocalization.ResManager())
+                Dim f = RalvaTia.ModifyBlockNew.GetInstance(app, doc, accessCode)
+                If f IsNot Nothing Then f.Show()
+            Case "stretch"
+                Dim block As Feature = doc.FeatureByName("Boss-Extrude1")
+                Dim picked As Face2 = If(block Is Nothing, Nothing, CType(block.GetFaces(), Object()).Cast(Of Face2).FirstOrDefault(Function(x) RalvaTia.CommonFunctions.DecideFaceSide(x) = face.ToUpper()))
+                RalvaTia.StretchManifold.SetResourceManager(New VestLocalization.ResManager())
+                Dim f = RalvaTia.StretchManifold.GetInstance(app, doc, picked, accessCode)
+                If f IsNot Nothing Then f.Show()
+            Case "stretch-pick-face"
+                RalvaTia.frmSelectFace.SetResourceManager(New VestLocalization.ResManager())
+                Dim f = RalvaTia.frmSelectFace.GetInstance(app, doc, accessCode)
+                If f IsNot Nothing Then f.Show()
+            Case "chamfer"
+                RalvaTia.frmCreateChamfer.SetResourceManager(New VestLocalization.ResManager())
+                Dim f = RalvaTia.frmCreateChamfer.GetInstance(app, doc)
+                If f IsNot Nothing Then f.showForm()
+            Case "cutout"
+                RalvaTia.frmCreateCutout.SetResourceManager(New VestLocalization.ResManager())
+                Dim f = RalvaTia.frmCreateCutout.GetInstance(app, doc)
+                If f IsNot Nothing Then f.showForm()
             Case Else
                 Console.WriteLine("unknown tool: " & tool)
                 Return 2
         End Select
+
+        ' The tools are modeless: wait until the last one closes, then show the part.
+        Dim host As Form = Control.FromHandle(New IntPtr(app.Frame().GetHWnd()))
+        Do While Application.OpenForms.Cast(Of Form).Any(Function(x) x IsNot host AndAlso x.Visible)
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        If tool <> "select-face" Then
+            Dim saved As String = If(partFile <> "", partFile, IO.Path.Combine(IO.Path.GetTempPath(), doc.GetTitle() & ".xml"))
+            doc.SaveAs(saved)
+            Console.WriteLine("part saved to " & saved)
+            Console.WriteLine(IO.File.ReadAllText(saved))
+        End If
         Return 0
     End Function
 End Module
