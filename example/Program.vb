@@ -50,7 +50,7 @@ Module Program
             Case "manifold-resize"
                 RalvaTia.FManifoldResize.SetResourceManager(New VestLocalization.ResManager())
                 Dim f = RalvaTia.FManifoldResize.GetInstance(app, doc, accessCode)
-                If f IsNot Nothing Then f.ShowForm()
+                If f IsNot Nothing AndAlso Not f.IsDisposed Then f.ShowForm()
             Case "modify-block"
                 RalvaTia.ModifyBlock.SetResourceManager(New VestLocalization.ResManager())
                 Dim f = RalvaTia.ModifyBlock.GetInstance(app, doc, accessCode)

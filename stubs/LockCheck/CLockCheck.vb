@@ -1,5 +1,5 @@
 ' Stand-in for the maker's licence check VESTLockCheck985.CLockCheck (the licence server and its
-' lock). No licence can be had here, so every check is refused.
+' lock). No licence can be had here, so every check is refused with a message titled as asked.
 Imports SolidWorks.Interop.sldworks
 
 Namespace VESTLockCheck985
@@ -9,6 +9,7 @@ Namespace VESTLockCheck985
         End Enum
 
         Public Function CheckAccess(ByVal Access As AccessType, ByVal Title As String, ByVal swApp As SldWorks) As Boolean
+            System.Windows.Forms.MessageBox.Show("No licence for this tool was found.", Title)
             Return False
         End Function
     End Class
