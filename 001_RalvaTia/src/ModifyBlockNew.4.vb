@@ -293,6 +293,8 @@ Partial Public Class ModifyBlockNew
             oModel.ClearSelection2(True)
             oModel.ActiveView.EnableGraphicsUpdate = True
             CommonFunctions.UpdatedSolidworksGraphicRedraw(oModel)
+            ' Enabled again first: a disabled form ignores Close under Mono.
+            Me.Enabled = True
             Me.Close()
             Exit Sub
 
