@@ -2,17 +2,23 @@
 ' waits on a WinForms timer until its condition holds, then acts once. Steps run in order; an
 ' action may start a nested loop of its own (a pick loop), and the next step still runs inside it.
 Module Ui
+    ' Counts Drive calls: timers of an earlier Drive (an earlier test) stop once a later one starts.
+    Private driven As Integer
+
     Public Function [Step](ByVal cond As Func(Of Boolean), ByVal act As Action) As Tuple(Of Func(Of Boolean), Action)
         Return Tuple.Create(cond, act)
     End Function
 
     Public Sub Drive(ByVal ParamArray steps() As Tuple(Of Func(Of Boolean), Action))
         Dim done As Integer = 0
+        driven += 1
+        Dim mine As Integer = driven
         For k As Integer = 0 To steps.Length - 1
             Dim idx As Integer = k
             Dim t As New Timer With {.Interval = 20}
             AddHandler t.Tick, Sub()
-                                   If done <> idx OrElse Not steps(idx).Item1.Invoke() Then Return
+                                   If mine <> driven Then t.Stop()
+                                   If mine <> driven OrElse done <> idx OrElse Not steps(idx).Item1.Invoke() Then Return
                                    t.Stop()
                                    done = idx + 1
                                    steps(idx).Item2.Invoke()
@@ -23,6 +29,7 @@ Module Ui
         Dim watchdog As New Timer With {.Interval = 20000}
         AddHandler watchdog.Tick, Sub()
                                       watchdog.Stop()
+                                      If mine <> driven Then Return
                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                           If f.GetType().Assembly IsNot GetType(SolidWorks.Interop.sldworks.SldWorks).Assembly Then f.Close()
                                       Next

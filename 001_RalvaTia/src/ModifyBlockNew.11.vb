@@ -327,7 +327,7 @@ Partial Public Class ModifyBlockNew
             ' give 20 + 5 / 1 = 25.
             dCavDepth = dCavDepth + MManifoldResize.EvaluateToDouble(oCavityData.GetDrillDia) / 2 / Math.Tan(MManifoldResize.ConvertToRadians(oCavityData.GetCircleAngle(oCavityData.GetDrillIndex)))
         Else
-            dCavDepth = dCavDepth + MManifoldResize.EvaluateToDouble(oCavityData.Circle0Dia) / 2 / Math.Tan(oCavityData.Circle0Angle)
+            dCavDepth = dCavDepth + MManifoldResize.EvaluateToDouble(oCavityData.Circle0Dia) / 2 / Math.Tan(MManifoldResize.ConvertToRadians(oCavityData.Circle0Angle))
         End If
         ' The result ends 0.001 short of the computed tip. Example: 25 becomes 24.999.
         dCavDepth = dCavDepth - 0.001

@@ -516,10 +516,11 @@ Partial Public Class ModifyBlockNew
     End Try
   End Sub
 
-  Private Sub TextIncreamentValue_Validating(ByVal sender As Object, ByVal e As CancelEventArgs)
+  Private Sub TextIncreamentValue_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles TextIncreamentValue.Validating
     ' Validation is skipped while Cancel has focus, so the dialog can still be cancelled with an
-    ' invalid step. e.Cancel keeps focus in the field.
-    If Me.ActiveControl IsNot Me.btnCancel Then
+    ' invalid step. e.Cancel keeps focus in the field. Mono validates every control when the form
+    ' closes, so the box is left alone while it is disabled (drawing a block), as on Windows.
+    If Me.ActiveControl IsNot Me.btnCancel And TextIncreamentValue.Enabled Then
       If Not IsNumeric(TextIncreamentValue.Text) Then
         e.Cancel = True
         MsgBox(resManager.GetString("EnterNumericValueForDimensionIncrement"), MsgBoxStyle.Information, DIALOGBOXCAPTION1)

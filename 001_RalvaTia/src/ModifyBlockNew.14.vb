@@ -37,7 +37,8 @@ Partial Public Class ModifyBlockNew
     Private Sub StoreCavityDataBeforeUpdate()
 
         ' Fills ThroughCavityCollection with the IDs of cavities whose depths follow the resize.
-        ' It compares against currentH, currentW and currentL, so it must run before those change.
+        ' It compares against the old sizes initialH, initialW and initialL (currentH, currentW and
+        ' currentL already hold the new ones).
         Dim objCavity As CavityData
         Dim sizeOfRawstock As Double
 
@@ -65,11 +66,11 @@ Partial Public Class ModifyBlockNew
                     ' unknown face gives 0 here, so any drill depth passes the test at 122.
                     Select Case Trim(objCavity.ApparentFaceLocation).ToUpperInvariant
                         Case "A".ToUpperInvariant, "C".ToUpperInvariant
-                            sizeOfRawstock = CDbl(currentH)
+                            sizeOfRawstock = CDbl(initialH)
                         Case "B".ToUpperInvariant, "F".ToUpperInvariant
-                            sizeOfRawstock = CDbl(currentW)
+                            sizeOfRawstock = CDbl(initialW)
                         Case "D".ToUpperInvariant, "E".ToUpperInvariant
-                            sizeOfRawstock = CDbl(currentL)
+                            sizeOfRawstock = CDbl(initialL)
                         Case Else
                             sizeOfRawstock = 0
                     End Select
@@ -209,7 +210,7 @@ Partial Public Class ModifyBlockNew
                 Iteration = 0
                 InckedDepth = 0
 
-                objCavity = New CavityData(swApp, objLayoutVariables.GetCavityWithGUID(swApp, CavityID), oModel, swLengthUnit_e.swMETER)
+                objCavity = New CavityData(swApp, objLayoutVariables.GetCavityWithGUID(swApp, CavityID), oModel, LengthUnit)
 
                 If (objCavity.PrepareCavityForRead = True) Then
 

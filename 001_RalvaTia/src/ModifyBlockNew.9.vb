@@ -26,9 +26,10 @@ Partial Public Class ModifyBlockNew
         Dim oShowDimensionForm As FShowDimension
         Dim DimVal() As String
 
-        NewL = currentL + NumericUpDownL.Value * getMultiplier(optAddL)
-        NewW = currentW + NumericUpDownW.Value * getMultiplier(optAddW)
-        NewH = currentH + NumericUpDownH.Value * getMultiplier(optAddH)
+        ' currentL, currentW and currentH already hold the changes of the spin boxes.
+        NewL = currentL
+        NewW = currentW
+        NewH = currentH
         MAW = currentMAW
         MAH = currentMAH
         MAL = currentMAL
