@@ -79,7 +79,13 @@ Public Class ModifyBlockNewTests
     End Function
 
     Private Shared Function PointX(ByVal doc As ModelDoc2, ByVal sketch As String) As Double
-        Return CType(CType(CType(doc.FeatureByName(sketch), Feature).GetSpecificFeature2(), Sketch).GetSketchPoints(), Object())(0).X
+        Return Point(doc, sketch)(0)
+    End Function
+
+    ' The first point of a sketch, in sketch coordinates rounded to the micron.
+    Private Shared Function Point(ByVal doc As ModelDoc2, ByVal sketch As String) As Double()
+        Dim p As SketchPoint = CType(CType(CType(doc.FeatureByName(sketch), Feature).GetSpecificFeature2(), Sketch).GetSketchPoints(), Object())(0)
+        Return {Math.Round(p.X, 6), Math.Round(p.Y, 6)}
     End Function
 
     ' The part as the example prints it.
@@ -364,5 +370,23 @@ Public Class ModifyBlockNewTests
         Assert.Equal(0.097, DimValue(doc, "D1@Sketch1"), 6)
         Assert.Equal(0.05, DimValue(doc, "D1@Boss-Extrude1"), 6)
         Assert.Equal("5", Param(doc, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", "MachiningAllowanceLength"))
+    End Sub
+    ' An engraving tied to no cavity moves by where it lies itself: with 10 mm of length added at
+    ' 25 mm and 5 mm of width at 15 mm, the engraving at (30, 10) moves along the length only,
+    ' while the cavity at (30, 20) beside it moves along both.
+    <Fact>
+    Public Sub UnattachedEngravingMovesByItsOwnPlace()
+        Dim app As New SldWorks()
+        Dim doc As ModelDoc2 = app.OpenDoc(BlockFile, swDocumentTypes_e.swDocPART)
+        CType(CType(doc.FeatureByName("VESTATTRIBUTEEMBOSS1"), Feature).GetSpecificFeature2(), SolidWorks.Interop.sldworks.Attribute).GetParameter("VESTPARAM_2").SetStringValue2("", 1, "")
+        RunTool(app, doc, Ui.Step(AddressOf Shown, Sub()
+                                                      Ctl(Of NumericUpDown)("NumericUpDownL").Value = 10
+                                                      Type("txtPosL", "25")
+                                                      Ctl(Of NumericUpDown)("NumericUpDownW").Value = 5
+                                                      Type("txtPosW", "15")
+                                                      Click("btnOK")
+                                                  End Sub))
+        Assert.Equal({0.04, 0.025}, Point(doc, "Sketch2"))
+        Assert.Equal({0.04, 0.01}, Point(doc, "Sketch5"))
     End Sub
 End Class
