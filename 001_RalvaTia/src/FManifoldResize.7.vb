@@ -73,6 +73,8 @@ Partial Public Class FManifoldResize
                 If Not oCavityData.IsVirtual Then
                     oCreateSlot = New VESTCreateSlot985.SlotData(MManifoldResize.SWApplication, oCavityData.swFeature, MManifoldResize.SWApplication.ActiveDoc, LengthUnit)
                     oCreateSlot.Circle0Depth = CdDepth
+                    ' The drill depth set below is read from oCavityData, which must hold the new depth too.
+                    oCavityData.Circle0Depth = CdDepth
                 Else
                     oCavityData.Circle0Depth = CdDepth
                 End If

@@ -217,8 +217,55 @@ Partial Public Class ModifyBlock
 
     End Sub
 
-    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Draws the block, or resizes it and moves and deepens the cavities, as one undo step.
+    ''' </summary>
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        If isDrawBlock Then
+            If Not ValidateForNewBlock() Then Exit Sub
+        Else
+            If Not ValidateForModifyBlock() Then Exit Sub
+            ' The settings are those of the add/remove panel, which drawing a block does not use.
+            SaveSettings()
+        End If
+
+        DeleteBody(PreviewBody)
+        DeleteBody(deltaLBody)
+        DeleteBody(deltaWBody)
+        DeleteBody(deltaHBody)
+        If Not oManip Is Nothing Then
+            oManip.Remove()
+            oManip = Nothing
+        End If
+
+        ' Each change is the amount times +1 for Add and -1 for Remove.
+        Dim deltaL As Double = CDbl(NumericUpDownL.Value) * getMultiplier(optAddL)
+        Dim deltaW As Double = CDbl(NumericUpDownW.Value) * getMultiplier(optAddW)
+        Dim deltaH As Double = CDbl(NumericUpDownH.Value) * getMultiplier(optAddH)
+        oModel.Extension.StartRecordingUndoObject()
+        oModel.ActiveView.EnableGraphicsUpdate = False
+        Dim isDrawn As Boolean = DrawManifoldBlock()
+        If isDrawn Then
+            oModel.EditRebuild3()
+            If Not isDrawBlock Then
+                RelocateCavities(deltaL, deltaW, deltaH, EvaluateToDouble(txtPosL.Text), EvaluateToDouble(txtPosW.Text), EvaluateToDouble(txtPosH.Text), chkDepth.Checked)
+                ResizeCavityAccordingToBlock(ThroughCavityCollection, deltaL, deltaW, deltaH)
+                oModel.EditRebuild3()
+            End If
+        End If
+        If isDrawBlock Then
+            oModel.Extension.FinishRecordingUndoObject(resManager.GetString("DrawBlock"))
+        Else
+            oModel.Extension.FinishRecordingUndoObject(resManager.GetString("ModifyBlock"))
+        End If
+        oModel.ActiveView.EnableGraphicsUpdate = True
+        UpdatedSolidworksGraphicRedraw(oModel)
+        ' A block that could not be drawn leaves the dialog open, as ModifyBlockNew does.
+        If isDrawn Then Me.Close()
     End Sub
     Private Sub SaveSettings()
         Try
@@ -259,7 +306,7 @@ Partial Public Class ModifyBlock
         Catch
         End Try
     End Sub
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExpand.Click
 
         If btnExpand.Text = resManager.GetString("AS2") Then
 
@@ -448,7 +495,7 @@ Partial Public Class ModifyBlock
         End If
     End Function
 
-    Private Sub optAddH_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optAddH_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optAddH.CheckedChanged
         ' A failed preview is ignored so the option change itself still takes effect.
         Try
             DrawPreviewBody()
@@ -456,13 +503,13 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub optAddL_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optAddL_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optAddL.CheckedChanged
         Try
             DrawPreviewBody()
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub optAddW_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optAddW_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optAddW.CheckedChanged
         Try
             DrawPreviewBody()
         Catch ex As Exception

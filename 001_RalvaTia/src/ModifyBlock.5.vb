@@ -175,7 +175,7 @@ Partial Public Class ModifyBlock
 
     End Function
 
-    Private Sub ScrollBarH_Scroll(sender As Object, e As ScrollEventArgs)
+    Private Sub ScrollBarH_Scroll(sender As Object, e As ScrollEventArgs) Handles ScrollBarH.Scroll
         ScrollBarH.Focus()
         ShowLBody = False
         ShowWBody = False
@@ -201,7 +201,8 @@ Partial Public Class ModifyBlock
         ' CreateDeltaBody places an Add slab at position 0 on the other side of the origin, so a
         ' move into or out of 0 can't be done by shifting and the body is rebuilt instead. At the
         ' top end the rebuild also drops the drift left by many moves rounded to 4 places.
-        If e.OldValue = 0 Or e.NewValue = 0 Then
+        ' The bar's Value is still the old one while Scroll runs; Mono gives e.OldValue as -1.
+        If ScrollBarH.Value = 0 Or e.NewValue = 0 Then
             RecreatePreview()
             Exit Sub
         ElseIf e.NewValue = (ScrollBarH.Maximum - ScrollBarH.LargeChange) + 1 Then
@@ -211,13 +212,13 @@ Partial Public Class ModifyBlock
 
         ' The existing preview is shifted by the step difference instead of being rebuilt. The
         ' shift is negated along Y to match the -Y placement in CreateDeltaBody.
-        Dim delta As Integer = e.NewValue - e.OldValue
+        Dim delta As Integer = e.NewValue - ScrollBarH.Value
         'MANUAL UPDATE BODY 
         deltaHBody = MoveBody(deltaHBody, 0, -Math.Round(oUtil.ChangeValueInInternalUnit((delta * blockLength / (ScrollBarH.Maximum - ScrollBarH.LargeChange + 1)), LengthUnit), 4), 0, HBodyColor, ShowHBody)
 
     End Sub
 
-    Private Sub ScrollBarL_Scroll(sender As Object, e As ScrollEventArgs)
+    Private Sub ScrollBarL_Scroll(sender As Object, e As ScrollEventArgs) Handles ScrollBarL.Scroll
 
         ScrollBarL.Focus()
         ShowLBody = True
@@ -235,7 +236,7 @@ Partial Public Class ModifyBlock
 
         txtPosL.Text = Math.Round(e.NewValue * blockLength / (ScrollBarL.Maximum - ScrollBarL.LargeChange + 1), 4)
 
-        If e.OldValue = 0 Or e.NewValue = 0 Then
+        If ScrollBarL.Value = 0 Or e.NewValue = 0 Then
             RecreatePreview()
             Exit Sub
         ElseIf e.NewValue = (ScrollBarL.Maximum - ScrollBarL.LargeChange) + 1 Then
@@ -245,14 +246,14 @@ Partial Public Class ModifyBlock
 
         ' The shift is along +X, matching the positive X placement of the length slab in
         ' CreateDeltaBody.
-        Dim delta As Integer = e.NewValue - e.OldValue
+        Dim delta As Integer = e.NewValue - ScrollBarL.Value
 
         'MANUAL UPDATE BODY 
         deltaLBody = MoveBody(deltaLBody, Math.Round(oUtil.ChangeValueInInternalUnit((delta * blockLength / (ScrollBarL.Maximum - ScrollBarL.LargeChange + 1)), LengthUnit), 4), 0, 0, LBodyColor, ShowLBody)
 
     End Sub
 
-    Private Sub ScrollBarW_Scroll(sender As Object, e As ScrollEventArgs)
+    Private Sub ScrollBarW_Scroll(sender As Object, e As ScrollEventArgs) Handles ScrollBarW.Scroll
         ScrollBarW.Focus()
         ShowLBody = False
         ShowWBody = True
@@ -268,7 +269,7 @@ Partial Public Class ModifyBlock
 
         txtPosW.Text = Math.Round(e.NewValue * blockLength / (ScrollBarW.Maximum - ScrollBarW.LargeChange + 1), 4)
 
-        If e.OldValue = 0 Or e.NewValue = 0 Then
+        If ScrollBarW.Value = 0 Or e.NewValue = 0 Then
             RecreatePreview()
             Exit Sub
         ElseIf e.NewValue = (ScrollBarW.Maximum - ScrollBarW.LargeChange) + 1 Then
@@ -278,7 +279,7 @@ Partial Public Class ModifyBlock
 
         ' The shift is negated along Z to match the -Z placement of the width slab in
         ' CreateDeltaBody.
-        Dim delta As Integer = e.NewValue - e.OldValue
+        Dim delta As Integer = e.NewValue - ScrollBarW.Value
 
         ' MANUAL UPDATE BODY 
         deltaWBody = MoveBody(deltaWBody, 0, 0, -Math.Round(oUtil.ChangeValueInInternalUnit((delta * blockLength / (ScrollBarW.Maximum - ScrollBarW.LargeChange + 1)), LengthUnit), 4), WBodyColor, ShowWBody)
@@ -337,7 +338,7 @@ Partial Public Class ModifyBlock
 
     End Function
 
-    Private Sub txtPosL_Enter(sender As Object, e As EventArgs)
+    Private Sub txtPosL_Enter(sender As Object, e As EventArgs) Handles txtPosL.Enter
         Try
             ShowLBody = True
             ShowWBody = False
@@ -350,7 +351,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub txtPosL_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub txtPosL_KeyUp(sender As Object, e As KeyEventArgs) Handles txtPosL.KeyUp
         Try
             If IsNumeric(txtPosL.Text) Then
                 Dim blockLength As Double
@@ -378,7 +379,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub txtPosW_Enter(sender As Object, e As EventArgs)
+    Private Sub txtPosW_Enter(sender As Object, e As EventArgs) Handles txtPosW.Enter
         Try
             ShowLBody = False
             ShowWBody = True
@@ -390,7 +391,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub txtPosW_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub txtPosW_KeyUp(sender As Object, e As KeyEventArgs) Handles txtPosW.KeyUp
         Try
             If IsNumeric(txtPosW.Text) Then
                 Dim blockLength As Double
@@ -414,7 +415,7 @@ Partial Public Class ModifyBlock
     End Sub
 
 
-    Private Sub txtPosH_Enter(sender As Object, e As EventArgs)
+    Private Sub txtPosH_Enter(sender As Object, e As EventArgs) Handles txtPosH.Enter
         Try
             ShowLBody = False
             ShowWBody = False
@@ -426,7 +427,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub txtPosH_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub txtPosH_KeyUp(sender As Object, e As KeyEventArgs) Handles txtPosH.KeyUp
         Try
             If IsNumeric(txtPosH.Text) Then
                 Dim blockLength As Double
@@ -449,7 +450,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub optRemoveL_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub optRemoveL_CheckedChanged(sender As Object, e As EventArgs) Handles optRemoveL.CheckedChanged
         ' CheckedChanged fires on both check and uncheck. With Remove on, a removal as large as
         ' the block, or a block no longer than one increment, is flagged in red and nothing else
         ' is updated.
@@ -535,7 +536,7 @@ Partial Public Class ModifyBlock
         End If
 
     End Sub
-    Private Sub optRemoveH_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub optRemoveH_CheckedChanged(sender As Object, e As EventArgs) Handles optRemoveH.CheckedChanged
         ' These are the same checks as for length, applied to height.
         If (NumericUpDownH.Value >= BlockH) And optRemoveH.Checked Then
             NumericUpDownH.ForeColor = Drawing.Color.Red
@@ -593,7 +594,7 @@ Partial Public Class ModifyBlock
 
     End Sub
 
-    Private Sub optRemoveW_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub optRemoveW_CheckedChanged(sender As Object, e As EventArgs) Handles optRemoveW.CheckedChanged
         ' These are the same checks as for length, applied to width.
         If (NumericUpDownW.Value >= BlockW) And optRemoveW.Checked Then
             NumericUpDownW.ForeColor = Drawing.Color.Red

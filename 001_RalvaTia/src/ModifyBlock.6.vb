@@ -116,7 +116,7 @@ Partial Public Class ModifyBlock
     End Sub
 
 
-    Private Sub CommandApply_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub CommandApply_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandApply.Click
 
         If isDrawBlock = True Then
 
@@ -236,7 +236,7 @@ Partial Public Class ModifyBlock
 
     End Sub
 
-    Private Sub ComboMaterialName_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ComboMaterialName_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboMaterialName.SelectedIndexChanged
 
         'Display x-sections available for this material
         'Find what is the selection for the material list box
@@ -291,7 +291,7 @@ Partial Public Class ModifyBlock
 
     End Sub
 
-    Private Sub CmdAddMaterialSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CmdAddMaterialSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdAddMaterialSize.Click
         ' The resource manager is set before the dialog is built so that its text can be
         ' localized.
         FMaterialSize.SetResourceManager(resManager)
@@ -310,7 +310,7 @@ Partial Public Class ModifyBlock
         End If
     End Function
 
-    Private Sub CommandShowNearestXSection_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub CommandShowNearestXSection_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FindXSectionNewBlock.Click
         'Passed values are in Meters
 
         Dim oMaterial As String
@@ -448,7 +448,7 @@ Partial Public Class ModifyBlock
         Return False
     End Function
 
-    Private Sub txtH_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtH_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtH.TextChanged, txtL.TextChanged, txtW.TextChanged
         Dim isValidInput As Boolean
 
         isValidInput = True

@@ -64,16 +64,15 @@ Partial Public Class ModifyBlock
                                 Dim delLength As Double
                                 Dim delWidth As Double
                                 Dim delHeight As Double
-                                ' Only cavities lying before the resize position move along with
-                                ' it. Both sides are rounded to 6 places so a centre sitting on
-                                ' posL, give or take noise, is not shifted. A centre exactly at
-                                ' posL stays put.
-                                If (((Math.Round(loc1, 6) < Math.Round(posL, 6))) And (deltaL <> 0)) Then
+                                ' Only cavities lying at or beyond the resize position move along
+                                ' with it. Both sides are rounded to 6 places so a centre sitting
+                                ' on posL, give or take noise, counts as beyond it and is shifted.
+                                If (((Math.Round(loc1, 6) >= Math.Round(posL, 6))) And (deltaL <> 0)) Then
                                     delLength = deltaL
                                 Else
                                     delLength = 0
                                 End If
-                                If (((Math.Round(loc3, 6) < Math.Round(posW, 6))) And (deltaW <> 0)) Then
+                                If (((Math.Round(loc3, 6) >= Math.Round(posW, 6))) And (deltaW <> 0)) Then
                                     delWidth = deltaW
                                 Else
                                     delWidth = 0
@@ -122,12 +121,12 @@ Partial Public Class ModifyBlock
                                 Dim delWidth As Double
                                 Dim delHeight As Double
 
-                                If (((Math.Round(loc1, 6) < Math.Round(posL, 6))) And (deltaL <> 0)) Then
+                                If (((Math.Round(loc1, 6) >= Math.Round(posL, 6))) And (deltaL <> 0)) Then
                                     delLength = deltaL
                                 Else
                                     delLength = 0
                                 End If
-                                If (((Math.Round(loc2, 6) < Math.Round(posH, 6))) And (deltaH <> 0)) Then
+                                If (((Math.Round(loc2, 6) >= Math.Round(posH, 6))) And (deltaH <> 0)) Then
                                     delHeight = deltaH
                                 Else
                                     delHeight = 0
@@ -167,12 +166,12 @@ Partial Public Class ModifyBlock
                                 Dim delHeight As Double
 
 
-                                If (((Math.Round(loc3, 6) < Math.Round(posW, 6))) And (deltaW <> 0)) Then
+                                If (((Math.Round(loc3, 6) >= Math.Round(posW, 6))) And (deltaW <> 0)) Then
                                     delWidth = deltaW
                                 Else
                                     delWidth = 0
                                 End If
-                                If (((Math.Round(loc2, 6) < Math.Round(posH, 6))) And (deltaH <> 0)) Then
+                                If (((Math.Round(loc2, 6) >= Math.Round(posH, 6))) And (deltaH <> 0)) Then
                                     delHeight = deltaH
                                 Else
                                     delHeight = 0
@@ -343,7 +342,7 @@ Partial Public Class ModifyBlock
             ' depth 20: 20 + 5/1 = 25, then 24.999 after the next line.
             loc1 = loc1 + (EvaluateToDouble(oCavityData.GetDrillDia()) / 2) / Math.Tan(ConvertToRadians(oCavityData.GetCircleAngle(oCavityData.GetDrillIndex())))
         Else
-            loc1 = loc1 + (EvaluateToDouble(oCavityData.Circle0Dia) / 2) / Math.Tan(oCavityData.Circle0Angle)
+            loc1 = loc1 + (EvaluateToDouble(oCavityData.Circle0Dia) / 2) / Math.Tan(ConvertToRadians(oCavityData.Circle0Angle))
         End If
         ' The tip is pulled back by 0.001 so that a tip landing exactly on the resize plane does
         ' not count as crossing it.
@@ -381,7 +380,7 @@ Partial Public Class ModifyBlock
         Return currentLoc
     End Function
 
-    Private Sub CmdUpdateDimensions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CmdUpdateDimensions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdUpdateDimensions.Click
         ' Both combos are needed: ComboDimension names the axes and ComboMaterialSize gives their
         ' values.
         If ComboMaterialSize.Text.Trim() = "" Then

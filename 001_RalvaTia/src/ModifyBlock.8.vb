@@ -82,7 +82,7 @@ Partial Public Class ModifyBlock
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
-    Private Sub txtPosH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtPosH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPosH.KeyPress
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
@@ -90,7 +90,7 @@ Partial Public Class ModifyBlock
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
-    Private Sub txtPosL_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtPosL_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPosL.KeyPress
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
@@ -98,31 +98,31 @@ Partial Public Class ModifyBlock
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
-    Private Sub txtPosW_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtPosW_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPosW.KeyPress
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
-    Private Sub txtH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtH.KeyPress
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
-    Private Sub txtL_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtL_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtL.KeyPress
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
-    Private Sub txtW_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtW_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtW.KeyPress
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
-    Private Sub txtMAL_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtMAL_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMAL.KeyPress
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
-    Private Sub txtMAW_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtMAW_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMAW.KeyPress
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
-    Private Sub txtMAH_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtMAH_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMAH.TextChanged
         ' Zero counts as valid here, as does any value strictly below currentH. Equal or larger
         ' values are shown red.
         If EvaluateToDouble(txtMAH.Text) < currentH Or EvaluateToDouble(txtMAH.Text) = 0.0 Then
@@ -131,7 +131,7 @@ Partial Public Class ModifyBlock
             txtMAH.ForeColor = Color.Red
         End If
     End Sub
-    Private Sub txtMAL_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtMAL_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMAL.TextChanged
         If EvaluateToDouble(txtMAL.Text) < currentL Or EvaluateToDouble(txtMAL.Text) = 0.0 Then
             txtMAL.ForeColor = Me.ForeColor
         Else
@@ -139,7 +139,7 @@ Partial Public Class ModifyBlock
         End If
     End Sub
 
-    Private Sub txtMAW_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtMAW_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMAW.TextChanged
         If EvaluateToDouble(txtMAW.Text) < currentW Or EvaluateToDouble(txtMAW.Text) = 0.0 Then
             txtMAW.ForeColor = Me.ForeColor
         Else
@@ -147,11 +147,11 @@ Partial Public Class ModifyBlock
         End If
     End Sub
 
-    Private Sub txtMAH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtMAH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMAH.KeyPress
         ProcessTextBoxForNumericValue(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
 
-    Private Sub txtPosH_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtPosH_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPosH.TextChanged
         ' This check must run first. The comparison below converts the Text string to Double under
         ' Option Strict Off and would throw on non-numeric text.
         If Not IsNumeric(txtPosH.Text) Then
@@ -176,7 +176,7 @@ Partial Public Class ModifyBlock
         End If
     End Sub
 
-    Private Sub txtPosL_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtPosL_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPosL.TextChanged
         If Not IsNumeric(txtPosL.Text) Then
             txtPosL.ForeColor = Color.Red
             Return
@@ -195,7 +195,7 @@ Partial Public Class ModifyBlock
         End If
     End Sub
 
-    Private Sub txtPosW_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtPosW_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPosW.TextChanged
         If Not IsNumeric(txtPosW.Text) Then
             txtPosW.ForeColor = Color.Red
             Return
@@ -215,6 +215,94 @@ Partial Public Class ModifyBlock
         End If
     End Sub
 #End Region
+
+    Private Sub ModifyBlock_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' The constructor found no part to work on.
+        If Not isInitialised Then
+            Me.Close()
+            Exit Sub
+        End If
+        CurrentDiffBtwnClientSizeAndFormWidth = Me.Width - Me.ClientSize.Width
+        CurrentDiffBtwnClientSizeAndFormHeight = Me.Height - Me.ClientSize.Height
+        ' A block is resized only when the part holds a sketch and the block attribute; otherwise
+        ' DrawManifoldBlock draws a new one.
+        isDrawBlock = Not (FManifoldResize.IsSomeSketchExistsInPart(oModel) And FManifoldResize.IsPartComponentDefAttributExist(oModel))
+        CreateAxisPlanes()
+
+        ' In the order getComboMountingFace maps the indexes.
+        For Each strFace As String In New String() {"Front", "Top", "Bottom", "Left", "Right", "Back", "None"}
+            ComboMountingFace.Items.Add(resManager.GetString(strFace))
+        Next
+        ' UpdateBlockDimensions reads both sides of "a x b" back as axis names.
+        Dim strAxes() As String = {resManager.GetString("Length"), resManager.GetString("Width"), resManager.GetString("Height")}
+        For Each strFirst As String In strAxes
+            For Each strSecond As String In strAxes
+                If strFirst <> strSecond Then ComboDimension.Items.Add(strFirst & " x " & strSecond)
+            Next
+        Next
+        If Not oMaterialLib Is Nothing Then PopulateMaterialNameList()
+
+        Dim strMaterialName As String = ""
+        Dim strMountingFace As String = ""
+        If isDrawBlock Then
+            txtH.Visible = True
+            txtL.Visible = True
+            txtW.Visible = True
+        Else
+            ' The block without its allowances; the raw stock adds them.
+            Dim LayoutVar As New VESTReadCavityData985.Extensions.classes.LayoutVariables(swApp, oModel)
+            LayoutVar.GetManifoldSize(swApp, oModel, BlockL, BlockW, BlockH, currentMAL, currentMAW, currentMAH)
+            currentL = BlockL + currentMAL
+            currentW = BlockW + currentMAW
+            currentH = BlockH + currentMAH
+            txtMAL.Text = currentMAL
+            txtMAW.Text = currentMAW
+            txtMAH.Text = currentMAH
+            Dim oAttFeat As Feature = oModel.FeatureByName("VESTSWMDTOOLSBLOCKATTRIBUTESET_1")
+            If oAttFeat Is Nothing Then oAttFeat = oModel.FeatureByName("VESTSWMDTOOLSBLOCKATTRIBUTESET")
+            Dim oAttrib As SolidWorks.Interop.sldworks.Attribute = oAttFeat.GetSpecificFeature2
+            strMaterialName = oAttrib.GetParameter("MaterialOption").GetStringValue
+            strMountingFace = oAttrib.GetParameter("MountingFace").GetStringValue
+            UpdateFormWithNewDimensions()
+        End If
+        ComboMountingFace.Text = resManager.GetString(If(strMountingFace = "", "Bottom", strMountingFace))
+        If ComboMaterialName.Items.Count > 0 Then ComboMaterialName.Text = If(strMaterialName = "", ComboMaterialName.Items(0), strMaterialName)
+
+        ' scrollIncrement is set first: the increment's TextChanged divides by it.
+        If LengthUnit = swLengthUnit_e.swMM Then
+            scrollIncrement = 1
+            strPresureUnit = resManager.GetString("bar")
+            LabelUnitName.Text = resManager.GetString("MM1")
+            TextIncreamentValue.Text = My.Settings.IncrementValueMM
+        Else
+            scrollIncrement = 0.05
+            strPresureUnit = resManager.GetString("Psi")
+            LabelUnitName.Text = resManager.GetString("Inches")
+            TextIncreamentValue.Text = My.Settings.IncrementValueInch
+        End If
+        If Not isDrawBlock Then ApplySettings()
+    End Sub
+
+    Private Sub ModifyBlock_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Try
+            DeleteBody(PreviewBody)
+            DeleteBody(deltaLBody)
+            DeleteBody(deltaWBody)
+            DeleteBody(deltaHBody)
+            If Not oManip Is Nothing Then
+                oManip.Remove()
+                oManip = Nothing
+            End If
+            If Not oMaterialLib Is Nothing Then
+                oMaterialLib.CloseConn()
+                oMaterialLib = Nothing
+            End If
+            ' Back to the user's setting that the constructor switched off.
+            swApp.SetUserPreferenceToggle(swUserPreferenceToggle_e.swInputDimValOnCreate, MManifoldResize.ToggleInputDimValueOnCreate)
+        Catch ex As Exception
+        End Try
+        myInstance = Nothing
+    End Sub
 
     Private Sub ModifyBlock_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         updateProperty = False
@@ -243,7 +331,7 @@ Partial Public Class ModifyBlock
         isKeyDown = False
     End Sub
 
-    Private Sub NumericUpDownW_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub NumericUpDownW_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDownW.Enter
         Try
             ' Only the body for the direction being edited stays visible while its spinner has
             ' focus.
@@ -256,7 +344,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub NumericUpDownH_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub NumericUpDownH_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDownH.Enter
         Try
             ShowLBody = False
             ShowWBody = False
@@ -267,7 +355,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub NumericUpDownL_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub NumericUpDownL_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDownL.Enter
         Try
             ShowLBody = True
             ShowWBody = False
@@ -278,10 +366,10 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub TextIncreamentValue_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextIncreamentValue_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextIncreamentValue.KeyPress
         ProcessTextBoxForNumericValue(TextIncreamentValue, e)
     End Sub
-    Private Sub TextIncreamentValue_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextIncreamentValue_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextIncreamentValue.TextChanged
         Try
             If IsNumeric(TextIncreamentValue.Text) = True Then
                 ' Only positive increments are stored. Zero or negative input is shown red, and
@@ -300,7 +388,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub NumericUpDownH_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub NumericUpDownH_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDownH.ValueChanged
         ' Removing the whole height or more is refused. The value is shown red and no preview is
         ' rebuilt.
         If Convert.ToDouble(NumericUpDownH.Value) >= BlockH And optRemoveH.Checked Then
@@ -352,7 +440,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub NumericUpDownL_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub NumericUpDownL_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDownL.ValueChanged
         If Convert.ToDouble(NumericUpDownL.Value) >= BlockL And optRemoveL.Checked Then
             NumericUpDownL.ForeColor = Color.Red
             Return
@@ -392,7 +480,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub NumericUpDownW_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub NumericUpDownW_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDownW.ValueChanged
         If Convert.ToDouble(NumericUpDownW.Value) >= BlockW And optRemoveW.Checked Then
             NumericUpDownW.ForeColor = Color.Red
             Return
@@ -432,7 +520,7 @@ Partial Public Class ModifyBlock
         End Try
     End Sub
 
-    Private Sub TextIncreamentValue_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub TextIncreamentValue_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TextIncreamentValue.Validating
         ' Validation is skipped when Cancel is taking focus, so the dialog can still be closed
         ' with invalid text.
         If Me.ActiveControl Is btnCancel Then Exit Sub
@@ -455,7 +543,7 @@ Partial Public Class ModifyBlock
 
     End Sub
 
-    Private Sub ComboMountingFace_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboMountingFace_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboMountingFace.SelectedIndexChanged
         Try
             ' Marks the mounting face as changed.
             updateProperty = True

@@ -71,7 +71,7 @@ Partial Public Class ModifyBlock
             For Each RemCavityGUID As String In ThroughCavityCollection
                 index = 0
                 deltaDrillDepth = 0
-                RemCavity = New CavityData(swApp, LayoutDetails.GetCavityWithGUID(swApp, RemCavityGUID), oModel, swLengthUnit_e.swMETER)
+                RemCavity = New CavityData(swApp, LayoutDetails.GetCavityWithGUID(swApp, RemCavityGUID), oModel, LengthUnit)
                 If RemCavity.PrepareCavityForRead Then
                     deltaDrillDepth = GetDeltaValue(RemCavity.ApparentFaceLocation, DeltaL, DeltaW, DeltaH)
                     GetManifoldUpdatedDimension(RemCavity.ApparentFaceLocation, deltaDrillDepth)
