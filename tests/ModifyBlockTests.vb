@@ -16,10 +16,15 @@ Public Class ModifyBlockTests
         ' Shown runs DoEvents while it builds the previews: the steps start once it is done.
         f.Show()
         Ui.Drive(steps)
-        Do While Not f.IsDisposed AndAlso f.Visible
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Loop
+        Try
+            Do While Not f.IsDisposed AndAlso f.Visible
+                Application.DoEvents()
+                Threading.Thread.Sleep(5)
+            Loop
+        Finally
+            ' A step that failed leaves the tool open: close it, so the next test can open it.
+            If Not f.IsDisposed Then f.Close()
+        End Try
     End Sub
 
     ' One step on the open tool.
