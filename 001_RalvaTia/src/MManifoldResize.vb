@@ -1483,10 +1483,10 @@ Module MManifoldResize
     Private Function GetCavTipDepth(ByRef oCavData As classes.CavityData) As Double
         Dim nLoopCnt As Integer
         Dim cavHeight As Integer
-        ' Scans all 13 circles and keeps the highest index whose depth text is not empty. With
+        ' Scans all 13 circles and keeps the highest index whose depth is not zero. With
         ' none, index 0 is used.
         For nLoopCnt = 0 To 12
-            If Not oCavData.GetCircleDepth(nLoopCnt) = "" Then
+            If oCavData.GetCircleDepth(nLoopCnt) <> 0 Then
                 cavHeight = nLoopCnt
             End If
         Next

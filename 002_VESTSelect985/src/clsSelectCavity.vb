@@ -82,6 +82,13 @@ Friend Class clsSelectCavity
             oSingle.TxtRotationAngle.Visible = True
             oSingle.LblRotationAngle.Visible = True
             oSingle.lblDeg.Visible = True
+            ' The designer puts the angle row just below the frame's edge: the frame, the
+            ' buttons and the dialog grow by that row so that it can be seen.
+            Dim nGrow As Integer = oSingle.TxtRotationAngle.Bottom + 6 - oSingle.frameShowPorts.Height
+            oSingle.frameShowPorts.Height += nGrow
+            oSingle.cmdOK.Top += nGrow
+            oSingle.cmdCancel.Top += nGrow
+            oSingle.Height += nGrow
         End If
 
         ' The pick loop of the single-cavity dialog: a face of a cavity or the cavity feature.

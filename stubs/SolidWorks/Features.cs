@@ -163,6 +163,18 @@ namespace SolidWorks.Interop.sldworks
             return true;
         }
 
+        // The feature's own colour (Nothing when it has none) and taking it off again.
+        public object GetMaterialPropertyValues2(int Config_opt, object Config_names)
+        {
+            return Material == null || Material.Length == 0 ? null : (double[])Material.Clone();
+        }
+
+        public bool RemoveMaterialProperty2(int Config_opt, object Config_names)
+        {
+            Material = null;
+            return true;
+        }
+
         public object SetUIState(int StateType, bool Flag) { return null; }
 
         internal override string Describe() { return TypeName + " " + FeatName; }

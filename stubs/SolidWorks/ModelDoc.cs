@@ -580,6 +580,18 @@ namespace SolidWorks.Interop.sldworks
             return Doc.SelMgr.Add(obj, Append, Mark, new[] { X, Y, Z });
         }
 
+        // Document properties (swUserPreferenceIntegerValue_e); a new part has the host's mm
+        // template: unit mm (swUnitsLinear 47 = swMM), 2 decimals (49), dimension precision 2 (24).
+        internal Dictionary<int, int> IntegerPrefs = new Dictionary<int, int> { { 47, 0 }, { 49, 2 }, { 24, 2 } };
+
+        public int GetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption)
+        {
+            int v;
+            return IntegerPrefs.TryGetValue(UserPreferenceValue, out v) ? v : 0;
+        }
+
+        public bool SetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption, int Value) { IntegerPrefs[UserPreferenceValue] = Value; return true; }
+
         public bool FinishRecordingUndoObject(string Title) { if (UndoDepth > 0) UndoDepth--; return true; }
         public bool FinishRecordingUndoObject2(string Title, bool Hidden) { if (UndoDepth > 0) UndoDepth--; return true; }
         public void StartRecordingUndoObject() { UndoDepth++; }

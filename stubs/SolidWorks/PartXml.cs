@@ -4,6 +4,7 @@
 // angles in radians, vectors as "x y z", transforms as the API's 16 numbers.
 //
 // <part title="Part1">
+//   <preference id="47" value="3"/>                           (document property: swUnitsLinear = swINCHES)
 //   <feature name="Front Plane" type="RefPlane" id="1" origin="0 0 0" x="1 0 0" y="0 1 0" normal="0 0 1"/>
 //   ... (Top Plane, Right Plane)
 //   <feature name="Sketch1" type="ProfileFeature" id="4" on="Front Plane" transform="1 0 0 0 1 0 0 0 1 0 0 0 1 0 0 0">
@@ -76,6 +77,7 @@ namespace SolidWorks.Interop.sldworks
             else
             {
                 root = new XElement("part", new XAttribute("title", doc.Title));
+                foreach (var kv in doc.Extension.IntegerPrefs) root.Add(new XElement("preference", new XAttribute("id", kv.Key), new XAttribute("value", kv.Value)));
                 foreach (var f in doc.Features) root.Add(SaveFeature(doc, f));
                 if (doc.BlockBox != null) root.Add(new XElement("body", new XAttribute("box", V(doc.BlockBox))));
             }
@@ -202,6 +204,7 @@ namespace SolidWorks.Interop.sldworks
             }
             var doc = new PartDoc(app, title);
             var pending = new List<Tuple<Feature, XElement>>();
+            foreach (var pe in root.Elements("preference")) doc.Extension.IntegerPrefs[(int)D(pe, "id")] = (int)D(pe, "value");
             foreach (var fe in root.Elements("feature"))
             {
                 string type = S(fe, "type");
