@@ -8,19 +8,21 @@ Imports VESTReadCavityData985.Extensions.classes
 Module Program
     Function Main(ByVal args() As String) As Integer
         If args.Length < 1 Then
-            Console.WriteLine("usage: example TOOL [PART.xml] [--code ACCESSCODE] [--face A-F]")
-            Console.WriteLine("tools: select-face, manifold-resize, modify-block, modify-block-new, stretch (--face A-F), stretch-pick-face, chamfer, cutout")
+            Console.WriteLine("usage: example TOOL [PART.xml] [--code ACCESSCODE] [--face A-F] [--rotate]")
+            Console.WriteLine("tools: select-face, select-cavity (--rotate: the rotate-footprint command), select-cavities, manifold-resize, modify-block, modify-block-new, stretch (--face A-F), stretch-pick-face, chamfer, cutout")
             Return 2
         End If
         Dim tool As String = args(0)
         Dim partFile As String = ""
         Dim accessCode As String = ""
         Dim face As String = ""
+        Dim rotate As Boolean = False
         Dim i As Integer = 1
         Do While i < args.Length
             Select Case args(i)
                 Case "--code" : i += 1 : accessCode = args(i)
                 Case "--face" : i += 1 : face = args(i)
+                Case "--rotate" : rotate = True
                 Case Else : partFile = args(i)
             End Select
             i += 1
@@ -47,6 +49,29 @@ Module Program
                     Dim p As Object = pt.ArrayData
                     Console.WriteLine("face of {0}, normal ({1}, {2}, {3}), point ({4}, {5}, {6})", picked.GetFeature().Name, n(0), n(1), n(2), p(0), p(1), p(2))
                 End If
+            Case "select-cavity", "select-cavities"
+                Dim selector As New VESTSelect985.Utility(app, doc, unit)
+                If tool = "select-cavities" Then
+                    ' SelectObject has no argument for several cavities: it reads the part's module
+                    ' flag IsMultipleSelectionAllowed, which the constructor clears and only code
+                    ' inside the part can set. The host sets it as that code would.
+                    GetType(VESTSelect985.Utility).Assembly.GetType("VESTSelect985.MGeneralFunctions").GetField("IsMultipleSelectionAllowed").SetValue(Nothing, True)
+                End If
+                Dim footprint As Boolean = False
+                Dim angle As String = ""
+                Dim command As Short = If(rotate, 1S, 0S)
+                Dim picked As Object = selector.SelectObject(VESTSelect985.Utility.SelectionObject.Cavity, Nothing, True, rotate, footprint, angle, command)
+                Dim cavities As New List(Of Feature)
+                If TypeOf picked Is Feature Then cavities.Add(picked)
+                If TypeOf picked Is Collection Then cavities.AddRange(CType(picked, Collection).Cast(Of Feature))
+                If cavities.Count = 0 Then Console.WriteLine("no cavity picked")
+                For Each cavity As Feature In cavities
+                    Dim data As New CavityData(app, cavity, doc, unit)
+                    data.PrepareCavityForRead()
+                    Console.WriteLine("cavity {0}, type {1}", cavity.Name, data.CavityType)
+                Next
+                If tool = "select-cavities" Then Console.WriteLine("footprint check box: " & footprint)
+                If rotate Then Console.WriteLine("rotation angle: " & angle)
             Case "manifold-resize"
                 RalvaTia.FManifoldResize.SetResourceManager(New VestLocalization.ResManager())
                 Dim f = RalvaTia.FManifoldResize.GetInstance(app, doc, accessCode)
@@ -88,7 +113,7 @@ Module Program
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop
-        If tool <> "select-face" Then
+        If Not tool.StartsWith("select-") Then
             Dim saved As String = If(partFile <> "", partFile, IO.Path.Combine(IO.Path.GetTempPath(), doc.GetTitle() & ".xml"))
             doc.SaveAs(saved)
             Console.WriteLine("part saved to " & saved)
