@@ -338,8 +338,8 @@ namespace SolidWorks.Interop.sldworks
                 string key = "F" + i;
                 var face = f.Faces.FirstOrDefault(x => x.Key == key) ?? new Face2 { Doc = doc, OwnerFeature = f, Key = key };
                 double[] s = e[0], en = e[1], n1 = e[2], n2 = e[3];
-                var p1 = Num.Add(Num.Mul(Num.Add(s, en), 0.5), Num.Mul(n2, -d1));
-                var p2 = Num.Add(Num.Mul(Num.Add(s, en), 0.5), Num.Mul(n1, -d2));
+                var p1 = Num.Add(Num.Mul(Num.Add(s, en), 0.5), Num.Mul(n1, -d1));
+                var p2 = Num.Add(Num.Mul(Num.Add(s, en), 0.5), Num.Mul(n2, -d2));
                 face.Planar = true;
                 face.U = Num.Unit(Num.Sub(en, s)); face.HalfU = Num.Len(Num.Sub(en, s)) / 2;
                 face.V = Num.Unit(Num.Sub(p2, p1)); face.HalfV = Num.Len(Num.Sub(p2, p1)) / 2;

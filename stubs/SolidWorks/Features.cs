@@ -62,8 +62,9 @@ namespace SolidWorks.Interop.sldworks
         internal bool SingleDirection = true;
         internal int EndCondition;
         internal bool IsCut;
-        // Chamfer data: per edge start, end and the two face normals
+        // Chamfer data: per edge start, end and the two face normals; the type (swChamferType_e)
         internal List<double[][]> ChamferEdges = new List<double[][]>();
+        internal int ChamferType;
         internal bool StaticFaces;                    // faces given by the XML file, not rebuilt
         internal Sketch AnchorSketch;                 // static faces follow this sketch's first point
         internal double[] AnchorAt;

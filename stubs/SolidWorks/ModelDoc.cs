@@ -646,13 +646,14 @@ namespace SolidWorks.Interop.sldworks
             f.ParentFeatures.Add(s);
         }
 
-        // A chamfer "ChamferN" on the selected edges: D1 the width, D2 the angle (radians) or
-        // the other distance. Its face is the bevel along each edge.
+        // A chamfer "ChamferN" on the selected edges: D1 the width, on the edge's second face
+        // (GetTwoAdjacentFaces2), D2 the angle (radians) or the other distance, on the first.
+        // Its face is the bevel along each edge.
         public Feature InsertFeatureChamfer(int Options, int ChamferType, double Width, double Angle, double OtherDist, double VertexChamDist1, double VertexChamDist2, double VertexChamDist3)
         {
             var edges = Doc.SelMgr.Items.Select(i => i.Obj).OfType<Edge>().ToList();
             if (edges.Count == 0) return null;
-            var f = new Feature { TypeName = "Chamfer" };
+            var f = new Feature { TypeName = "Chamfer", ChamferType = ChamferType };
             f.ChamferEdges.AddRange(edges.Select(e => new[] { Num.Copy3(e.S), Num.Copy3(e.E), Num.Copy3(e.F1.N), Num.Copy3(e.F2.N) }));
             Doc.AddFeature(f, Doc.NextName("Chamfer"));
             Doc.AddFeatureDim(f, Width, DimKind.Depth);

@@ -23,6 +23,9 @@
 //     <face key="F1" type="cylinder" centre="0.02 -0.02 0" axis="0 0 -1" radius="0.005" height="0.03"/>
 //     <face key="F2" type="plane" centre="0.02 -0.02 -0.03" u="1 0 0" v="0 1 0" halfU="0.005" halfV="0.005" normal="0 0 1"/>
 //   </feature>
+//   <feature name="Chamfer1" type="Chamfer" id="9" chamferType="2">     (swChamferType_e as given)
+//     <chamferEdge start="0.1 -0.08 -0.05" end="0.1 0 -0.05" n1="1 0 0" n2="0 0 -1"/> <dimension name="D1" ... kind="Depth"/>
+//   </feature>
 //   <feature name="VESTSWMDTOOLSBLOCKATTRIBUTESET" type="Attribute" definition="VESTSWMDTOOLSBLOCKATTRIBUTESET" owner="">
 //     <parameter name="BlockLength" type="1" value="D1@Sketch1@Part1"/>   (type: swParamType_e)
 //   </feature>
@@ -104,6 +107,7 @@ namespace SolidWorks.Interop.sldworks
                       new XAttribute("single", f.SingleDirection ? "true" : "false"), new XAttribute("end", f.EndCondition));
             }
             if (f.Material != null) e.Add(new XAttribute("material", V(f.Material)));
+            if (f.TypeName == "Chamfer") e.Add(new XAttribute("chamferType", f.ChamferType));
             foreach (var sub in f.SubFeatures) e.Add(new XElement("sub", new XAttribute("name", sub.FeatName)));
             foreach (var par in f.ParentFeatures) e.Add(new XElement("parent", new XAttribute("name", par.FeatName)));
             if (f is Sketch sk)
@@ -215,6 +219,7 @@ namespace SolidWorks.Interop.sldworks
                 if (fe.Attribute("id") != null) { f.Id = (int)D(fe, "id"); }
                 f.Suppressed = B(fe, "suppressed");
                 if (fe.Attribute("material") != null) f.Material = P(S(fe, "material"));
+                f.ChamferType = (int)D(fe, "chamferType");
                 pending.Add(Tuple.Create(f, fe));
             }
             doc.FeatureIdCounter = doc.Features.Count == 0 ? 0 : doc.Features.Max(x => x.Id);
