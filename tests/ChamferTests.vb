@@ -42,6 +42,10 @@ Public Class ChamferTests
         Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.Text = "MDTools")
     End Function
 
+    Private Shared Function MessageText() As String
+        Return CStr(MessageBox().GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MessageBox()))
+    End Function
+
     Private Shared Function Ctl(Of T As Control)(ByVal name As String) As T
         Return Ui.Ctl(Of T)(Dialog(), name)
     End Function
@@ -61,10 +65,10 @@ Public Class ChamferTests
         Return True
     End Function
 
-    ' What the graphics area shows of the preview.
-    Private Shared Function Preview(ByVal app As SldWorks) As String
+    ' The lines of the graphics area (the stand-in's window) that show the marker.
+    Private Shared Function WindowLines(ByVal app As SldWorks, ByVal marker As String) As String()
         Dim list As ListBox = app.Frame().Controls.OfType(Of ListBox)().First()
-        Return String.Join("|", list.Items.Cast(Of Object).Select(Function(i) i.ToString()).Where(Function(s) s.Contains("(preview)")))
+        Return list.Items.Cast(Of Object).Select(Function(i) i.ToString()).Where(Function(s) s.Contains(marker)).ToArray()
     End Function
 
     ' The bevel face of the chamfer: xmin, ymin, zmin, xmax, ymax, zmax.
@@ -126,13 +130,21 @@ Public Class ChamferTests
         Dim app As New SldWorks()
         Dim doc As ModelDoc2 = OpenBlock(app)
         Dim shown As String = ""
+        Dim highlighted() As String = {}
         RunTool(app, doc,
                 Ui.Step(Function() Dialog() IsNot Nothing, Sub() shown = Ctl(Of TextBox)("txtChamferParam1").Text & "/" & Ctl(Of TextBox)("txtChamferParam2").Text),
                 Ui.Step(AddressOf Always, Sub() app.Frame().Pick(BlockEdge(doc))),
                 Ui.Step(AddressOf Always, Sub() Ctl(Of CheckBox)("chkFace").CheckState = CheckState.Checked),
                 Ui.Step(AddressOf Always, Sub() app.Frame().Pick(Face(doc, 0))),
-                Ui.Step(AddressOf Always, Sub() Ctl(Of Button)("btnOK").PerformClick()))
+                Ui.Step(AddressOf Always, Sub()
+                                              highlighted = WindowLines(app, "(highlighted)")
+                                              Ctl(Of Button)("btnOK").PerformClick()
+                                          End Sub))
         Assert.Equal("4/30", shown)
+        ' The picked face (+X, x = 0.1) is the one highlighted until OK.
+        Assert.Equal(4, highlighted.Count(Function(l) l.StartsWith("  Edge (0.1,") AndAlso l.Contains(" - (0.1,")))
+        Assert.Equal(4, highlighted.Length)
+        Assert.Empty(WindowLines(app, "(highlighted)"))
         AssertLegs(Bevel(doc, "Chamfer1"), 0.004, 0.004 * Math.Tan(Math.PI / 6))
         Dim chamfer As XElement = SavedFeature(doc, "Chamfer1")
         Assert.Equal("1", chamfer.Attribute("chamferType").Value)
@@ -166,23 +178,29 @@ Public Class ChamferTests
     End Sub
 
     <Fact>
-    Public Sub PreviewFollowsTheDistanceAndCancelLeavesThePart()
-        SetSetting("CreateChamferOption", 0) : SetSetting("ChamferD1MM", 2.0)
+    Public Sub PreviewFollowsTheDistancesAndCancelLeavesThePart()
+        SetSetting("CreateChamferOption", 2) : SetSetting("ChamferD1MM", 2.0) : SetSetting("ChamferD2MM", 1.5)
         Dim app As New SldWorks()
         Dim doc As ModelDoc2 = OpenBlock(app)
         Dim before As String = Saved(doc).ToString()
         Dim previews As New List(Of String)
+        Dim highlighted As Integer
         RunTool(app, doc,
                 Ui.Step(Function() Dialog() IsNot Nothing, Sub() app.Frame().Pick(BlockEdge(doc))),
                 Ui.Step(AddressOf Always, Sub()
-                                              previews.Add(Preview(app))
-                                              Ctl(Of TextBox)("txtChamferParam1").Text = "5"
-                                              previews.Add(Preview(app))
+                                              previews.AddRange(WindowLines(app, "(preview)"))
+                                              highlighted = WindowLines(app, "(highlighted)").Length
+                                              Ctl(Of TextBox)("txtChamferParam2").Text = "3"
+                                              previews.AddRange(WindowLines(app, "(preview)"))
                                           End Sub),
                 Ui.Step(AddressOf Always, Sub() Ctl(Of Button)("btnCancel").PerformClick()))
-        Assert.Contains("(0.098,-0.08,-0.05)-(0.1,0,-0.048)", previews(0))
-        Assert.Contains("(0.095,-0.08,-0.05)-(0.1,0,-0.045)", previews(1))
-        Assert.Equal("", Preview(app))
+        ' Distance 1 on the edge's own first face (-Z), distance 2 on +X.
+        Assert.Equal(2, previews.Count)
+        Assert.Contains("(0.098,-0.08,-0.05)-(0.1,0,-0.0485)", previews(0))
+        Assert.Contains("(0.098,-0.08,-0.05)-(0.1,0,-0.047)", previews(1))
+        Assert.Equal(4, highlighted)
+        Assert.Empty(WindowLines(app, "(preview)"))
+        Assert.Empty(WindowLines(app, "(highlighted)"))
         Assert.Equal(before, Saved(doc).ToString())
     End Sub
 
@@ -215,11 +233,38 @@ Public Class ChamferTests
         RunTool(app, doc,
                 Ui.Step(Function() Dialog() IsNot Nothing, Sub() Ctl(Of Button)("btnOK").PerformClick()),
                 Ui.Step(Function() MessageBox() IsNot Nothing, Sub()
-                                                                   message = CStr(MessageBox().GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MessageBox()))
+                                                                   message = MessageText()
                                                                    MessageBox().Close()
                                                                End Sub),
                 Ui.Step(Function() MessageBox() Is Nothing, Sub() Ctl(Of Button)("btnCancel").PerformClick()))
         Assert.Equal("Select an edge to create the chamfer.", message)
+        Assert.Equal(before, Saved(doc).ToString())
+    End Sub
+
+    <Fact>
+    Public Sub CurvedEdgeIsRefusedWithTheToolsMessage()
+        SetSetting("CreateChamferOption", 0)
+        Dim app As New SldWorks()
+        Dim doc As ModelDoc2 = OpenBlock(app)
+        Dim before As String = Saved(doc).ToString()
+        Dim bore As Face2 = CType(CType(doc.FeatureByName("RevCut1"), Feature).GetFaces(), Object()).OfType(Of Face2).First(Function(f) Not f.GetSurface().IsPlane)
+        Dim faceTaken As Boolean = True
+        Dim message As String = ""
+        Dim stillWaiting As Boolean
+        RunTool(app, doc,
+                Ui.Step(Function() Dialog() IsNot Nothing, Sub() faceTaken = app.Frame().Pick(Face(doc, 0))),
+                Ui.Step(AddressOf Always, Sub() app.Frame().Pick(bore.GetEdges()(0))),
+                Ui.Step(Function() MessageBox() IsNot Nothing, Sub()
+                                                                   message = MessageText()
+                                                                   MessageBox().Close()
+                                                               End Sub),
+                Ui.Step(Function() MessageBox() Is Nothing, Sub()
+                                                                stillWaiting = Ctl(Of CheckBox)("chkEdge").Checked
+                                                                Ctl(Of Button)("btnCancel").PerformClick()
+                                                            End Sub))
+        Assert.False(faceTaken)
+        Assert.Equal("Select a linear edge.", message)
+        Assert.True(stillWaiting)
         Assert.Equal(before, Saved(doc).ToString())
     End Sub
 End Class

@@ -148,7 +148,7 @@ namespace SolidWorks.Interop.sldworks
                     foreach (var face in doc.AllFaces())
                         list.Items.Add(new Item { Obj = face, Text = mark(face) + face.Describe() + " " + Fmt(face.Centre()) });
                     foreach (var e in doc.AllEdges())
-                        list.Items.Add(new Item { Obj = e, Text = mark(e) + "Edge " + Fmt(e.S) + " - " + Fmt(e.E) });
+                        list.Items.Add(new Item { Obj = e, Text = mark(e) + "Edge " + Fmt(e.S) + " - " + Fmt(e.E) + (e.Arc != null ? " (circle)" : "") + (e.Highlighted ? " (highlighted)" : "") });
                     foreach (var b in doc.TempBodies.Where(b => !b.Hidden))
                         list.Items.Add(new Item { Obj = null, Text = "  (preview) " + b });
                 }

@@ -1,6 +1,7 @@
 // Stand-in for the SolidWorks API (the CAD host), written for this project.
 // Geometry of the in-memory part: faces (planar rectangles or cylinders), edges (straight
-// lines), vertices, curves, surfaces, and temporary box bodies (Modeler.CreateBodyFromBox).
+// lines; a cylinder's two rim circles), vertices, curves, surfaces, and temporary box bodies
+// (Modeler.CreateBodyFromBox).
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -87,7 +88,23 @@ namespace SolidWorks.Interop.sldworks
 
         public object GetEdges()
         {
-            return Edges.Count == 0 ? null : Edges.Cast<object>().ToArray();
+            return CurrentEdges().Count == 0 ? null : Edges.Cast<object>().ToArray();
+        }
+
+        // The edges; a cylinder's are its two rim circles (at C and at C + N * Height).
+        internal List<Edge> CurrentEdges()
+        {
+            if (Planar) return Edges;
+            var n = Num.Unit(N);
+            var e1 = Num.Unit(Num.Cross(n, Math.Abs(n[0]) < 0.9 ? new[] { 1.0, 0, 0 } : new[] { 0, 1.0, 0 }));
+            for (int k = 0; k < 2; k++)
+            {
+                if (Edges.Count <= k) Edges.Add(new Edge { Doc = Doc, F1 = this, Key = Key + ":rim" + (k + 1) });
+                var c = Num.Add(C, Num.Mul(n, k * Height));
+                Edges[k].Arc = Curve.Circle(c, n, Radius);
+                Edges[k].S = Edges[k].E = Num.Add(c, Num.Mul(e1, Radius));
+            }
+            return Edges;
         }
 
         // The point where the line from Point along Direction meets the face's plane (planar
@@ -131,16 +148,27 @@ namespace SolidWorks.Interop.sldworks
         internal double[] S = { 0, 0, 0 }, E = { 0, 0, 0 };
         internal Face2 F1, F2;
         internal string Key = "";
+        internal Curve Arc;                           // a circle (from S round to E = S); Nothing: a line
 
         public override int GetType() { return (int)swSelectType_e.swSelEDGES; }
 
-        public object Display(int Mode, double R, double G, double B, bool Flag) { return null; }
+        internal bool Highlighted;
 
-        public Curve GetCurve() { return Curve.Line(S, E); }
+        // Mode 1 with Flag True shows the edge highlighted (in the window's list); else removes it.
+        public object Display(int Mode, double R, double G, double B, bool Flag)
+        {
+            Highlighted = Mode != 0 && Flag;
+            if (Doc != null) Doc.NotifyChanged();
+            return null;
+        }
 
-        // Start (0-2), end (3-5), start and end parameters (6-7), then curve type and two unused.
+        public Curve GetCurve() { return Arc ?? Curve.Line(S, E); }
+
+        // Start (0-2), end (3-5), start and end parameters (6-7), then curve type (3001 line,
+        // 3002 circle) and two unused.
         public object GetCurveParams2()
         {
+            if (Arc != null) return new[] { S[0], S[1], S[2], E[0], E[1], E[2], 0.0, 2 * Math.PI, 3002.0, 0.0, 0.0 };
             return new[] { S[0], S[1], S[2], E[0], E[1], E[2], 0.0, Num.Len(Num.Sub(E, S)), 3001.0, 0.0, 0.0 };
         }
 

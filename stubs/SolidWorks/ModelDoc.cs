@@ -419,7 +419,7 @@ namespace SolidWorks.Interop.sldworks
 
         internal IEnumerable<Edge> AllEdges()
         {
-            return AllFaces().SelectMany(f => f.Edges).Distinct();
+            return AllFaces().SelectMany(f => f.CurrentEdges()).Distinct();
         }
 
         internal void EnsureBuilt()
