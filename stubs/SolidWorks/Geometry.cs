@@ -99,7 +99,7 @@ namespace SolidWorks.Interop.sldworks
             var e1 = Num.Unit(Num.Cross(n, Math.Abs(n[0]) < 0.9 ? new[] { 1.0, 0, 0 } : new[] { 0, 1.0, 0 }));
             for (int k = 0; k < 2; k++)
             {
-                if (Edges.Count <= k) Edges.Add(new Edge { Doc = Doc, F1 = this, Key = Key + ":rim" + (k + 1) });
+                if (Edges.Count <= k) Edges.Add(new Edge { Doc = Doc, F1 = this, Key = (OwnerFeature == null ? "" : OwnerFeature.FeatName + ":") + Key + ":rim" + (k + 1) });
                 var c = Num.Add(C, Num.Mul(n, k * Height));
                 Edges[k].Arc = Curve.Circle(c, n, Radius);
                 Edges[k].S = Edges[k].E = Num.Add(c, Num.Mul(e1, Radius));
