@@ -194,7 +194,7 @@ Public Class ChamferTests
                                               previews.AddRange(WindowLines(app, "(preview)"))
                                           End Sub),
                 Ui.Step(AddressOf Always, Sub() Ctl(Of Button)("btnCancel").PerformClick()))
-        ' Distance 1 on the edge's own first face (-Z), distance 2 on +X.
+        ' With no face picked, distance 1 lies on -Z (the edge's second adjacent face), distance 2 on +X.
         Assert.Equal(2, previews.Count)
         Assert.Contains("(0.098,-0.08,-0.05)-(0.1,0,-0.0485)", previews(0))
         Assert.Contains("(0.098,-0.08,-0.05)-(0.1,0,-0.047)", previews(1))
@@ -205,22 +205,27 @@ Public Class ChamferTests
     End Sub
 
     <Fact>
-    Public Sub FaceThatDoesNotBorderTheEdgeIsRefused()
+    Public Sub FaceBeforeTheEdgeOrOffItIsRefused()
         SetSetting("CreateChamferOption", 2) : SetSetting("ChamferD1MM", 4.0) : SetSetting("ChamferD2MM", 2.0)
         Dim app As New SldWorks()
         Dim doc As ModelDoc2 = OpenBlock(app)
-        Dim stillWaiting As Boolean
+        Dim waiting As New List(Of Boolean)
         RunTool(app, doc,
-                Ui.Step(Function() Dialog() IsNot Nothing, Sub() app.Frame().Pick(BlockEdge(doc))),
+                Ui.Step(Function() Dialog() IsNot Nothing, Sub() Ctl(Of CheckBox)("chkFace").CheckState = CheckState.Checked),
+                Ui.Step(AddressOf Always, Sub() app.Frame().Pick(Face(doc, 0))),
+                Ui.Step(AddressOf Always, Sub()
+                                              waiting.Add(Ctl(Of CheckBox)("chkFace").Checked AndAlso doc.SelectionManager.GetSelectedObjectCount() = 0)
+                                              Ctl(Of CheckBox)("chkEdge").CheckState = CheckState.Checked
+                                          End Sub),
+                Ui.Step(AddressOf Always, Sub() app.Frame().Pick(BlockEdge(doc))),
                 Ui.Step(AddressOf Always, Sub() Ctl(Of CheckBox)("chkFace").CheckState = CheckState.Checked),
                 Ui.Step(AddressOf Always, Sub() app.Frame().Pick(Face(doc, 1))),
                 Ui.Step(AddressOf Always, Sub()
-                                              stillWaiting = Ctl(Of CheckBox)("chkFace").Checked
+                                              waiting.Add(Ctl(Of CheckBox)("chkFace").Checked AndAlso doc.SelectionManager.GetSelectedObjectCount() = 0)
                                               Ctl(Of Button)("btnOK").PerformClick()
                                           End Sub))
-        Assert.True(stillWaiting)
-        Assert.Equal(0, doc.SelectionManager.GetSelectedObjectCount())
-        ' The first distance stays on the edge's own first face (-Z).
+        Assert.Equal({True, True}, waiting)
+        ' Distance 1 stays on the default face, -Z (the edge's second adjacent face).
         AssertLegs(Bevel(doc, "Chamfer1"), 0.002, 0.004)
     End Sub
 

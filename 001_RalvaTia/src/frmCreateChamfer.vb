@@ -412,9 +412,9 @@ Public Class frmCreateChamfer
     Private Function ProcessFaceSelection() As Boolean
         Dim retval As Boolean = False
         Try
-            If swSelMgr.GetSelectedObjectCount > 0 And SelectedEdge IsNot Nothing Then
-                ' Type 2 is a face.
-                If swSelMgr.GetSelectedObjectType2(swSelMgr.GetSelectedObjectCount) = 2 Then
+            If swSelMgr.GetSelectedObjectCount > 0 Then
+                ' Type 2 is a face; none is taken before an edge is.
+                If swSelMgr.GetSelectedObjectType2(swSelMgr.GetSelectedObjectCount) = 2 And SelectedEdge IsNot Nothing Then
                     Dim swFace As Face2 = swSelMgr.GetSelectedObject5(swSelMgr.GetSelectedObjectCount)
                     Dim vFaces As Object = SelectedEdge.GetTwoAdjacentFaces2
                     If swFace.IsSame(vFaces(0)) Or swFace.IsSame(vFaces(1)) Then
