@@ -1287,17 +1287,17 @@ Public Class StretchManifold
                                 End If
                                 Try
                                     If (myCavityData.ApparentFaceLocation.ToUpperInvariant = "A".ToUpperInvariant) Or (myCavityData.ApparentFaceLocation.ToUpperInvariant = "C".ToUpperInvariant) Then
-                                        newLocationPoint(0) = newLocationPoint(0) / mFactor * mFactor
+                                        newLocationPoint(0) = Math.Round(newLocationPoint(0) / mFactor, nDecimalLocation) * mFactor
                                         newLocationPoint(1) = newLocationPoint(1) / mFactor * mFactor
-                                        newLocationPoint(2) = newLocationPoint(2) / mFactor * mFactor
+                                        newLocationPoint(2) = Math.Round(newLocationPoint(2) / mFactor, nDecimalLocation) * mFactor
                                     ElseIf (myCavityData.ApparentFaceLocation.ToUpperInvariant = "B".ToUpperInvariant) Or (myCavityData.ApparentFaceLocation.ToUpperInvariant = "F".ToUpperInvariant) Then
-                                        newLocationPoint(0) = newLocationPoint(0) / mFactor * mFactor
-                                        newLocationPoint(1) = newLocationPoint(1) / mFactor * mFactor
+                                        newLocationPoint(0) = Math.Round(newLocationPoint(0) / mFactor, nDecimalLocation) * mFactor
+                                        newLocationPoint(1) = Math.Round(newLocationPoint(1) / mFactor, nDecimalLocation) * mFactor
                                         newLocationPoint(2) = newLocationPoint(2) / mFactor * mFactor
                                     ElseIf (myCavityData.ApparentFaceLocation.ToUpperInvariant = "D".ToUpperInvariant) Or (myCavityData.ApparentFaceLocation.ToUpperInvariant = "E".ToUpperInvariant) Then
                                         newLocationPoint(0) = newLocationPoint(0) / mFactor * mFactor
-                                        newLocationPoint(1) = newLocationPoint(1) / mFactor * mFactor
-                                        newLocationPoint(2) = newLocationPoint(2) / mFactor * mFactor
+                                        newLocationPoint(1) = Math.Round(newLocationPoint(1) / mFactor, nDecimalLocation) * mFactor
+                                        newLocationPoint(2) = Math.Round(newLocationPoint(2) / mFactor, nDecimalLocation) * mFactor
                                     End If
                                 Catch ex As Exception
 
@@ -1942,7 +1942,7 @@ Public Class StretchManifold
                 Dim CavityIsThrough As Integer = 0
                 Dim deltaDepth As Double = 0
                 Dim CavityFeature As Feature = LayoutVariables.GetCavityWithGUID(MManifoldResize.SWApplication, CavityGuid)
-                Dim myCavityData As New classes.CavityData(MManifoldResize.SWApplication, CavityFeature, oModelDoc, swLengthUnit_e.swMETER)
+                Dim myCavityData As New classes.CavityData(MManifoldResize.SWApplication, CavityFeature, oModelDoc, LengthUnit)
                 Dim DrillDepth As Double
                 Dim depthinc As Double
                 If myCavityData.PrepareCavityForRead Then
@@ -2040,7 +2040,7 @@ Public Class StretchManifold
                     ' The cavity is re-read by GUID because UpdateData may have changed it. mAxis
                     ' from the first read is reused below.
                     CavityFeature = LayoutVariables.GetCavityWithGUID(MManifoldResize.SWApplication, CavityGuid)
-                    myCavityData = New classes.CavityData(MManifoldResize.SWApplication, CavityFeature, oModelDoc, swLengthUnit_e.swMETER)
+                    myCavityData = New classes.CavityData(MManifoldResize.SWApplication, CavityFeature, oModelDoc, LengthUnit)
                     If Trim(myCavityData.Circle12Dia) <> "" Then
                         DrillDepth = myCavityData.GetMinDrillDepth2
                     Else
