@@ -188,10 +188,10 @@ namespace SolidWorks.Interop.sldworks
 
         public override int GetType() { return (int)swSelectType_e.swSelDATUMPLANES; }
 
-        // Normal (0-2) then a point on the plane (3-5).
+        // As the API lays it out: origin (0-2), X direction (3-5), normal (6-8).
         public object GetRefPlaneParams()
         {
-            return new[] { NormalDir[0], NormalDir[1], NormalDir[2], Origin[0], Origin[1], Origin[2] };
+            return new[] { Origin[0], Origin[1], Origin[2], XDir[0], XDir[1], XDir[2], NormalDir[0], NormalDir[1], NormalDir[2] };
         }
 
         public override object GetDefinition() { return new RefPlaneFeatureData(this); }
