@@ -408,7 +408,7 @@ Partial Public Module CommonFunctions
                             If Unit1 = LocaPartUnit Then
                                 ConvertCurrentUnitPressureToOtherUnits = NewPressureValue.ToString & ";" & LocaPartUnit
                             Else
-                                ConvertCurrentUnitPressureToOtherUnits = (New VESTReadCavityData985.Extensions.classes.Utility).ConvertPressureValue(CDbl(NewPressureValue), LocaPartUnit, Unit1).ToString & ";" & LocaPartUnit
+                                ConvertCurrentUnitPressureToOtherUnits = (New VESTReadCavityData985.Extensions.classes.Utility).ConvertPressureValue(CDbl(NewPressureValue), LocaPartUnit, Unit1).ToString & ";" & Unit1
                             End If
                         Else
                             ConvertCurrentUnitPressureToOtherUnits = CDbl(NewPressureValue)
@@ -425,7 +425,7 @@ Partial Public Module CommonFunctions
                                 If Unit1 = LocaPartUnit Then
                                     ConvertCurrentUnitPressureToOtherUnits = CDbl(NewPressureValue).ToString & ";" & LocaPartUnit
                                 Else
-                                    ConvertCurrentUnitPressureToOtherUnits = (New VESTReadCavityData985.Extensions.classes.Utility).ConvertPressureValue(CDbl(NewPressureValue), LocaPartUnit, Unit1).ToString & ";" & LocaPartUnit
+                                    ConvertCurrentUnitPressureToOtherUnits = (New VESTReadCavityData985.Extensions.classes.Utility).ConvertPressureValue(CDbl(NewPressureValue), LocaPartUnit, Unit1).ToString & ";" & Unit1
                                 End If
                             Else
                                 ConvertCurrentUnitPressureToOtherUnits = NewPressureValue
