@@ -8,25 +8,29 @@ Module Ui
 
     Public Sub Drive(ByVal ParamArray steps() As Tuple(Of Func(Of Boolean), Action))
         Dim done As Integer = 0
+        Dim timers As New List(Of Timer)
+        ' A step that never comes true closes the dialogs after a while, so no test hangs.
+        Dim watchdog As New Timer With {.Interval = 20000}
+        AddHandler watchdog.Tick, Sub()
+                                      watchdog.Stop()
+                                      timers.ForEach(Sub(x) x.Stop())
+                                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                          If f.GetType().Assembly IsNot GetType(SolidWorks.Interop.sldworks.SldWorks).Assembly Then f.Close()
+                                      Next
+                                  End Sub
         For k As Integer = 0 To steps.Length - 1
             Dim idx As Integer = k
             Dim t As New Timer With {.Interval = 20}
+            timers.Add(t)
             AddHandler t.Tick, Sub()
                                    If done <> idx OrElse Not steps(idx).Item1.Invoke() Then Return
                                    t.Stop()
                                    done = idx + 1
                                    steps(idx).Item2.Invoke()
+                                   If done = steps.Length Then watchdog.Stop()
                                End Sub
             t.Start()
         Next
-        ' A step that never comes true closes the dialogs after a while, so no test hangs.
-        Dim watchdog As New Timer With {.Interval = 20000}
-        AddHandler watchdog.Tick, Sub()
-                                      watchdog.Stop()
-                                      For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                          If f.GetType().Assembly IsNot GetType(SolidWorks.Interop.sldworks.SldWorks).Assembly Then f.Close()
-                                      Next
-                                  End Sub
         watchdog.Start()
     End Sub
 
