@@ -90,7 +90,7 @@ Public Class CommonFunctionsTests
 
         ' Not axis-aligned: a 10 x 20 mm chamfer's bevel takes its dominant side; a bore has none.
         Assert.True(doc.Extension.SelectByID2("", "EDGE", 0.1, 0, -0.025, False, 0, Nothing, 0))
-        Dim bevel As Face2 = doc.FeatureManager.InsertFeatureChamfer(4, swChamferType_e.swChamferDistanceDistance, 0.01, 0, 0.02, 0, 0, 0).GetFaces()(0)
+        Dim bevel As Face2 = doc.FeatureManager.InsertFeatureChamfer(4, swChamferType_e.swChamferDistanceDistance, 0.02, 0, 0.01, 0, 0, 0).GetFaces()(0)
         Assert.False(CommonFunctions.DecideFlatFaceSide(bevel))
         Assert.Equal("A", CommonFunctions.DecideActualFaceSide(bevel))
         Dim bore As Face2 = CType(doc.FeatureByName("RevCut1"), Feature).GetFaces()(0)
