@@ -37,7 +37,7 @@ Partial Public Class FManifoldResize
     ''' </summary>
     Public Shared Function GetInstance(ByRef Value As SldWorks, ByRef oDocument As ModelDoc2, ByVal strAccessCode As String) As FManifoldResize
         'did this function as an Singleton
-        If IsNothing(myInstance) Then
+        If IsNothing(myInstance) OrElse myInstance.IsDisposed Then
             myInstance = New FManifoldResize(Value, oDocument, strAccessCode)
             Return myInstance
         End If
@@ -57,6 +57,7 @@ Partial Public Class FManifoldResize
             ' and the form open.
             If oDocument.GetType() = swDocumentTypes_e.swDocPART Then
                 swApp = Value
+                MManifoldResize.SWApplication = swApp
                 oModel = oDocument
                 FAccessCode = strAccessCode
                 ' When the access check fails, myInstance is cleared so a later GetInstance call

@@ -88,7 +88,7 @@ Partial Public Class FManifoldResize
 
         If TMpLength <= 0 Then
             MsgBox(resManager.GetString("BlockLength2") & resManager.GetString("ShouldBeGreaterThan") & resManager.GetString("A0") & ".", MsgBoxStyle.Information, DIALOGBOXCAPTION1)
-            txtDeltaW.Focus()
+            txtDeltaL.Focus()
             Exit Sub
         End If
 
@@ -100,7 +100,7 @@ Partial Public Class FManifoldResize
 
         If TMpWidth <= 0 Then
             MsgBox(resManager.GetString("BlockWidth2") & resManager.GetString("ShouldBeGreaterThan") & resManager.GetString("A0") & ".", MsgBoxStyle.Information, DIALOGBOXCAPTION1)
-            txtDeltaL.Focus()
+            txtDeltaW.Focus()
             Exit Sub
         End If
 
@@ -158,6 +158,8 @@ Partial Public Class FManifoldResize
 
         LabelStatus1.Text = resManager.GetString("completed")
 
+        ' Mono ignores Close on a disabled form, so the form is enabled again before it closes.
+        Me.Enabled = True
         CmdOk.Enabled = True
         CmdShowNearestXSection.Enabled = True
         CmdCancel.Enabled = True

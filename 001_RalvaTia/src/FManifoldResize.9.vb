@@ -289,6 +289,78 @@ Partial Public Class FManifoldResize
 
     End Sub
 
+    ''' <summary>
+    ''' Create mode on a part without the block attribute; otherwise the block's size (net of the
+    ''' allowances), its allowances, material and mounting face fill the dialog, become the
+    ''' baseline that OK measures the change against, and the preview is drawn.
+    ''' </summary>
+    Private Sub FManifoldResize_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Dim BlockAttribute As SolidWorks.Interop.sldworks.Attribute
+        Dim AttParam As Parameter
+        Dim strMaterialName As String = ""
+        Dim strMountingFace As String = ""
+
+        IsBlockNew = Not isManifoldBlockSketchExist(oModel)
+        IsDrawBlockCommand = IsBlockNew
+        ComboDimension.Items.AddRange(New Object() {"Width x Height", "Width x Length", "Height x Width", "Height x Length", "Length x Width", "Length x Height"})
+        If IsBlockNew Then
+            Me.Text = resManager.GetString("CreateBlock")
+        Else
+            Me.Text = resManager.GetString("ResizeBlock")
+            Dim oLayoutTable As New LayoutVariables(swApp, oModel)
+            oLayoutTable.GetManifoldSize(swApp, oModel, BlockDeltaL, BlockDeltaW, BlockDeltaH, initialMAL, initialMAW, initialMAH)
+            Dim Feat As Feature = oModel.FeatureByName("VESTSWMDTOOLSBLOCKATTRIBUTESET_1")
+            If Feat Is Nothing Then Feat = oModel.FeatureByName("VESTSWMDTOOLSBLOCKATTRIBUTESET")
+            BlockAttribute = Feat.GetSpecificFeature2
+            AttParam = BlockAttribute.GetParameter("MaterialOption")
+            If AttParam IsNot Nothing Then strMaterialName = AttParam.GetStringValue
+            AttParam = BlockAttribute.GetParameter("MountingFace")
+            If AttParam IsNot Nothing Then strMountingFace = AttParam.GetStringValue
+            initialDeltaL = BlockDeltaL
+            initialDeltaW = BlockDeltaW
+            initialDeltaH = BlockDeltaH
+            txtRStockL.Text = FormatNumberVal(BlockDeltaL + initialMAL)
+            txtRStockW.Text = FormatNumberVal(BlockDeltaW + initialMAW)
+            txtRStockH.Text = FormatNumberVal(BlockDeltaH + initialMAH)
+        End If
+        txtMAL.Text = initialMAL
+        txtMAW.Text = initialMAW
+        txtMAH.Text = initialMAH
+        LabelDeltaL.Text = FormatNumberVal(BlockDeltaL)
+        LabelDeltaW.Text = FormatNumberVal(BlockDeltaW)
+        LabelDeltaH.Text = FormatNumberVal(BlockDeltaH)
+        LabelDeltaLShow.Text = "L = " & LabelDeltaL.Text
+        LabelDeltaWShow.Text = "W = " & LabelDeltaW.Text
+        LabelDeltaHShow.Text = "H = " & LabelDeltaH.Text
+        LabelDeltaLShow.Tag = LabelDeltaLShow.Text
+        LabelDeltaWShow.Tag = LabelDeltaWShow.Text
+        LabelDeltaHShow.Tag = LabelDeltaHShow.Text
+        LabelRowStock.Text = getRowStackLabel()
+
+        If LengthUnit = swLengthUnit_e.swMM Then
+            LabelUnitName.Text = resManager.GetString("MM1")
+            TextIncreamentValue.Text = My.Settings.IncrementValueMM
+        Else
+            LabelUnitName.Text = resManager.GetString("Inches")
+            TextIncreamentValue.Text = My.Settings.IncrementValueInch
+        End If
+        ' An empty saved face falls back to Bottom, as in ModifyBlockNew.
+        If strMountingFace = "" Then
+            ComboMountingFace.Text = resManager.GetString("Bottom")
+        Else
+            ComboMountingFace.Text = strMountingFace
+        End If
+        ' Selecting the material fills its stock sizes (ComboMaterialName_SelectedIndexChanged).
+        If oMaterialLib Is Nothing Then
+            MsgBox(resManager.GetString("CouldNotFindLibraryDatabasePleaseSpecifyCorrectPath"), MsgBoxStyle.Critical, DIALOGBOXCAPTION1)
+            Frame5.Enabled = False
+        Else
+            PopulateMaterialNameList(Me)
+            SelectItemInTheList(ComboMaterialName, Trim(strMaterialName))
+        End If
+        DrawBlockLines()
+    End Sub
+
 #End Region
 
     ''' <summary>
