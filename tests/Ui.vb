@@ -8,6 +8,7 @@ Module Ui
 
     Public Sub Drive(ByVal ParamArray steps() As Tuple(Of Func(Of Boolean), Action))
         Dim done As Integer = 0
+        Dim watchdog As New Timer With {.Interval = 20000}
         For k As Integer = 0 To steps.Length - 1
             Dim idx As Integer = k
             Dim t As New Timer With {.Interval = 20}
@@ -16,11 +17,12 @@ Module Ui
                                    t.Stop()
                                    done = idx + 1
                                    steps(idx).Item2.Invoke()
+                                   ' Once the last step has run, the watchdog must not close a later test's dialogs.
+                                   If done = steps.Length Then watchdog.Stop()
                                End Sub
             t.Start()
         Next
         ' A step that never comes true closes the dialogs after a while, so no test hangs.
-        Dim watchdog As New Timer With {.Interval = 20000}
         AddHandler watchdog.Tick, Sub()
                                       watchdog.Stop()
                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
