@@ -108,7 +108,7 @@ Public Class FManifoldResizeTests
                              f.CommandHPlus.PerformClick()
                              f.CmdOk.PerformClick()
                          End Sub))
-        Assert.Equal("L = 100|W = 50|H = 80|2|Steel C45|Top", shown)
+        Assert.Equal("L = 100|W = 50|H = 80|2|Aluminium 6061-T6|Top", shown)
         Assert.Equal(0.11, Value(doc, "D1@Sketch1@Block1"), 9)
         Assert.Equal(0.085, Value(doc, "D2@Sketch1@Block1"), 9)
         Assert.Equal(0.05, Value(doc, "D1@Boss-Extrude1@Block1"), 9)
