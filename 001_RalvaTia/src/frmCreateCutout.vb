@@ -964,7 +964,7 @@ jmp1:
     Private Function DistanceBetweenVectorandPoint(ByVal OriginP As SolidWorks.Interop.sldworks.MathPoint, ByVal oVect As SolidWorks.Interop.sldworks.MathVector, ByVal oPoint As SolidWorks.Interop.sldworks.MathPoint, ByVal swMathU As SolidWorks.Interop.sldworks.MathUtility) As Double
         ' If oPoint is colinear with the two line points, the distance is 0.
         If IsPointLiesOnLine(OriginP, oVect.ConvertToPoint, oPoint) = True Then Return 0
-        Dim a As Double = Math.Abs(oVect.GetLength)
+        Dim a As Double = Math.Abs(oVect.ConvertToPoint.Subtract(OriginP).GetLength)
         Dim b As Double = Math.Abs(oPoint.Subtract(OriginP).GetLength)
         Dim c As Double = Math.Abs(oPoint.Subtract(oVect.ConvertToPoint).GetLength)
         Dim p As Double = (a + b + c) / 2

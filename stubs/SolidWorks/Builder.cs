@@ -260,7 +260,7 @@ namespace SolidWorks.Interop.sldworks
         static void BuildCut(ModelDoc2 doc, Feature f)
         {
             var s = f.Profile;
-            var n = Normal(f);
+            var n = Num.Mul(Normal(f), -1);    // a cut runs into the material, against the sketch normal (Dir reverses it)
             var origin = s.SketchToModel.ApplyPoint(new[] { 0.0, 0, 0 });
             double fwd = Dim(f, 0), back = f.SingleDirection ? 0 : Dim(f, 1);
             if (f.EndCondition == 1 || f.EndCondition == 2) fwd = Through(doc, origin, n, fwd);

@@ -446,12 +446,14 @@ namespace SolidWorks.Interop.sldworks
         // Segment type as swSketchSegments_e (hides object.GetType for VB's seg.GetType).
         public new int GetType() { return Kind; }
 
+        // The curve in sketch space, as the API gives it (ModelToSketchTransform.Inverse maps it
+        // into the model).
         public Curve GetCurve()
         {
             if (Kind == 0 && Start != null && End != null)
-                return Curve.Line(Start.ModelPoint(), End.ModelPoint());
+                return Curve.Line(new[] { Start.PX, Start.PY, 0.0 }, new[] { End.PX, End.PY, 0.0 });
             if (Kind == 1 && Center != null)
-                return Curve.Circle(Center.ModelPoint(), Owner.SketchToModel.ApplyVector(new[] { 0.0, 0.0, 1.0 }), Radius);
+                return Curve.Circle(new[] { Center.PX, Center.PY, 0.0 }, new[] { 0.0, 0.0, 1.0 }, Radius);
             return null;
         }
 

@@ -444,7 +444,21 @@ namespace SolidWorks.Interop.sldworks
             Dimension d = null;
             var segs = sel.OfType<SketchSegment>().ToList();
             var pts = sel.OfType<SketchPoint>().ToList();
-            if (segs.Count == 1 && pts.Count == 0)
+            if (segs.Count == 1 && segs[0].Kind == 0 && pts.Count == 0 && sel.OfType<Edge>().Count() == 1)
+            {
+                // a model edge and a parallel sketch line: their distance in the sketch plane
+                // (none when they are colinear)
+                var seg = segs[0];
+                s = s ?? seg.Owner;
+                var e = sel.OfType<Edge>().First();
+                var toSketch = seg.Owner.SketchToModel.Inverse();
+                var a = toSketch.ApplyPoint(e.S); var b = toSketch.ApplyPoint(e.E);
+                var edgeLine = new SketchSegment { Start = new SketchPoint { PX = a[0], PY = a[1] }, End = new SketchPoint { PX = b[0], PY = b[1] } };
+                double dist = Geometry3.PointLineDistance(seg.Start, edgeLine);
+                if (dist < 1e-9) return null;
+                d = new Dimension { Kind = DimKind.Other, Seg = seg, Value = dist };
+            }
+            else if (segs.Count == 1 && pts.Count == 0)
             {
                 var seg = segs[0];
                 s = s ?? seg.Owner;
