@@ -1145,9 +1145,6 @@ jmp1:
             Exit Sub
         End If
 
-        ' Clearing this WithEvents variable detaches this form's document event handlers, so the
-        ' selection changes made while building the cut raise no handlers here.
-        objPartDoc = Nothing
         Dim tmpDist1 As Double = EvaluateToDouble(txtDist1.Text.Trim)
         Dim tmpDist2 As Double = EvaluateToDouble(txtDist2.Text.Trim)
         Dim tmpLen As Double = EvaluateToDouble(txtLength.Text.Trim)
@@ -1169,6 +1166,10 @@ jmp1:
             MsgBox(resManager.GetString("FeatureIsOutsideTheManifold"), MsgBoxStyle.Information, "MDTools")
             Exit Sub
         End If
+
+        ' Clearing this WithEvents variable detaches this form's document event handlers, so the
+        ' selection changes made while building the cut raise no handlers here.
+        objPartDoc = Nothing
 
         CreateCutoutFeature(SelectedFace, swReferenceEdge1, swReferenceEdge2, tmpDist1, tmpDist2, tmpLen, tmpWid, tmpDepth, tmpRad, rdThrough.Checked)
 
