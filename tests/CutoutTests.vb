@@ -244,13 +244,16 @@ Public Class CutoutTests
         ' The X edge is 100 mm long.
         steps.AddRange(FillThenClick(False, False, "120", "5", "30", "20", "8", "btnOK"))
         ' The dialog stays open for a correction: the X reference can be picked again.
-        Dim repicked As Boolean
+        Dim picked As Boolean, repicked As Boolean
         steps.Add(Ui.Step(Function() MessageText() Is Nothing, Sub() Chk("chkDir1").CheckState = CheckState.Checked))
-        steps.Add(Ui.Step(Function() Chk("chkDir1").Checked, Sub() app.Frame().Pick(FaceEdge(face, 0))))
-        steps.Add(Ui.Step(Function() doc.SelectionManager.GetSelectedObjectCount() = 0, Sub()
-                                                                                            repicked = Not Chk("chkDir1").Checked
-                                                                                            Ui.Ctl(Of Button)(Dlg(), "btnCancel").PerformClick()
-                                                                                        End Sub))
+        steps.Add(Ui.Step(Function() Chk("chkDir1").Checked, Sub()
+                                                                 app.Frame().Pick(FaceEdge(face, 0))
+                                                                 picked = True
+                                                             End Sub))
+        steps.Add(Ui.Step(Function() picked, Sub()
+                                                 repicked = Not Chk("chkDir1").Checked
+                                                 Ui.Ctl(Of Button)(Dlg(), "btnCancel").PerformClick()
+                                             End Sub))
         Assert.Equal({"The feature is outside the manifold."}, RunDialogCollecting(app, doc, steps))
         Assert.True(repicked)
         Assert.Null(doc.FeatureByName("Cut-Extrude2"))
