@@ -964,7 +964,7 @@ jmp1:
     Private Function DistanceBetweenVectorandPoint(ByVal OriginP As SolidWorks.Interop.sldworks.MathPoint, ByVal oVect As SolidWorks.Interop.sldworks.MathVector, ByVal oPoint As SolidWorks.Interop.sldworks.MathPoint, ByVal swMathU As SolidWorks.Interop.sldworks.MathUtility) As Double
         ' If oPoint is colinear with the two line points, the distance is 0.
         If IsPointLiesOnLine(OriginP, oVect.ConvertToPoint, oPoint) = True Then Return 0
-        Dim a As Double = Math.Abs(oVect.GetLength)
+        Dim a As Double = Math.Abs(oVect.ConvertToPoint.Subtract(OriginP).GetLength)
         Dim b As Double = Math.Abs(oPoint.Subtract(OriginP).GetLength)
         Dim c As Double = Math.Abs(oPoint.Subtract(oVect.ConvertToPoint).GetLength)
         Dim p As Double = (a + b + c) / 2
@@ -1145,9 +1145,6 @@ jmp1:
             Exit Sub
         End If
 
-        ' Clearing this WithEvents variable detaches this form's document event handlers, so the
-        ' selection changes made while building the cut raise no handlers here.
-        objPartDoc = Nothing
         Dim tmpDist1 As Double = EvaluateToDouble(txtDist1.Text.Trim)
         Dim tmpDist2 As Double = EvaluateToDouble(txtDist2.Text.Trim)
         Dim tmpLen As Double = EvaluateToDouble(txtLength.Text.Trim)
@@ -1169,6 +1166,10 @@ jmp1:
             MsgBox(resManager.GetString("FeatureIsOutsideTheManifold"), MsgBoxStyle.Information, "MDTools")
             Exit Sub
         End If
+
+        ' Clearing this WithEvents variable detaches this form's document event handlers, so the
+        ' selection changes made while building the cut raise no handlers here.
+        objPartDoc = Nothing
 
         CreateCutoutFeature(SelectedFace, swReferenceEdge1, swReferenceEdge2, tmpDist1, tmpDist2, tmpLen, tmpWid, tmpDepth, tmpRad, rdThrough.Checked)
 

@@ -419,7 +419,7 @@ namespace SolidWorks.Interop.sldworks
 
         internal IEnumerable<Edge> AllEdges()
         {
-            return AllFaces().SelectMany(f => f.Edges).Distinct();
+            return AllFaces().SelectMany(f => f.CurrentEdges()).Distinct();
         }
 
         internal void EnsureBuilt()
@@ -444,7 +444,21 @@ namespace SolidWorks.Interop.sldworks
             Dimension d = null;
             var segs = sel.OfType<SketchSegment>().ToList();
             var pts = sel.OfType<SketchPoint>().ToList();
-            if (segs.Count == 1 && pts.Count == 0)
+            if (segs.Count == 1 && segs[0].Kind == 0 && pts.Count == 0 && sel.OfType<Edge>().Count() == 1)
+            {
+                // a model edge and a parallel sketch line: their distance in the sketch plane
+                // (none when they are colinear)
+                var seg = segs[0];
+                s = s ?? seg.Owner;
+                var e = sel.OfType<Edge>().First();
+                var toSketch = seg.Owner.SketchToModel.Inverse();
+                var a = toSketch.ApplyPoint(e.S); var b = toSketch.ApplyPoint(e.E);
+                var edgeLine = new SketchSegment { Start = new SketchPoint { PX = a[0], PY = a[1] }, End = new SketchPoint { PX = b[0], PY = b[1] } };
+                double dist = Geometry3.PointLineDistance(seg.Start, edgeLine);
+                if (dist < 1e-9) return null;
+                d = new Dimension { Kind = DimKind.Other, Seg = seg, Value = dist };
+            }
+            else if (segs.Count == 1 && pts.Count == 0)
             {
                 var seg = segs[0];
                 s = s ?? seg.Owner;
@@ -658,13 +672,14 @@ namespace SolidWorks.Interop.sldworks
             f.ParentFeatures.Add(s);
         }
 
-        // A chamfer "ChamferN" on the selected edges: D1 the width, D2 the angle (radians) or
-        // the other distance. Its face is the bevel along each edge.
+        // A chamfer "ChamferN" on the selected edges: D1 the width, on the edge's second face
+        // (GetTwoAdjacentFaces2), D2 the angle (radians) or the other distance, on the first.
+        // Its face is the bevel along each edge.
         public Feature InsertFeatureChamfer(int Options, int ChamferType, double Width, double Angle, double OtherDist, double VertexChamDist1, double VertexChamDist2, double VertexChamDist3)
         {
             var edges = Doc.SelMgr.Items.Select(i => i.Obj).OfType<Edge>().ToList();
             if (edges.Count == 0) return null;
-            var f = new Feature { TypeName = "Chamfer" };
+            var f = new Feature { TypeName = "Chamfer", ChamferType = ChamferType };
             f.ChamferEdges.AddRange(edges.Select(e => new[] { Num.Copy3(e.S), Num.Copy3(e.E), Num.Copy3(e.F1.N), Num.Copy3(e.F2.N) }));
             Doc.AddFeature(f, Doc.NextName("Chamfer"));
             Doc.AddFeatureDim(f, Width, DimKind.Depth);
