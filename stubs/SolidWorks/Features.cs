@@ -62,8 +62,9 @@ namespace SolidWorks.Interop.sldworks
         internal bool SingleDirection = true;
         internal int EndCondition;
         internal bool IsCut;
-        // Chamfer data: per edge start, end and the two face normals
+        // Chamfer data: per edge start, end and the two face normals; the type (swChamferType_e)
         internal List<double[][]> ChamferEdges = new List<double[][]>();
+        internal int ChamferType;
         internal bool StaticFaces;                    // faces given by the XML file, not rebuilt
         internal Sketch AnchorSketch;                 // static faces follow this sketch's first point
         internal double[] AnchorAt;
@@ -163,6 +164,18 @@ namespace SolidWorks.Interop.sldworks
             return true;
         }
 
+        // The feature's own colour (Nothing when it has none) and taking it off again.
+        public object GetMaterialPropertyValues2(int Config_opt, object Config_names)
+        {
+            return Material == null || Material.Length == 0 ? null : (double[])Material.Clone();
+        }
+
+        public bool RemoveMaterialProperty2(int Config_opt, object Config_names)
+        {
+            Material = null;
+            return true;
+        }
+
         public object SetUIState(int StateType, bool Flag) { return null; }
 
         internal override string Describe() { return TypeName + " " + FeatName; }
@@ -188,10 +201,10 @@ namespace SolidWorks.Interop.sldworks
 
         public override int GetType() { return (int)swSelectType_e.swSelDATUMPLANES; }
 
-        // Normal (0-2) then a point on the plane (3-5).
+        // As the API lays it out: origin (0-2), X direction (3-5), normal (6-8).
         public object GetRefPlaneParams()
         {
-            return new[] { NormalDir[0], NormalDir[1], NormalDir[2], Origin[0], Origin[1], Origin[2] };
+            return new[] { Origin[0], Origin[1], Origin[2], XDir[0], XDir[1], XDir[2], NormalDir[0], NormalDir[1], NormalDir[2] };
         }
 
         public override object GetDefinition() { return new RefPlaneFeatureData(this); }
@@ -446,12 +459,14 @@ namespace SolidWorks.Interop.sldworks
         // Segment type as swSketchSegments_e (hides object.GetType for VB's seg.GetType).
         public new int GetType() { return Kind; }
 
+        // The curve in sketch space, as the API gives it (ModelToSketchTransform.Inverse maps it
+        // into the model).
         public Curve GetCurve()
         {
             if (Kind == 0 && Start != null && End != null)
-                return Curve.Line(Start.ModelPoint(), End.ModelPoint());
+                return Curve.Line(new[] { Start.PX, Start.PY, 0.0 }, new[] { End.PX, End.PY, 0.0 });
             if (Kind == 1 && Center != null)
-                return Curve.Circle(Center.ModelPoint(), Owner.SketchToModel.ApplyVector(new[] { 0.0, 0.0, 1.0 }), Radius);
+                return Curve.Circle(new[] { Center.PX, Center.PY, 0.0 }, new[] { 0.0, 0.0, 1.0 }, Radius);
             return null;
         }
 
