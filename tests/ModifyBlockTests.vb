@@ -32,7 +32,7 @@ Public Class ModifyBlockTests
         Return Ui.Step(Function() Ui.OpenForm("ModifyBlock") IsNot Nothing, Sub() act(Ui.OpenForm("ModifyBlock")))
     End Function
 
-    ' Sets the amount, Add or Remove, and the position of one axis (L, W or H), then OK.
+    ' Sets Add or Remove, the amount and the cutting plane position of one axis (L, W or H).
     Private Shared Sub Change(ByVal f As Form, ByVal axis As String, ByVal amount As Decimal, ByVal remove As Boolean, ByVal position As String)
         Ui.Ctl(Of RadioButton)(f, If(remove, "optRemove", "optAdd") & axis).Checked = True
         Ui.Ctl(Of NumericUpDown)(f, "NumericUpDown" & axis).Value = amount
