@@ -4,6 +4,7 @@
 // angles in radians, vectors as "x y z", transforms as the API's 16 numbers.
 //
 // <part title="Part1">
+//   <preference id="47" value="3"/>                           (document property: swUnitsLinear = swINCHES)
 //   <feature name="Front Plane" type="RefPlane" id="1" origin="0 0 0" x="1 0 0" y="0 1 0" normal="0 0 1"/>
 //   ... (Top Plane, Right Plane)
 //   <feature name="Sketch1" type="ProfileFeature" id="4" on="Front Plane" transform="1 0 0 0 1 0 0 0 1 0 0 0 1 0 0 0">
@@ -22,6 +23,9 @@
 //     <sub name="Sketch2"/> <sub name="CavityAttribute1"/>
 //     <face key="F1" type="cylinder" centre="0.02 -0.02 0" axis="0 0 -1" radius="0.005" height="0.03"/>
 //     <face key="F2" type="plane" centre="0.02 -0.02 -0.03" u="1 0 0" v="0 1 0" halfU="0.005" halfV="0.005" normal="0 0 1"/>
+//   </feature>
+//   <feature name="Chamfer1" type="Chamfer" id="9" chamferType="2">     (swChamferType_e as given)
+//     <chamferEdge start="0.1 -0.08 -0.05" end="0.1 0 -0.05" n1="1 0 0" n2="0 0 -1"/> <dimension name="D1" ... kind="Depth"/>
 //   </feature>
 //   <feature name="VESTSWMDTOOLSBLOCKATTRIBUTESET" type="Attribute" definition="VESTSWMDTOOLSBLOCKATTRIBUTESET" owner="">
 //     <parameter name="BlockLength" type="1" value="D1@Sketch1@Part1"/>   (type: swParamType_e)
@@ -76,6 +80,7 @@ namespace SolidWorks.Interop.sldworks
             else
             {
                 root = new XElement("part", new XAttribute("title", doc.Title));
+                foreach (var kv in doc.Extension.IntegerPrefs) root.Add(new XElement("preference", new XAttribute("id", kv.Key), new XAttribute("value", kv.Value)));
                 foreach (var f in doc.Features) root.Add(SaveFeature(doc, f));
                 if (doc.BlockBox != null) root.Add(new XElement("body", new XAttribute("box", V(doc.BlockBox))));
             }
@@ -104,6 +109,7 @@ namespace SolidWorks.Interop.sldworks
                       new XAttribute("single", f.SingleDirection ? "true" : "false"), new XAttribute("end", f.EndCondition));
             }
             if (f.Material != null) e.Add(new XAttribute("material", V(f.Material)));
+            if (f.TypeName == "Chamfer") e.Add(new XAttribute("chamferType", f.ChamferType));
             foreach (var sub in f.SubFeatures) e.Add(new XElement("sub", new XAttribute("name", sub.FeatName)));
             foreach (var par in f.ParentFeatures) e.Add(new XElement("parent", new XAttribute("name", par.FeatName)));
             if (f is Sketch sk)
@@ -202,6 +208,7 @@ namespace SolidWorks.Interop.sldworks
             }
             var doc = new PartDoc(app, title);
             var pending = new List<Tuple<Feature, XElement>>();
+            foreach (var pe in root.Elements("preference")) doc.Extension.IntegerPrefs[(int)D(pe, "id")] = (int)D(pe, "value");
             foreach (var fe in root.Elements("feature"))
             {
                 string type = S(fe, "type");
@@ -215,6 +222,7 @@ namespace SolidWorks.Interop.sldworks
                 if (fe.Attribute("id") != null) { f.Id = (int)D(fe, "id"); }
                 f.Suppressed = B(fe, "suppressed");
                 if (fe.Attribute("material") != null) f.Material = P(S(fe, "material"));
+                f.ChamferType = (int)D(fe, "chamferType");
                 pending.Add(Tuple.Create(f, fe));
             }
             doc.FeatureIdCounter = doc.Features.Count == 0 ? 0 : doc.Features.Max(x => x.Id);
