@@ -90,9 +90,10 @@ Public Class ModifyBlockNewTests
 
     ' The part as the example prints it.
     Private Shared Function Saved(ByVal doc As ModelDoc2) As XDocument
-        Dim file As String = Path.GetTempFileName()
-        doc.SaveAs(file)
-        Return XDocument.Load(file)
+        Dim name As String = Path.GetTempFileName()
+        doc.SaveAs(name)
+        Saved = XDocument.Load(name)
+        File.Delete(name)
     End Function
 
     ' Job 1: on an empty part, the typed size, the material and the mounting face make the block.
