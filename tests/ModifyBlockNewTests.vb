@@ -185,9 +185,10 @@ Public Class ModifyBlockNewTests
                     <parameter name="Circle0Angle" type="1" value="59"/>
                 </feature>)
         Next
-        Dim file As String = Path.GetTempFileName()
-        part.Save(file)
-        Return app.OpenDoc(file, swDocumentTypes_e.swDocPART)
+        Dim name As String = Path.GetTempFileName()
+        part.Save(name)
+        ThroughPair = app.OpenDoc(name, swDocumentTypes_e.swDocPART)
+        File.Delete(name)
     End Function
 
     ' Holes that go through the old block (41 + 41 mm and their tips across 80 + 1 mm) still meet
