@@ -7,7 +7,6 @@ namespace SolidWorks.Interop.swconst
     {
         swChamferAngleDistance = 1,
         swChamferDistanceDistance = 2,
-        swChamferVertex = 3,
         swChamferEqualDistance = 16
     }
 
@@ -15,12 +14,7 @@ namespace SolidWorks.Interop.swconst
     {
         swDocNONE = 0,
         swDocPART = 1,
-        swDocASSEMBLY = 2,
         swDocDRAWING = 3,
-        swDocSDM = 4,
-        swDocLAYOUT = 5,
-        swDocIMPORTED_PART = 6,
-        swDocIMPORTED_ASSEMBLY = 7,
         // Not in the real API: the add-in passes it to its own CoordinateSystem.DoNotShow.
         swDocSKETCH = 8
     }
@@ -29,30 +23,20 @@ namespace SolidWorks.Interop.swconst
     {
         swEndCondBlind = 0,
         swEndCondThroughAll = 1,
-        swEndCondThroughNext = 2,
-        swEndCondUpToVertex = 3,
-        swEndCondUpToSurface = 4,
-        swEndCondOffsetFromSurface = 5,
-        swEndCondMidPlane = 6,
-        swEndCondUpToBody = 7
+        swEndCondThroughNext = 2
     }
 
     public enum swInConfigurationOpts_e
     {
-        swConfigPropertySuppressFeatures = 0,
         swThisConfiguration = 1,
-        swAllConfiguration = 2,
-        swSpecifyConfiguration = 3
+        swAllConfiguration = 2
     }
 
     public enum swLengthUnit_e
     {
         swMM = 0,
-        swCM = 1,
         swMETER = 2,
-        swINCHES = 3,
-        swFEET = 4,
-        swFEETINCHES = 5
+        swINCHES = 3
     }
 
     // The add-in names no member; it only converts 1 to this type.
@@ -62,16 +46,14 @@ namespace SolidWorks.Interop.swconst
 
     public enum swManipulatorType_e
     {
-        swTriadManipulator = 0,
-        swDragArrowManipulator = 1
+        swTriadManipulator = 0
     }
 
     public enum swParamType_e
     {
         swParamTypeDouble = 0,
         swParamTypeString = 1,
-        swParamTypeInteger = 2,
-        swParamTypeDVector = 3
+        swParamTypeInteger = 2
     }
 
     // Not in the real API under this name: the add-in's filter list spelling; values as swSelectType_e.
@@ -87,8 +69,6 @@ namespace SolidWorks.Interop.swconst
         swSelFACES = 2,
         swSelVERTICES = 3,
         swSelDATUMPLANES = 4,
-        swSelDATUMAXES = 5,
-        swSelDATUMPOINTS = 6,
         swSelATTRIBUTES = 8,
         swSelSKETCHES = 9,
         swSelSKETCHSEGS = 10,
@@ -102,19 +82,14 @@ namespace SolidWorks.Interop.swconst
 
     public enum swSetValueInConfiguration_e
     {
-        swSetValue_UseCurrentSetting = 0,
         swSetValue_InThisConfiguration = 1,
-        swSetValue_InAllConfigurations = 2,
-        swSetValue_InSpecificConfigurations = 3
+        swSetValue_InAllConfigurations = 2
     }
 
     public enum swSetValueReturnStatus_e
     {
         swSetValue_Successful = 0,
-        swSetValue_Failure = 1,
-        swSetValue_InvalidValue = 2,
-        swSetValue_DrivenDimension = 3,
-        swSetValue_ModelNotLoaded = 4
+        swSetValue_InvalidValue = 2
     }
 
     public enum swTempBodySelectOptions_e
@@ -122,18 +97,11 @@ namespace SolidWorks.Interop.swconst
         swTempBodySelectOptionNone = 0
     }
 
-    // Not in the real API: StretchManifold passes it where Display2 takes swTempBodySelectOptions_e.
-    public enum swTransparencyOption_e
-    {
-        swTransparencyOptionDefault = 0
-    }
-
     public enum swUserPreferenceToggle_e
     {
         swInputDimValOnCreate = 10,
-        swDisplayEnableSelectionThroughTransparency = 204,
         // Not in the real API: the add-in's spellings of "selection through transparency";
-        // all four stand for swDisplayEnableSelectionThroughTransparency.
+        // all four stand for the API's swDisplayEnableSelectionThroughTransparency.
         swDisplaySelectionThrough = 204,
         swEnableSelectThruTransparency = 204,
         swSketchSelectionThruTransparency = 204,
@@ -142,8 +110,6 @@ namespace SolidWorks.Interop.swconst
 
     public enum swWindowState_e
     {
-        swWindowNormal = 0,
-        swWindowMaximized = 1,
         swWindowMinimized = 2
     }
 }
