@@ -77,7 +77,6 @@ Namespace VESTReadCavityData985.Extensions.classes
         Public Const EmbossCountAttribute As String = "VESTEMBOSSATTRIBUTECOUNTNUMBER"
         Public Const EmbossCountParameter As String = "VESTEMPOSSVALUEPARAM_1"
         Public Const EmbossAttribute As String = "VESTATTRIBUTEEMBOSS"
-        Public Const TypeRevCut As String = "RevCut"
         Public Const TypeCut As String = "Cut"
         Public Const TypeProfileFeature As String = "ProfileFeature"
 
@@ -434,8 +433,6 @@ Namespace VESTReadCavityData985.Extensions.classes
 
         Private Shared ReadOnly PortFields() As String = {"Diameter", "Depth", "Flow", "Type", "Rank", "NetName"}
 
-        Public Const DrillCircle As Short = 12
-
         Public Sub New(ByVal swApp As SldWorks, ByVal feat As Feature, Optional ByVal model As ModelDoc2 = Nothing,
                        Optional ByVal lengthUnit As swLengthUnit_e = swLengthUnit_e.swMM)
             m_App = swApp
@@ -721,15 +718,6 @@ Namespace VESTReadCavityData985.Extensions.classes
             End Set
         End Property
 
-        Public Property Centeroffset As String
-            Get
-                Return GetValue("Centeroffset")
-            End Get
-            Set(value As String)
-                SetValue("Centeroffset", value)
-            End Set
-        End Property
-
         Public Property Free1 As String
             Get
                 Return GetValue("Free1")
@@ -739,30 +727,12 @@ Namespace VESTReadCavityData985.Extensions.classes
             End Set
         End Property
 
-        Public Property Free2 As String
-            Get
-                Return GetValue("Free2")
-            End Get
-            Set(value As String)
-                SetValue("Free2", value)
-            End Set
-        End Property
-
         Public Property Free3 As String
             Get
                 Return GetValue("Free3")
             End Get
             Set(value As String)
                 SetValue("Free3", value)
-            End Set
-        End Property
-
-        Public Property Free4 As String
-            Get
-                Return GetValue("Free4")
-            End Get
-            Set(value As String)
-                SetValue("Free4", value)
             End Set
         End Property
 
@@ -1322,14 +1292,6 @@ Namespace VESTReadCavityData985.Extensions.classes
             SelectionSketch = oSketch
             Return True
         End Function
-
-        ''' <summary>The sketch feature of the location sketch, or Nothing.</summary>
-        Public ReadOnly Property SelectionSketchFeature As Feature
-            Get
-                If Not EnsurePrepared() Then Return Nothing
-                Return m_SketchFeature
-            End Get
-        End Property
 
         ''' <summary>The cavity centre in model coordinates (metres).</summary>
         Public Function CavityCenterModelCord(ByRef Center As MathPoint) As Boolean
@@ -2543,14 +2505,6 @@ Namespace VESTReadCavityData985.Extensions.classes
                 End If
             End SyncLock
         End Sub
-
-        ''' <summary>True while the document's events are attached.</summary>
-        Public Shared Function IsAttached(ByVal model As ModelDoc2) As Boolean
-            If model Is Nothing Then Return False
-            SyncLock m_Attached
-                Return m_Attached.ContainsKey(model)
-            End SyncLock
-        End Function
 
         ''' <summary>True on Windows 11 (Windows NT build 22000 and later).</summary>
         Public ReadOnly Property CheckIfWindows11 As Boolean

@@ -43,16 +43,6 @@ Namespace VESTReadCavityData985
             ctrl.BackgroundImageLayout = ImageLayout.Zoom
         End Sub
 
-        ''' <summary>
-        ''' The scale of the screen the control is on (1 at 96 DPI).
-        ''' </summary>
-        Public Shared Function GetScaleFactor(ByVal ctrl As Control) As Single
-            If ctrl Is Nothing Then Return 1.0F
-            Using g As Graphics = ctrl.CreateGraphics()
-                Return g.DpiX / StandardDpi
-            End Using
-        End Function
-
     End Class
 
 End Namespace

@@ -103,18 +103,6 @@ Namespace VESTReadCavityData985
             WriteParameter(oAttribute, "Options", strOptions)
         End Sub
 
-        ''' <summary>
-        ''' The last change stored on the part, or "" when the part holds no mark.
-        ''' </summary>
-        Public Shared Function GetLastChange(ByVal model As ModelDoc2) As String
-            If model Is Nothing Then Return ""
-            Dim oFeat As Feature = model.FeatureByName(ChangeAttributeName)
-            If oFeat Is Nothing Then Return ""
-            Dim oAttribute As Attribute = TryCast(oFeat.GetSpecificFeature2(), Attribute)
-            If oAttribute Is Nothing Then Return ""
-            Return ReadParameter(oAttribute, "LastChange")
-        End Function
-
         Private Shared Function GetChangeAttribute(ByVal swApp As SldWorks, ByVal model As ModelDoc2) As Attribute
             Dim oFeat As Feature = model.FeatureByName(ChangeAttributeName)
             If oFeat IsNot Nothing Then

@@ -227,7 +227,7 @@ namespace SolidWorks.Interop.sldworks
         internal MathTransform SketchToModel = new MathTransform();
         internal List<SketchPoint> Points = new List<SketchPoint>();
         internal List<SketchSegment> Segments = new List<SketchSegment>();
-        internal int PointCounter, LineCounter, ArcCounter, TextCounter;
+        internal int PointCounter, LineCounter, ArcCounter;
         internal SketchRelationManager RelMgr;
         internal List<Tuple<SketchPoint, SketchPoint>> Coincident = new List<Tuple<SketchPoint, SketchPoint>>();
 

@@ -196,7 +196,6 @@ namespace SolidWorks.Interop.sldworks
     {
         internal double[] P = { 0, 0, 0 };
         public override int GetType() { return (int)swSelectType_e.swSelVERTICES; }
-        public object GetPoint() { return Num.Copy3(P); }
     }
 
     public class Curve

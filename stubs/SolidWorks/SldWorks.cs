@@ -155,8 +155,6 @@ namespace SolidWorks.Interop.sldworks
             return IntegerPrefs.TryGetValue(UserPreferenceValue, out v) ? v : 0;
         }
 
-        public void SetUserPreferenceIntegerValue(int UserPreferenceValue, int Value) { IntegerPrefs[UserPreferenceValue] = Value; }
-
         public void AllowFailedFeatureCreation(bool YesNo) { AllowFailed = YesNo; }
 
         // The definition registered under this name in this session, else a new unregistered one
