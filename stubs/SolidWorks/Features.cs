@@ -207,15 +207,14 @@ namespace SolidWorks.Interop.sldworks
             return new[] { Origin[0], Origin[1], Origin[2], XDir[0], XDir[1], XDir[2], NormalDir[0], NormalDir[1], NormalDir[2] };
         }
 
-        public override object GetDefinition() { return new RefPlaneFeatureData(this); }
+        public override object GetDefinition() { return new RefPlaneFeatureData(); }
 
         internal MathTransform PlaneToModel() { return MathTransform.FromFrame(Origin, XDir, YDir, NormalDir); }
     }
 
     public class RefPlaneFeatureData
     {
-        internal RefPlane Plane;
-        internal RefPlaneFeatureData(RefPlane p) { Plane = p; }
+        internal RefPlaneFeatureData() { }
         public bool AccessSelections(object TopDoc, object Component) { return true; }
     }
 
@@ -546,7 +545,6 @@ namespace SolidWorks.Interop.sldworks
             if (double.IsNaN(NewValue) || double.IsInfinity(NewValue)) return (int)swSetValueReturnStatus_e.swSetValue_InvalidValue;
             Value = NewValue;
             if (OwnerFeature is Sketch s) s.Solve();
-            if (Doc != null) Doc.NeedsRebuild = true;
             return (int)swSetValueReturnStatus_e.swSetValue_Successful;
         }
 

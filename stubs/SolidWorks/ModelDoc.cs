@@ -32,10 +32,7 @@ namespace SolidWorks.Interop.sldworks
         internal Sketch ActiveSketch;
         internal List<Body2> TempBodies = new List<Body2>();
         internal List<Manipulator> Manipulators = new List<Manipulator>();
-        internal bool NeedsRebuild;
         internal bool Built;
-        internal bool LockedFlag, AddToDB, DisplayWhenAdded = true;
-        internal string NamedView = "";
         internal int FeatureIdCounter;
         internal double[] BlockBox;                  // xmin, ymin, zmin, xmax, ymax, zmax of the body
         internal List<View> Views = new List<View>();
@@ -231,8 +228,8 @@ namespace SolidWorks.Interop.sldworks
             return MathTransform.FromFrame(o, x, y, n);
         }
 
-        public void Lock() { LockedFlag = true; }
-        public void UnLock() { LockedFlag = false; }
+        public void Lock() { }
+        public void UnLock() { }
 
         // Selects the faces that the ray hits: RayParams = start (0-2), direction (3-5), radius (6).
         public bool MultiSelectByRay(object RayParams, int SelType, bool Append)
@@ -285,9 +282,9 @@ namespace SolidWorks.Interop.sldworks
             return dd == null ? null : dd.Dim;
         }
 
-        public void SetAddToDB(bool SetVal) { AddToDB = SetVal; }
-        public void SetDisplayWhenAdded(bool SetVal) { DisplayWhenAdded = SetVal; }
-        public void ShowNamedView2(string VName, int ViewId) { NamedView = VName ?? ""; }
+        public void SetAddToDB(bool SetVal) { }
+        public void SetDisplayWhenAdded(bool SetVal) { }
+        public void ShowNamedView2(string VName, int ViewId) { }
         public void ViewZoomtofit2() { }
 
         // "sgFIXED" fixes the selected points (or a selected segment's end points);
@@ -433,7 +430,6 @@ namespace SolidWorks.Interop.sldworks
             Built = true;
             foreach (var s in Features.OfType<Sketch>()) s.Solve();
             BlockBuilder.Build(this);
-            NeedsRebuild = false;
             NotifyChanged();
         }
 
@@ -560,16 +556,12 @@ namespace SolidWorks.Interop.sldworks
 
     public class DrawingDoc : ModelDoc2
     {
-        internal View ActiveViewObj;
-
         internal DrawingDoc(SldWorks app, string title) : base(app, title, (int)swDocumentTypes_e.swDocDRAWING) { }
 
         public bool ActivateView(string ViewName)
         {
             var v = Views.FirstOrDefault(x => string.Equals(x.ViewName, ViewName, StringComparison.OrdinalIgnoreCase));
-            if (v == null) return false;
-            ActiveViewObj = v;
-            return true;
+            return v != null;
         }
 
         // The first view is the sheet, as in the real API; the drawing views follow it.
@@ -579,7 +571,6 @@ namespace SolidWorks.Interop.sldworks
     public class ModelDocExtension
     {
         internal ModelDoc2 Doc;
-        internal int UndoDepth;
 
         public Feature GetLastFeatureAdded() { return Doc.LastAdded; }
 
@@ -606,9 +597,9 @@ namespace SolidWorks.Interop.sldworks
 
         public bool SetUserPreferenceInteger(int UserPreferenceValue, int UserPreferenceOption, int Value) { IntegerPrefs[UserPreferenceValue] = Value; return true; }
 
-        public bool FinishRecordingUndoObject(string Title) { if (UndoDepth > 0) UndoDepth--; return true; }
-        public bool FinishRecordingUndoObject2(string Title, bool Hidden) { if (UndoDepth > 0) UndoDepth--; return true; }
-        public void StartRecordingUndoObject() { UndoDepth++; }
+        public bool FinishRecordingUndoObject(string Title) { return true; }
+        public bool FinishRecordingUndoObject2(string Title, bool Hidden) { return true; }
+        public void StartRecordingUndoObject() { }
     }
 
     public interface IFeatureManager

@@ -14,7 +14,6 @@ namespace SolidWorks.Interop.sldworks
 {
     public class SldWorks
     {
-        internal List<ModelDoc2> Docs = new List<ModelDoc2>();
         internal ModelDoc2 Active;
         internal Dictionary<int, bool> Toggles = new Dictionary<int, bool>();
         internal Dictionary<int, int> IntegerPrefs = new Dictionary<int, int>();
@@ -22,7 +21,6 @@ namespace SolidWorks.Interop.sldworks
         internal bool ApplyFilter;
         internal Dictionary<string, AttributeDef> AttributeDefs = new Dictionary<string, AttributeDef>();
         internal Frame FrameWindow;
-        internal bool AllowFailed;
         private readonly MathUtility mathUtility = new MathUtility();
         private readonly Modeler modeler = new Modeler();
         private bool visible;
@@ -55,7 +53,6 @@ namespace SolidWorks.Interop.sldworks
 
         internal void AddDoc(ModelDoc2 doc)
         {
-            Docs.Add(doc);
             Active = doc;
             if (FrameWindow != null) FrameWindow.RefreshList();
         }
@@ -155,7 +152,7 @@ namespace SolidWorks.Interop.sldworks
             return IntegerPrefs.TryGetValue(UserPreferenceValue, out v) ? v : 0;
         }
 
-        public void AllowFailedFeatureCreation(bool YesNo) { AllowFailed = YesNo; }
+        public void AllowFailedFeatureCreation(bool YesNo) { }
 
         // The definition registered under this name in this session, else a new unregistered one
         // (add its parameters, then Register; CreateInstance5 answers Nothing until it is registered).
