@@ -13,6 +13,7 @@ Public Class ModifyBlockTests
     Private Shared Sub Run(ByVal app As SldWorks, ByVal doc As ModelDoc2, ByVal ParamArray steps() As Tuple(Of Func(Of Boolean), Action))
         ModifyBlock.SetResourceManager(New VestLocalization.ResManager())
         Dim f As ModifyBlock = ModifyBlock.GetInstance(app, doc, "1000")
+        EnsureInputMethod()
         ' Shown runs DoEvents while it builds the previews: the steps start once it is done.
         f.Show()
         Ui.Drive(steps)
@@ -72,21 +73,66 @@ Public Class ModifyBlockTests
         Return CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
     End Function
 
-    ' A key pressed on the focused control, posted to Mono's message queue as the window system
-    ' posts a user's key (down, then up; the loop makes the character).
-    Private Shared Sub Press(ByVal target As Control, ByVal ParamArray keys() As Keys)
-        Dim winForms As Reflection.Assembly = GetType(Form).Assembly
-        Dim msg As Type = winForms.GetType("System.Windows.Forms.Msg")
-        Dim post As Reflection.MethodInfo = winForms.GetType("System.Windows.Forms.XplatUI").GetMethod("PostMessage", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
-        ' The character that the loop makes from the key down comes before the key up.
-        For Each key As Keys In keys
-            For Each m As Integer In {&H100, &H101}
-                ' A key that closes the tool leaves no window for its key up.
-                If target.IsDisposed Then Exit Sub
-                post.Invoke(Nothing, {target.Handle, [Enum].ToObject(msg, m), New IntPtr(key), IntPtr.Zero})
-                Application.DoEvents()
-            Next
+    ' Mono's WinForms declares Xlib's XSetLocaleModifiers, which returns a string, as returning a
+    ' Boolean, and reads only the low byte of the string's address: when that byte is 0 (about one
+    ' start in fifteen) it takes the call as failed and opens no input method, and its keyboard then
+    ' makes no character, so no KeyPress, from any key. Its own setup runs again until it has one.
+    Private Shared Sub EnsureInputMethod()
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
+        Dim keyboard As Object = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", flags).GetValue(Nothing)
+        For i As Integer = 1 To 10
+            If CType(keyboard.GetType().GetField("xim", flags).GetValue(keyboard), IntPtr) <> IntPtr.Zero Then Exit For
+            keyboard.GetType().GetMethod("SetupXIM", flags).Invoke(keyboard, Nothing)
         Next
+    End Sub
+
+    ' The window system's calls that a user's key goes through (Xlib, and XTest, which makes the X
+    ' server send a key as if typed).
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
+    End Function
+
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XCloseDisplay(ByVal display As IntPtr) As Integer
+    End Function
+
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XSync(ByVal display As IntPtr, ByVal discard As Boolean) As Integer
+    End Function
+
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XKeysymToKeycode(ByVal display As IntPtr, ByVal keysym As IntPtr) As Byte
+    End Function
+
+    <Runtime.InteropServices.DllImport("libXtst.so.6")>
+    Private Shared Function XTestFakeMotionEvent(ByVal display As IntPtr, ByVal screen As Integer, ByVal x As Integer, ByVal y As Integer, ByVal delay As IntPtr) As Integer
+    End Function
+
+    <Runtime.InteropServices.DllImport("libXtst.so.6")>
+    Private Shared Function XTestFakeKeyEvent(ByVal display As IntPtr, ByVal keycode As Integer, ByVal down As Boolean, ByVal delay As IntPtr) As Integer
+    End Function
+
+    ' Keys typed on the focused control as a user types them: the pointer goes over the control
+    ' (the X server sends the keys to the window under the pointer, as no window manager sets a
+    ' focus), and the X server sends each key's down and up to the tool, whose own message loop
+    ' makes the key messages and the character from them.
+    Private Shared Sub Press(ByVal target As Control, ByVal ParamArray keys() As Keys)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim centre As Drawing.Point = target.PointToScreen(New Drawing.Point(target.Width \ 2, target.Height \ 2))
+        XTestFakeMotionEvent(display, -1, centre.X, centre.Y, IntPtr.Zero)
+        For Each key As Keys In keys
+            ' The keysym of a control key (Escape, Return) is &HFF00 and its code; of a digit, its character.
+            Dim code As Integer = XKeysymToKeycode(display, New IntPtr(If(key < Windows.Forms.Keys.Space, &HFF00 Or key, key)))
+            XTestFakeKeyEvent(display, code, True, IntPtr.Zero)
+            XTestFakeKeyEvent(display, code, False, IntPtr.Zero)
+        Next
+        XSync(display, False)
+        XCloseDisplay(display)
+        ' The tool reads the keys from the X server in its loop.
+        Dim until As Date = Now.AddSeconds(0.2)
+        Do While Now < until
+            Application.DoEvents()
+        Loop
     End Sub
 
     ' A click on a scroll bar's track to the right of its thumb (Mono's own handling of that click).
