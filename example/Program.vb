@@ -51,16 +51,10 @@ Module Program
                 End If
             Case "select-cavity", "select-cavities"
                 Dim selector As New VESTSelect985.Utility(app, doc, unit)
-                If tool = "select-cavities" Then
-                    ' SelectObject has no argument for several cavities: it reads the part's module
-                    ' flag IsMultipleSelectionAllowed, which the constructor clears and only code
-                    ' inside the part can set. The host sets it as that code would.
-                    GetType(VESTSelect985.Utility).Assembly.GetType("VESTSelect985.MGeneralFunctions").GetField("IsMultipleSelectionAllowed").SetValue(Nothing, True)
-                End If
                 Dim footprint As Boolean = False
                 Dim angle As String = ""
                 Dim command As Short = If(rotate, 1S, 0S)
-                Dim picked As Object = selector.SelectObject(VESTSelect985.Utility.SelectionObject.Cavity, Nothing, True, rotate, footprint, angle, command)
+                Dim picked As Object = selector.SelectObject(VESTSelect985.Utility.SelectionObject.Cavity, Nothing, tool = "select-cavities", rotate, footprint, angle, command)
                 Dim cavities As New List(Of Feature)
                 If TypeOf picked Is Feature Then cavities.Add(picked)
                 If TypeOf picked Is Collection Then cavities.AddRange(CType(picked, Collection).Cast(Of Feature))

@@ -231,15 +231,14 @@ Public Class CavityTests
 
     ' ---- part 002: SelectObject(Cavity) ----
 
-    ' SelectObject for a cavity while the steps drive its dialog. Several: sets the part's module
-    ' flag that SelectObject reads (it has no argument of its own for it).
+    ' SelectObject for a cavity while the steps drive its dialog. Several: asks for the footprint
+    ' box, which only the several-cavity dialog has.
     Private Shared Function SelectCavity(ByVal app As SldWorks, ByVal doc As ModelDoc2, ByVal several As Boolean, ByVal rotate As Boolean,
                                          ByRef footprint As Boolean, ByRef angle As String, ByVal ParamArray steps() As Tuple(Of Func(Of Boolean), Action)) As Object
         Ui.Drive(steps)
         Dim selector As New VESTSelect985.Utility(app, doc, swLengthUnit_e.swMM)
-        If several Then GetType(VESTSelect985.Utility).Assembly.GetType("VESTSelect985.MGeneralFunctions").GetField("IsMultipleSelectionAllowed").SetValue(Nothing, True)
         Dim command As Short = If(rotate, 1S, 0S)
-        Return selector.SelectObject(VESTSelect985.Utility.SelectionObject.Cavity, Nothing, True, rotate, footprint, angle, command)
+        Return selector.SelectObject(VESTSelect985.Utility.SelectionObject.Cavity, Nothing, several, rotate, footprint, angle, command)
     End Function
 
     ' A click in the stand-in's window once the dialog has taken the last one.

@@ -51,14 +51,14 @@ Friend Class clsSelectCavity
     End Function
 
     ''' <summary>
-    ''' One cavity (a Feature), or with IsMultipleSelectionAllowed a Collection of cavities;
-    ''' Nothing on Cancel.
+    ''' One cavity (a Feature), or when the caller asks for the footprint box (showOptionForFP)
+    ''' or IsMultipleSelectionAllowed is set a Collection of cavities; Nothing on Cancel.
     ''' </summary>
     Public Function PickCavity() As Object
         Dim strCommand As String = oResManager.GetString(CommandNames(If(CommandIndex >= 0 And CommandIndex < CommandNames.Length, CommandIndex, 0)))
         PickCavity = Nothing
 
-        If IsMultipleSelectionAllowed Then
+        If IsMultipleSelectionAllowed Or showOptionForFP Then
             frmSelectMultipleCavities.SetResourceManager(oResManager)
             Dim oMulti As New frmSelectMultipleCavities(oApp, Model, LengthUnit)
             oMulti.SelectCavity(strCommand, oApp)
