@@ -175,11 +175,19 @@ Public Class StretchManifoldTests
     Public Sub PickedFaceEOpensTheStretchAndOkMovesNoCavity()
         Dim app As New SldWorks()
         Dim doc As ModelDoc2 = OpenBlock(app)
+        ' A cavity's flat floor faces side A, but is no block face: the pick is ignored.
+        Dim floor As Face2 = CType(doc.FeatureByName("RevCut1").GetFaces(), Object())(1)
+        Dim waited As Boolean = False
         frmSelectFace.SetResourceManager(New VestLocalization.ResManager())
         frmSelectFace.GetInstance(app, doc, "1000").Show()
-        RunUntilClosed(Ui.Step(Function() Ui.OpenForm("frmSelectFace") IsNot Nothing, Sub() app.Frame().Pick(BlockFace(doc, "E"))),
+        RunUntilClosed(Ui.Step(Function() Ui.OpenForm("frmSelectFace") IsNot Nothing, Sub()
+                                                                                         app.Frame().Pick(floor)
+                                                                                         waited = Dialog() Is Nothing AndAlso Ui.OpenForm("frmSelectFace") IsNot Nothing
+                                                                                     End Sub),
+                       Ui.Step(Function() waited, Sub() app.Frame().Pick(BlockFace(doc, "E"))),
                        Ui.Step(Function() Dialog() IsNot Nothing, Sub() app.Frame().Drag(0.021)),
                        Ui.Step(Function() True, Click("btnOK")))
+        Assert.True(waited)
         Dim part As XElement = Saved(doc)
         Assert.Equal(0.12, Num(part, "Sketch1", "dimension", "D1", "value"))
         Assert.Equal({0.03, 0.06, 0.07, 0.03}, {"Sketch2", "Sketch3", "Sketch4", "Sketch5"}.Select(Function(s) Num(part, s, "point", "Point1", "x")).ToArray())

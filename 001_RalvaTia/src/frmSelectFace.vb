@@ -124,14 +124,14 @@ Public Class frmSelectFace
     End Function
 
     ''' <summary>
-    ''' Takes the last selected face, if it faces one of the block sides A to F, and opens the
-    ''' stretch dialog for it; this dialog then closes. The face filter is reset first, so the
-    ''' stretch dialog saves and restores the user's own filters.
+    ''' Takes the last selected face, if it faces one of the block sides A to F and is no face of
+    ''' a cavity, and opens the stretch dialog for it; this dialog then closes. The face filter is
+    ''' reset first, so the stretch dialog saves and restores the user's own filters.
     ''' </summary>
     Private Function ProcessFaceSelection() As Boolean
         If swSelectionMgr.GetSelectedObjectCount < 1 Then Return False
         Dim swFace As Face2 = TryCast(swSelectionMgr.GetSelectedObject5(swSelectionMgr.GetSelectedObjectCount), Face2)
-        If swFace Is Nothing OrElse DecideFaceSide(swFace) = "" Then Return False
+        If swFace Is Nothing OrElse DecideFaceSide(swFace) = "" OrElse New VESTReadCavityData985.Extensions.classes.CavityData(swApp, swFace.GetFeature).PrepareCavityForRead Then Return False
         chkFace.Checked = False
         Dim oStretch As StretchManifold = StretchManifold.GetInstance(swApp, PartDoc, swFace, AccessCode)
         If Not oStretch Is Nothing Then
