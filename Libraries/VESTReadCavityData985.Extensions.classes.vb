@@ -375,20 +375,7 @@ Namespace VESTReadCavityData985.Extensions.classes
         ''' The document's length unit, from its unit setting; mm when the document does not tell.
         ''' </summary>
         Public Function DocumentLengthUnit(ByVal model As ModelDoc2) As swLengthUnit_e
-            If model Is Nothing Then Return swLengthUnit_e.swMM
-            Dim nUnit As Integer = -1
-            Try
-                nUnit = CInt(CObj(model).Extension.GetUserPreferenceInteger(swUnitsLinear, 0))
-            Catch ex As Exception
-                nUnit = -1
-            End Try
-            If nUnit < 0 OrElse nUnit > 10 Then
-                Try
-                    nUnit = CInt(CObj(model).LengthUnit)
-                Catch ex As Exception
-                    nUnit = -1
-                End Try
-            End If
+            Dim nUnit As Integer = DocumentPreference(model, swUnitsLinear)
             If nUnit < 0 OrElse nUnit > 10 Then Return swLengthUnit_e.swMM
             Return CType(nUnit, swLengthUnit_e)
         End Function
@@ -601,238 +588,160 @@ Namespace VESTReadCavityData985.Extensions.classes
 
 #Region "Stored values (parameters of the cavity attribute)"
 
-        Public Property CavityID As String
+        Public ReadOnly Property CavityID As String
             Get
                 Return GetValue("CavityID")
             End Get
-            Set(value As String)
-                SetValue("CavityID", value)
-            End Set
         End Property
 
-        Public Property FootPrintID As String
+        Public ReadOnly Property FootPrintID As String
             Get
                 Return GetValue("FootPrintID")
             End Get
-            Set(value As String)
-                SetValue("FootPrintID", value)
-            End Set
         End Property
 
-        Public Property ComponentID As String
+        Public ReadOnly Property ComponentID As String
             Get
                 Return GetValue("ComponentID")
             End Get
-            Set(value As String)
-                SetValue("ComponentID", value)
-            End Set
         End Property
 
-        Public Property CavityType As String
+        Public ReadOnly Property CavityType As String
             Get
                 Return GetValue("CavityType")
             End Get
-            Set(value As String)
-                SetValue("CavityType", value)
-            End Set
         End Property
 
-        Public Property FaceLocation As String
+        Public ReadOnly Property FaceLocation As String
             Get
                 Return GetValue("FaceLocation")
             End Get
-            Set(value As String)
-                SetValue("FaceLocation", value)
-            End Set
         End Property
 
-        Public Property AngleAlpha As String
+        Public ReadOnly Property AngleAlpha As String
             Get
                 Return GetValue("AngleAlpha")
             End Get
-            Set(value As String)
-                SetValue("AngleAlpha", value)
-            End Set
         End Property
 
-        Public Property AngleBeta As String
+        Public ReadOnly Property AngleBeta As String
             Get
                 Return GetValue("AngleBeta")
             End Get
-            Set(value As String)
-                SetValue("AngleBeta", value)
-            End Set
         End Property
 
-        Public Property InsertionDepth As String
+        Public ReadOnly Property InsertionDepth As String
             Get
                 Return GetValue("InsertionDepth")
             End Get
-            Set(value As String)
-                SetValue("InsertionDepth", value)
-            End Set
         End Property
 
-        Public Property OffsetDistance As String
+        Public ReadOnly Property OffsetDistance As String
             Get
                 Return GetValue("OffsetDistance")
             End Get
-            Set(value As String)
-                SetValue("OffsetDistance", value)
-            End Set
         End Property
 
-        Public Property LSCircleNumber As String
+        Public ReadOnly Property LSCircleNumber As String
             Get
                 Return GetValue("LSCircleNumber")
             End Get
-            Set(value As String)
-                SetValue("LSCircleNumber", value)
-            End Set
         End Property
 
-        Public Property LSDepth As String
+        Public ReadOnly Property LSDepth As String
             Get
                 Return GetValue("LSDepth")
             End Get
-            Set(value As String)
-                SetValue("LSDepth", value)
-            End Set
         End Property
 
-        Public Property NumberOfPorts As String
+        Public ReadOnly Property NumberOfPorts As String
             Get
                 Return GetValue("NumberOfPorts")
             End Get
-            Set(value As String)
-                SetValue("NumberOfPorts", value)
-            End Set
         End Property
 
-        Public Property PortApplicationName As String
+        Public ReadOnly Property PortApplicationName As String
             Get
                 Return GetValue("PortApplicationName")
             End Get
-            Set(value As String)
-                SetValue("PortApplicationName", value)
-            End Set
         End Property
 
-        Public Property Free1 As String
+        Public ReadOnly Property Free1 As String
             Get
                 Return GetValue("Free1")
             End Get
-            Set(value As String)
-                SetValue("Free1", value)
-            End Set
         End Property
 
-        Public Property Free3 As String
+        Public ReadOnly Property Free3 As String
             Get
                 Return GetValue("Free3")
             End Get
-            Set(value As String)
-                SetValue("Free3", value)
-            End Set
         End Property
 
-        Public Property Free5 As String
+        Public ReadOnly Property Free5 As String
             Get
                 Return GetValue("Free5")
             End Get
-            Set(value As String)
-                SetValue("Free5", value)
-            End Set
         End Property
 
-        Public Property Free6 As String
+        Public ReadOnly Property Free6 As String
             Get
                 Return GetValue("Free6")
             End Get
-            Set(value As String)
-                SetValue("Free6", value)
-            End Set
         End Property
 
-        Public Property ThreadCircle As String
+        Public ReadOnly Property ThreadCircle As String
             Get
                 Return GetValue("ThreadCircle")
             End Get
-            Set(value As String)
-                SetValue("ThreadCircle", value)
-            End Set
         End Property
 
-        Public Property ThreadClass As String
+        Public ReadOnly Property ThreadClass As String
             Get
                 Return GetValue("ThreadClass")
             End Get
-            Set(value As String)
-                SetValue("ThreadClass", value)
-            End Set
         End Property
 
-        Public Property ThreadPitch As String
+        Public ReadOnly Property ThreadPitch As String
             Get
                 Return GetValue("ThreadPitch")
             End Get
-            Set(value As String)
-                SetValue("ThreadPitch", value)
-            End Set
         End Property
 
-        Public Property ThreadSize As String
+        Public ReadOnly Property ThreadSize As String
             Get
                 Return GetValue("ThreadSize")
             End Get
-            Set(value As String)
-                SetValue("ThreadSize", value)
-            End Set
         End Property
 
-        Public Property ThreadCircle1 As String
+        Public ReadOnly Property ThreadCircle1 As String
             Get
                 Return GetValue("ThreadCircle1")
             End Get
-            Set(value As String)
-                SetValue("ThreadCircle1", value)
-            End Set
         End Property
 
-        Public Property ThreadClass1 As String
+        Public ReadOnly Property ThreadClass1 As String
             Get
                 Return GetValue("ThreadClass1")
             End Get
-            Set(value As String)
-                SetValue("ThreadClass1", value)
-            End Set
         End Property
 
-        Public Property ThreadPitch1 As String
+        Public ReadOnly Property ThreadPitch1 As String
             Get
                 Return GetValue("ThreadPitch1")
             End Get
-            Set(value As String)
-                SetValue("ThreadPitch1", value)
-            End Set
         End Property
 
-        Public Property ThreadSize1 As String
+        Public ReadOnly Property ThreadSize1 As String
             Get
                 Return GetValue("ThreadSize1")
             End Get
-            Set(value As String)
-                SetValue("ThreadSize1", value)
-            End Set
         End Property
 
-        Public Property Circle0Dia As String
+        Public ReadOnly Property Circle0Dia As String
             Get
                 Return GetValue("Circle0Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle0Dia", value)
-            End Set
         End Property
 
         Public Property Circle0Depth As String
@@ -844,319 +753,214 @@ Namespace VESTReadCavityData985.Extensions.classes
             End Set
         End Property
 
-        Public Property Circle0Angle As String
+        Public ReadOnly Property Circle0Angle As String
             Get
                 Return GetValue("Circle0Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle0Angle", value)
-            End Set
         End Property
 
-        Public Property Circle1Dia As String
+        Public ReadOnly Property Circle1Dia As String
             Get
                 Return GetValue("Circle1Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle1Dia", value)
-            End Set
         End Property
 
-        Public Property Circle1Depth As String
+        Public ReadOnly Property Circle1Depth As String
             Get
                 Return GetValue("Circle1Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle1Depth", value)
-            End Set
         End Property
 
-        Public Property Circle1Angle As String
+        Public ReadOnly Property Circle1Angle As String
             Get
                 Return GetValue("Circle1Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle1Angle", value)
-            End Set
         End Property
 
-        Public Property Circle2Dia As String
+        Public ReadOnly Property Circle2Dia As String
             Get
                 Return GetValue("Circle2Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle2Dia", value)
-            End Set
         End Property
 
-        Public Property Circle2Depth As String
+        Public ReadOnly Property Circle2Depth As String
             Get
                 Return GetValue("Circle2Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle2Depth", value)
-            End Set
         End Property
 
-        Public Property Circle2Angle As String
+        Public ReadOnly Property Circle2Angle As String
             Get
                 Return GetValue("Circle2Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle2Angle", value)
-            End Set
         End Property
 
-        Public Property Circle3Dia As String
+        Public ReadOnly Property Circle3Dia As String
             Get
                 Return GetValue("Circle3Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle3Dia", value)
-            End Set
         End Property
 
-        Public Property Circle3Depth As String
+        Public ReadOnly Property Circle3Depth As String
             Get
                 Return GetValue("Circle3Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle3Depth", value)
-            End Set
         End Property
 
-        Public Property Circle3Angle As String
+        Public ReadOnly Property Circle3Angle As String
             Get
                 Return GetValue("Circle3Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle3Angle", value)
-            End Set
         End Property
 
-        Public Property Circle4Dia As String
+        Public ReadOnly Property Circle4Dia As String
             Get
                 Return GetValue("Circle4Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle4Dia", value)
-            End Set
         End Property
 
-        Public Property Circle4Depth As String
+        Public ReadOnly Property Circle4Depth As String
             Get
                 Return GetValue("Circle4Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle4Depth", value)
-            End Set
         End Property
 
-        Public Property Circle4Angle As String
+        Public ReadOnly Property Circle4Angle As String
             Get
                 Return GetValue("Circle4Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle4Angle", value)
-            End Set
         End Property
 
-        Public Property Circle5Dia As String
+        Public ReadOnly Property Circle5Dia As String
             Get
                 Return GetValue("Circle5Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle5Dia", value)
-            End Set
         End Property
 
-        Public Property Circle5Depth As String
+        Public ReadOnly Property Circle5Depth As String
             Get
                 Return GetValue("Circle5Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle5Depth", value)
-            End Set
         End Property
 
-        Public Property Circle5Angle As String
+        Public ReadOnly Property Circle5Angle As String
             Get
                 Return GetValue("Circle5Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle5Angle", value)
-            End Set
         End Property
 
-        Public Property Circle6Dia As String
+        Public ReadOnly Property Circle6Dia As String
             Get
                 Return GetValue("Circle6Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle6Dia", value)
-            End Set
         End Property
 
-        Public Property Circle6Depth As String
+        Public ReadOnly Property Circle6Depth As String
             Get
                 Return GetValue("Circle6Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle6Depth", value)
-            End Set
         End Property
 
-        Public Property Circle6Angle As String
+        Public ReadOnly Property Circle6Angle As String
             Get
                 Return GetValue("Circle6Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle6Angle", value)
-            End Set
         End Property
 
-        Public Property Circle7Dia As String
+        Public ReadOnly Property Circle7Dia As String
             Get
                 Return GetValue("Circle7Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle7Dia", value)
-            End Set
         End Property
 
-        Public Property Circle7Depth As String
+        Public ReadOnly Property Circle7Depth As String
             Get
                 Return GetValue("Circle7Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle7Depth", value)
-            End Set
         End Property
 
-        Public Property Circle7Angle As String
+        Public ReadOnly Property Circle7Angle As String
             Get
                 Return GetValue("Circle7Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle7Angle", value)
-            End Set
         End Property
 
-        Public Property Circle8Dia As String
+        Public ReadOnly Property Circle8Dia As String
             Get
                 Return GetValue("Circle8Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle8Dia", value)
-            End Set
         End Property
 
-        Public Property Circle8Depth As String
+        Public ReadOnly Property Circle8Depth As String
             Get
                 Return GetValue("Circle8Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle8Depth", value)
-            End Set
         End Property
 
-        Public Property Circle8Angle As String
+        Public ReadOnly Property Circle8Angle As String
             Get
                 Return GetValue("Circle8Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle8Angle", value)
-            End Set
         End Property
 
-        Public Property Circle9Dia As String
+        Public ReadOnly Property Circle9Dia As String
             Get
                 Return GetValue("Circle9Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle9Dia", value)
-            End Set
         End Property
 
-        Public Property Circle9Depth As String
+        Public ReadOnly Property Circle9Depth As String
             Get
                 Return GetValue("Circle9Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle9Depth", value)
-            End Set
         End Property
 
-        Public Property Circle9Angle As String
+        Public ReadOnly Property Circle9Angle As String
             Get
                 Return GetValue("Circle9Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle9Angle", value)
-            End Set
         End Property
 
-        Public Property Circle10Dia As String
+        Public ReadOnly Property Circle10Dia As String
             Get
                 Return GetValue("Circle10Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle10Dia", value)
-            End Set
         End Property
 
-        Public Property Circle10Depth As String
+        Public ReadOnly Property Circle10Depth As String
             Get
                 Return GetValue("Circle10Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle10Depth", value)
-            End Set
         End Property
 
-        Public Property Circle10Angle As String
+        Public ReadOnly Property Circle10Angle As String
             Get
                 Return GetValue("Circle10Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle10Angle", value)
-            End Set
         End Property
 
-        Public Property Circle11Dia As String
+        Public ReadOnly Property Circle11Dia As String
             Get
                 Return GetValue("Circle11Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle11Dia", value)
-            End Set
         End Property
 
-        Public Property Circle11Depth As String
+        Public ReadOnly Property Circle11Depth As String
             Get
                 Return GetValue("Circle11Depth")
             End Get
-            Set(value As String)
-                SetValue("Circle11Depth", value)
-            End Set
         End Property
 
-        Public Property Circle11Angle As String
+        Public ReadOnly Property Circle11Angle As String
             Get
                 Return GetValue("Circle11Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle11Angle", value)
-            End Set
         End Property
 
-        Public Property Circle12Dia As String
+        Public ReadOnly Property Circle12Dia As String
             Get
                 Return GetValue("Circle12Dia")
             End Get
-            Set(value As String)
-                SetValue("Circle12Dia", value)
-            End Set
         End Property
 
         Public Property Circle12Depth As String
@@ -1168,13 +972,10 @@ Namespace VESTReadCavityData985.Extensions.classes
             End Set
         End Property
 
-        Public Property Circle12Angle As String
+        Public ReadOnly Property Circle12Angle As String
             Get
                 Return GetValue("Circle12Angle")
             End Get
-            Set(value As String)
-                SetValue("Circle12Angle", value)
-            End Set
         End Property
 
 #End Region
@@ -1182,90 +983,58 @@ Namespace VESTReadCavityData985.Extensions.classes
 #Region "Properties"
 
         ''' <summary>The cavity's feature.</summary>
-        Public Property swFeature As Feature
+        Public ReadOnly Property swFeature As Feature
             Get
                 Return m_Feature
-            End Get
-            Set(value As Feature)
-                m_Feature = value
-                m_Prepared = False
-            End Set
-        End Property
-
-        ''' <summary>The unit the lengths are shown in.</summary>
-        Public ReadOnly Property LengthUnit As swLengthUnit_e
-            Get
-                Return m_Unit
             End Get
         End Property
 
         ''' <summary>The face letter the cavity counts as on; its own face when none is stored.</summary>
-        Public Property ApparentFaceLocation As String
+        Public ReadOnly Property ApparentFaceLocation As String
             Get
                 Dim s As String = GetValue("ApparentFaceLocation")
                 If s.Trim = "" Then s = FaceLocation
                 Return s
             End Get
-            Set(value As String)
-                SetValue("ApparentFaceLocation", value)
-            End Set
         End Property
 
         ''' <summary>The layout version of the cavity; 2 (the current one) when none is stored.</summary>
-        Public Property CavityVersion As Integer
+        Public ReadOnly Property CavityVersion As Integer
             Get
                 If GetValue("CavityVersion").Trim = "" Then Return 2
                 Return CInt(Math.Floor(ToNumber(GetValue("CavityVersion"))))
             End Get
-            Set(value As Integer)
-                SetValue("CavityVersion", CStr(value))
-            End Set
         End Property
 
-        Public Property IsVirtual As Boolean
+        Public ReadOnly Property IsVirtual As Boolean
             Get
                 Return ToBoolean(GetValue("IsVirtual"), False)
             End Get
-            Set(value As Boolean)
-                SetValue("IsVirtual", CStr(value))
-            End Set
         End Property
 
-        Public Property IsActiveCavity As Boolean
+        Public ReadOnly Property IsActiveCavity As Boolean
             Get
                 Return ToBoolean(GetValue("IsActiveCavity"), True)
             End Get
-            Set(value As Boolean)
-                SetValue("IsActiveCavity", CStr(value))
-            End Set
         End Property
 
-        Public Property IsSunCavity As Boolean
+        Public ReadOnly Property IsSunCavity As Boolean
             Get
                 Return ToBoolean(GetValue("IsSunCavity"), False)
             End Get
-            Set(value As Boolean)
-                SetValue("IsSunCavity", CStr(value))
-            End Set
         End Property
 
-        Public Property IsAdvanceHoleCavity As Boolean
+        Public ReadOnly Property IsAdvanceHoleCavity As Boolean
             Get
                 Return ToBoolean(GetValue("IsAdvanceHoleCavity"), False)
             End Get
-            Set(value As Boolean)
-                SetValue("IsAdvanceHoleCavity", CStr(value))
-            End Set
         End Property
 
         ''' <summary>True for a cavity of a footprint (FootPrintID set), unless stored otherwise.</summary>
-        Public Property IsFootPrint As Boolean
+        Public ReadOnly Property IsFootPrint As Boolean
             Get
                 Return ToBoolean(GetValue("IsFootPrint"), FootPrintID.Trim <> "")
             End Get
-            Set(value As Boolean)
-                SetValue("IsFootPrint", CStr(value))
-            End Set
         End Property
 
         ''' <summary>The library is the full MDTools, not the Lite edition.</summary>
@@ -1832,34 +1601,19 @@ Namespace VESTReadCavityData985.Extensions.classes
                 dicOld(strName) = ToStored(strName, GetValue(strName))
             Next
 
+            ' The registered definition may lack parameters: one named by their number holds them all.
             m_Attribute.Delete(False)
-            m_Attribute = Nothing
-            For nTry As Integer = 0 To 2
-                Dim strDefinition As String = CavityAttributeDefinition
-                If nTry > 0 Then strDefinition &= "_" & Guid.NewGuid().ToString("N").Substring(0, 8)
-                Dim oDef As AttributeDef = m_App.DefineAttribute(strDefinition)
-                If oDef Is Nothing Then Continue For
-                For Each strName As String In lstNames
-                    oDef.AddParameter(strName, swParamType_e.swParamTypeString, 0, 0)
-                Next
-                oDef.Register()
-                Dim oAttribute As SolidWorks.Interop.sldworks.Attribute = oDef.CreateInstance5(oModel, m_Feature, strInstance, 0, swInConfigurationOpts_e.swAllConfiguration)
-                If oAttribute Is Nothing Then Continue For
-                Dim bComplete As Boolean = True
-                For Each strName As String In lstNames
-                    If GetAttributeParameter(oAttribute, strName) Is Nothing Then bComplete = False
-                Next
-                If Not bComplete Then
-                    oAttribute.Delete(False)
-                    Continue For
-                End If
-                For Each kv As KeyValuePair(Of String, String) In dicOld
-                    GetAttributeParameter(oAttribute, kv.Key).SetStringValue2(kv.Value, swInConfigurationOpts_e.swAllConfiguration, "")
-                Next
-                m_Attribute = oAttribute
-                FindCavityAttribute(m_Feature, m_AttributeFeature)
-                Exit For
+            Dim oDef As AttributeDef = m_App.DefineAttribute(CavityAttributeDefinition & "_" & lstNames.Count)
+            For Each strName As String In lstNames
+                oDef.AddParameter(strName, swParamType_e.swParamTypeString, 0, 0)
             Next
+            oDef.Register()
+            m_Attribute = oDef.CreateInstance5(oModel, m_Feature, strInstance, 0, swInConfigurationOpts_e.swAllConfiguration)
+            If m_Attribute Is Nothing Then Exit Sub
+            For Each kv As KeyValuePair(Of String, String) In dicOld
+                GetAttributeParameter(m_Attribute, kv.Key).SetStringValue2(kv.Value, swInConfigurationOpts_e.swAllConfiguration, "")
+            Next
+            FindCavityAttribute(m_Feature, m_AttributeFeature)
         End Sub
 
         ' The cut's dimensions follow the data.
@@ -1963,14 +1717,11 @@ Namespace VESTReadCavityData985.Extensions.classes
 
         ''' <summary>Environment variable that, when set, names the material library folder.</summary>
         Public Const LibraryPathVariable As String = "VEST_MDTOOLS_LIBRARYPATH"
-        ''' <summary>Environment variable that, when set ("MM" or "INCH"), fixes the database unit.</summary>
-        Public Const DatabaseUnitVariable As String = "VEST_MDTOOLS_DATABASEUNIT"
         ''' <summary>Folder of the material library next to this assembly.</summary>
         Public Const LibraryFolderName As String = "Library"
 
         Private m_App As SldWorks
         Private m_Model As ModelDoc2
-        Private m_LibraryPath As String
 
         ' Highlight colour of HighLightCavity and the colours it replaced (by feature).
         Private Shared ReadOnly HighlightColour() As Double = {1.0, 0.5, 0.0, 1.0, 1.0, 0.5, 0.4, 0.0, 0.0}
@@ -1986,36 +1737,14 @@ Namespace VESTReadCavityData985.Extensions.classes
         ''' <summary>
         ''' The folder of the material library: the environment variable VEST_MDTOOLS_LIBRARYPATH
         ''' when set, else the folder "Library" next to this assembly (Libraries.dll), which the
-        ''' build ships. May be set for this object.
+        ''' build ships.
         ''' </summary>
-        Public Property LibraryPath As String
+        Public ReadOnly Property LibraryPath As String
             Get
-                If Not String.IsNullOrEmpty(m_LibraryPath) Then Return m_LibraryPath
                 Dim strPath As String = Environment.GetEnvironmentVariable(LibraryPathVariable)
-                If Not String.IsNullOrEmpty(strPath) AndAlso strPath.Trim <> "" Then Return strPath.Trim
-                ' The assembly's own folder; a test runner may run a shadow copy of it, so its
-                ' original place (CodeBase) comes first.
-                Dim lstDirs As New List(Of String)
-                Dim oAssembly As Reflection.Assembly = GetType(LayoutVariables).Assembly
-                Try
-                    lstDirs.Add(Path.GetDirectoryName(New Uri(oAssembly.CodeBase).LocalPath))
-                Catch ex As Exception
-                End Try
-                Try
-                    lstDirs.Add(Path.GetDirectoryName(oAssembly.Location))
-                Catch ex As Exception
-                End Try
-                lstDirs.Add(AppDomain.CurrentDomain.BaseDirectory)
-                For Each strDir As String In lstDirs
-                    If Not String.IsNullOrEmpty(strDir) AndAlso Directory.Exists(Path.Combine(strDir, LibraryFolderName)) Then
-                        Return Path.Combine(strDir, LibraryFolderName)
-                    End If
-                Next
-                Return Path.Combine(lstDirs(0), LibraryFolderName)
+                If Not String.IsNullOrEmpty(strPath) Then Return strPath
+                Return Path.Combine(Path.GetDirectoryName(GetType(LayoutVariables).Assembly.Location), LibraryFolderName)
             End Get
-            Set(value As String)
-                m_LibraryPath = value
-            End Set
         End Property
 
         ''' <summary>
@@ -2035,19 +1764,10 @@ Namespace VESTReadCavityData985.Extensions.classes
         End Function
 
         ''' <summary>
-        ''' The unit of the material library's numbers, "MM" or "INCH": VEST_MDTOOLS_DATABASEUNIT
-        ''' when set, else the unit of the document (the active one when model is Nothing).
+        ''' The unit of the material library's numbers, "MM" or "INCH": the unit of the document
+        ''' (the active one when model is Nothing).
         ''' </summary>
         Public Function GetDatabaseUnit(ByVal swApp As SldWorks, ByVal model As ModelDoc2, Optional ByVal Flag As Boolean = False) As String
-            Dim strUnit As String = Environment.GetEnvironmentVariable(DatabaseUnitVariable)
-            If Not String.IsNullOrEmpty(strUnit) Then
-                Select Case strUnit.Trim.ToUpperInvariant
-                    Case "INCH", "IN", "INCHES"
-                        Return "INCH"
-                    Case "MM"
-                        Return "MM"
-                End Select
-            End If
             If getMDToolsUnitOfMeasurement(swApp, model, True) = swLengthUnit_e.swINCHES Then Return "INCH"
             Return "MM"
         End Function
@@ -2081,8 +1801,7 @@ Namespace VESTReadCavityData985.Extensions.classes
 
         ''' <summary>
         ''' The block's length, width and height in the document's unit (from the dimensions the
-        ''' block attribute names; from the block's faces when it names none) and its machining
-        ''' allowances as stored in the block attribute.
+        ''' block attribute names) and its machining allowances as stored in the block attribute.
         ''' </summary>
         Public Sub GetManifoldSize(ByVal swApp As SldWorks, ByVal model As ModelDoc2, ByRef L As Double, ByRef W As Double, ByRef H As Double,
                                    ByRef MAL As Double, ByRef MAW As Double, ByRef MAH As Double)
@@ -2091,21 +1810,9 @@ Namespace VESTReadCavityData985.Extensions.classes
             Dim dFactor As Double = MetresPerUnit(getMDToolsUnitOfMeasurement(swApp, oModel, True))
 
             Dim oAttribute As SolidWorks.Interop.sldworks.Attribute = GetBlockAttribute(oModel)
-            Dim dL, dW, dH As Double
-            Dim bL As Boolean = BlockDimension(oModel, oAttribute, "BlockLength", dL)
-            Dim bW As Boolean = BlockDimension(oModel, oAttribute, "BlockWidth", dW)
-            Dim bH As Boolean = BlockDimension(oModel, oAttribute, "BlockHeight", dH)
-            If Not (bL AndAlso bW AndAlso bH) Then
-                Dim box() As Double = BlockBox(oModel)
-                If box IsNot Nothing Then
-                    If Not bL Then dL = box(3) - box(0)
-                    If Not bH Then dH = box(4) - box(1)
-                    If Not bW Then dW = box(5) - box(2)
-                End If
-            End If
-            L = Math.Round(dL / dFactor, 10)
-            W = Math.Round(dW / dFactor, 10)
-            H = Math.Round(dH / dFactor, 10)
+            L = Math.Round(BlockDimension(oModel, oAttribute, "BlockLength") / dFactor, 10)
+            W = Math.Round(BlockDimension(oModel, oAttribute, "BlockWidth") / dFactor, 10)
+            H = Math.Round(BlockDimension(oModel, oAttribute, "BlockHeight") / dFactor, 10)
 
             If oAttribute IsNot Nothing Then
                 MAL = AllowanceValue(oAttribute, "MachiningAllowanceLength")
@@ -2130,10 +1837,10 @@ Namespace VESTReadCavityData985.Extensions.classes
         End Function
 
         ' A block dimension named in the attribute, in metres. The stored name ends with the title
-        ' of the part it was made in; the current title is put in its place.
-        Private Shared Function BlockDimension(ByVal oModel As ModelDoc2, ByVal oAttribute As SolidWorks.Interop.sldworks.Attribute, ByVal strParameter As String, ByRef dValue As Double) As Boolean
+        ' of the part it was made in; the current title is put in its place. 0 when it names none.
+        Private Shared Function BlockDimension(ByVal oModel As ModelDoc2, ByVal oAttribute As SolidWorks.Interop.sldworks.Attribute, ByVal strParameter As String) As Double
             Dim strName As String = GetAttributeText(oAttribute, strParameter).Trim
-            If strName = "" Then Return False
+            If strName = "" Then Return 0
             Dim lstNames As New List(Of String) From {strName}
             Dim parts() As String = strName.Split("@"c)
             If parts.Length > 2 Then
@@ -2151,9 +1858,10 @@ Namespace VESTReadCavityData985.Extensions.classes
                     oDim = TryCast(oModel.Parameter(strTry), Dimension)
                 Catch ex As Exception
                 End Try
-                If TryGetDimensionValue(oDim, dValue) Then Return True
+                Dim dValue As Double
+                If TryGetDimensionValue(oDim, dValue) Then Return dValue
             Next
-            Return False
+            Return 0
         End Function
 
         Private Shared Function AllowanceValue(ByVal oAttribute As SolidWorks.Interop.sldworks.Attribute, ByVal strName As String) As Double
@@ -2169,40 +1877,6 @@ Namespace VESTReadCavityData985.Extensions.classes
             Catch ex As Exception
                 Return 0
             End Try
-        End Function
-
-        ' The box (xmin, ymin, zmin, xmax, ymax, zmax, metres) of the faces of the part's features
-        ' that are no cavities.
-        Private Shared Function BlockBox(ByVal oModel As ModelDoc2) As Double()
-            Dim box() As Double = Nothing
-            For Each oFeat As Feature In PartFeatures(oModel)
-                Dim oAttFeat As Feature = Nothing
-                If FindCavityAttribute(oFeat, oAttFeat) IsNot Nothing Then Continue For
-                Dim vFaces As Object = Nothing
-                Try
-                    vFaces = oFeat.GetFaces()
-                Catch ex As Exception
-                End Try
-                For Each o As Object In ToObjects(vFaces)
-                    Dim oFace As Face2 = TryCast(o, Face2)
-                    If oFace Is Nothing Then Continue For
-                    Dim b() As Double = Nothing
-                    Try
-                        b = ToDoubles(oFace.GetBox())
-                    Catch ex As Exception
-                    End Try
-                    If b Is Nothing OrElse b.Length < 6 Then Continue For
-                    If box Is Nothing Then
-                        box = New Double() {b(0), b(1), b(2), b(3), b(4), b(5)}
-                    Else
-                        For i As Integer = 0 To 2
-                            box(i) = Math.Min(box(i), Math.Min(b(i), b(i + 3)))
-                            box(i + 3) = Math.Max(box(i + 3), Math.Max(b(i), b(i + 3)))
-                        Next
-                    End If
-                Next
-            Next
-            Return box
         End Function
 
 #End Region
@@ -2379,7 +2053,6 @@ Namespace VESTReadCavityData985.Extensions.classes
         ''' </summary>
         Public Sub HighLightCavity(ByVal swApp As SldWorks, ByVal feat As Feature, ByVal highlight As Boolean)
             If feat Is Nothing Then Exit Sub
-            Dim oModel As ModelDoc2 = ResolveModel(If(swApp, m_App), m_Model)
             SyncLock m_SavedColours
                 If highlight Then
                     If Not m_SavedColours.ContainsKey(feat) Then
@@ -2416,10 +2089,6 @@ Namespace VESTReadCavityData985.Extensions.classes
                     End If
                 End If
             End SyncLock
-            Try
-                If oModel IsNot Nothing Then CObj(oModel).GraphicsRedraw2()
-            Catch ex As Exception
-            End Try
         End Sub
 
 #End Region

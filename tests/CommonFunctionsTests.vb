@@ -43,6 +43,13 @@ Public Class CommonFunctionsTests
         Return att
     End Function
 
+    ' Values written to an attribute's parameters as the add-in stores them.
+    Private Shared Sub SetParameters(ByVal doc As ModelDoc2, ByVal attribute As String, ByVal ParamArray nameValue() As String)
+        For i As Integer = 0 To nameValue.Length - 1 Step 2
+            CType(doc.FeatureByName(attribute), SolidWorks.Interop.sldworks.Attribute).GetParameter(nameValue(i)).SetStringValue2(nameValue(i + 1), swInConfigurationOpts_e.swAllConfiguration, "")
+        Next
+    End Sub
+
     Private Shared Function Cavity(ByVal app As SldWorks, ByVal doc As ModelDoc2, ByVal name As String) As CavityData
         Dim c As New CavityData(app, doc.FeatureByName(name), doc, swLengthUnit_e.swMM)
         Assert.True(c.PrepareCavityForRead())
@@ -152,7 +159,7 @@ Public Class CommonFunctionsTests
         Dim doc As ModelDoc2 = Block(app)
         ' RevCut1's port 1 (20 l/min) has a diameter of its own: no velocity is worked out.
         Assert.Equal(0.0, CommonFunctions.Velocity(Cavity(app, doc, "RevCut1"), 1, swLengthUnit_e.swMM, False))
-        CType(doc.FeatureByName("CavityAttribute-RevCut1"), SolidWorks.Interop.sldworks.Attribute).GetParameter("Port1Diameter").SetStringValue2("0", swInConfigurationOpts_e.swAllConfiguration, "")
+        SetParameters(doc, "CavityAttribute-RevCut1", "Port1Diameter", "0")
         Dim port As CavityData = Cavity(app, doc, "RevCut1")
         ' Through its 5 mm drill: 20 l/min / (pi * 2.5^2 mm^2) = 16.977 m/s, and back to 5 mm.
         Dim v As Double = CommonFunctions.Velocity(port, 1, swLengthUnit_e.swMM, False)
@@ -196,8 +203,7 @@ Public Class CommonFunctionsTests
         Assert.Equal(20.0, flow)
         Assert.Equal("P", flowType)
         ' An orifice placed in RevCut1 takes its bottom port's net.
-        bh.Free1 = port.CavityID
-        bh.Update(False)
+        SetParameters(doc, "CavityAttribute-RevCut2", "Free1", port.CavityID)
         Dim netFlow As String = "", netName As String = ""
         flowType = ""
         CommonFunctions.GetOrificeParentCavBottomPortInfo(app, doc, Cavity(app, doc, "RevCut2"), netFlow, flowType, netName)
@@ -295,9 +301,8 @@ Public Class CommonFunctionsTests
         Dim app As New SldWorks()
         Dim doc As ModelDoc2 = Block(app)
         ' The slot Cut-Extrude1: 10 mm wide end circles, 6 mm deep (its cut's D1), width 12.5 kept in Circle0Angle.
+        SetParameters(doc, "CavityAttribute-Cut1", "Circle0Angle", "12.5")
         Dim slot As CavityData = Cavity(app, doc, "Cut-Extrude1")
-        slot.Circle0Angle = "12.5"
-        slot.Update(False)
         Assert.Equal("W12.50", CommonFunctions.GetSlotDimValues(doc, "w&$width", slot, False, False, False, 1, 2, "####0.00"))
         Assert.Equal("10", CommonFunctions.GetSlotDimValues(doc, "$DIA", slot, True, False, False, 0, 1))
         Assert.Equal("6.00", CommonFunctions.GetSlotDimValues(doc, "$STEP0", slot, False, True, False, 1, 2, "####0.00"))
@@ -307,13 +312,8 @@ Public Class CommonFunctionsTests
         Assert.Equal("", CommonFunctions.GetSlotDimValues(doc, " ", slot, False, False, False, 1, 2))
 
         ' RevCut2 made an undercut 2 mm down and 1.5 mm high in RevCut1, whose top step is 4 mm deep.
+        SetParameters(doc, "CavityAttribute-RevCut2", "CavityType", "UNDERCUT", "Circle0Depth", "0.002", "Circle0Angle", "1.5", "Free1", Cavity(app, doc, "RevCut1").CavityID)
         Dim uc As CavityData = Cavity(app, doc, "RevCut2")
-        uc.CavityType = "UNDERCUT"
-        uc.Circle0Depth = "2"
-        uc.Circle0Angle = "1.5"
-        uc.Free1 = Cavity(app, doc, "RevCut1").CavityID
-        uc.Update(False)
-        uc = Cavity(app, doc, "RevCut2")
         Assert.Equal("7.50", CommonFunctions.GetUnderCutDimValues(app, doc, "$DEPTH", uc, False, True, False, 1, 2, swLengthUnit_e.swMM, "####0.00"))
         Assert.Equal("H1.50", CommonFunctions.GetUnderCutDimValues(app, doc, "H&$HEIGHT", uc, False, False, False, 1, 2, swLengthUnit_e.swMM, "####0.00"))
         Assert.Equal("6.00 X 7.50", CommonFunctions.GetUnderCutDimValues(app, doc, "$DIA X $DEPTH", uc, True, False, True, 1, 2, swLengthUnit_e.swMM, "####0.00"))
