@@ -49,8 +49,6 @@ Namespace VESTDatabaseutility985
         Private ReadOnly strFile As String
         Private ReadOnly strUnit As String
         Private oData As DataSet
-        Private dLoadedTime As DateTime
-        Private bChanged As Boolean
 
         ''' <summary>
         ''' Opens the library in the folder LibraryPath (or the file, when LibraryPath names an
@@ -196,7 +194,6 @@ Namespace VESTDatabaseutility985
         Public Sub CloseConn()
             If oData IsNot Nothing Then oData.Dispose()
             oData = Nothing
-            bChanged = False
         End Sub
 
 #End Region
@@ -217,7 +214,6 @@ Namespace VESTDatabaseutility985
             oRow("Type") = strType
             oRow("AllowanceFromLibrary") = AllowanceFromLibrary
             Materials.Rows.Add(oRow)
-            bChanged = True
             Return True
         End Function
 
@@ -231,7 +227,6 @@ Namespace VESTDatabaseutility985
             Next
             oRow.Delete()
             Data.AcceptChanges()
-            bChanged = True
             Return True
         End Function
 
@@ -259,7 +254,6 @@ Namespace VESTDatabaseutility985
             oRow("Allowance1") = Allowance1
             oRow("Allowance2") = Allowance2
             XSections.Rows.Add(oRow)
-            bChanged = True
             Return True
         End Function
 
@@ -269,19 +263,13 @@ Namespace VESTDatabaseutility985
             If oRow Is Nothing Then Return False
             oRow.Delete()
             Data.AcceptChanges()
-            bChanged = True
             Return True
         End Function
 
         ''' <summary>Writes the library to its file.</summary>
         Public Sub Save()
-            Dim strTemp As String = strFile & ".tmp"
             Data.AcceptChanges()
-            Data.WriteXml(strTemp, XmlWriteMode.IgnoreSchema)
-            If File.Exists(strFile) Then File.Delete(strFile)
-            File.Move(strTemp, strFile)
-            dLoadedTime = File.GetLastWriteTimeUtc(strFile)
-            bChanged = False
+            Data.WriteXml(strFile, XmlWriteMode.IgnoreSchema)
         End Sub
 
 #End Region
@@ -345,46 +333,14 @@ Namespace VESTDatabaseutility985
         End Function
 
         Private Sub Load()
-            Dim oSet As DataSet = CreateSchema()
-            oSet.ReadXml(strFile, XmlReadMode.IgnoreSchema)
-            ' Rows that the file leaves incomplete are dropped rather than failing later.
-            For Each oRow As DataRow In oSet.Tables(MaterialTable).Rows.Cast(Of DataRow).ToList
-                If IsDBNull(oRow("Name")) OrElse CStr(oRow("Name")).Trim = "" Then
-                    oRow.Delete()
-                Else
-                    Dim strType As String = NormaliseType(If(IsDBNull(oRow("Type")), "", CStr(oRow("Type"))))
-                    oRow("Type") = If(strType = "", MaterialTypeBar, strType)
-                    If IsDBNull(oRow("AllowanceFromLibrary")) Then oRow("AllowanceFromLibrary") = True
-                End If
-            Next
-            For Each oRow As DataRow In oSet.Tables(XSectionTable).Rows.Cast(Of DataRow).ToList
-                If IsDBNull(oRow("Material")) OrElse IsDBNull(oRow("Side1")) Then
-                    oRow.Delete()
-                Else
-                    oRow("Unit") = If(IsDBNull(oRow("Unit")), UnitMM, NormaliseUnit(CStr(oRow("Unit"))))
-                    For Each strColumn As String In New String() {"Side2", "Allowance1", "Allowance2"}
-                        If IsDBNull(oRow(strColumn)) Then oRow(strColumn) = 0.0
-                    Next
-                End If
-            Next
-            oSet.AcceptChanges()
-            If oData IsNot Nothing Then oData.Dispose()
-            oData = oSet
-            dLoadedTime = File.GetLastWriteTimeUtc(strFile)
-            bChanged = False
+            oData = CreateSchema()
+            oData.ReadXml(strFile, XmlReadMode.IgnoreSchema)
         End Sub
 
-        ''' <summary>
-        ''' The library's data, read again when the file was saved by another library object
-        ''' since (an editing dialog) and this one holds no unsaved change.
-        ''' </summary>
+        ''' <summary>The library's data, read from the file when none is held.</summary>
         Private ReadOnly Property Data() As DataSet
             Get
-                If oData Is Nothing Then
-                    Load()
-                ElseIf Not bChanged AndAlso File.Exists(strFile) AndAlso File.GetLastWriteTimeUtc(strFile) <> dLoadedTime Then
-                    Load()
-                End If
+                If oData Is Nothing Then Load()
                 Return oData
             End Get
         End Property

@@ -281,8 +281,8 @@ Public Class FMaterialSize
     End Sub
 
     ''' <summary>
-    ''' Releases the library and fills the calling form's material and size lists again from the
-    ''' library, keeping the material and size that were selected where they still exist.
+    ''' Releases the library; the calling form's library reads the file again and fills its material
+    ''' and size lists, keeping the material and size that were selected where they still exist.
     ''' </summary>
     Private Sub FMaterialSize_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         If oLibrary IsNot Nothing Then
@@ -294,12 +294,14 @@ Public Class FMaterialSize
                 Dim strMaterial As String = Trim(oResizeForm.ComboMaterialName.Text)
                 Dim strSize As String = Trim(oResizeForm.ComboMaterialSize.Text)
                 Dim frm As FManifoldResize = oResizeForm
+                frm.oMaterialLib.CloseConn()
                 MManifoldResize.PopulateMaterialNameList(frm)
                 RestoreSelection(oResizeForm.ComboMaterialName, oResizeForm.ComboMaterialSize, strMaterial, strSize)
             End If
             If oBlockForm IsNot Nothing AndAlso oBlockForm.oMaterialLib IsNot Nothing Then
                 Dim strMaterial As String = Trim(oBlockForm.ComboMaterialName.Text)
                 Dim strSize As String = Trim(oBlockForm.ComboMaterialSize.Text)
+                oBlockForm.oMaterialLib.CloseConn()
                 oBlockForm.PopulateMaterialNameList()
                 RestoreSelection(oBlockForm.ComboMaterialName, oBlockForm.ComboMaterialSize, strMaterial, strSize)
             End If
