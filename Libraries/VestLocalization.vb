@@ -18,17 +18,13 @@ Imports System.Xml
 Namespace VestLocalization
 
     ''' <summary>
-    ''' Reads and writes the shipped strings file. The file is read once and kept until it changes
-    ''' on disk, because the tools create a ResManager in many places.
+    ''' Reads and writes the shipped strings file.
     ''' </summary>
     Friend NotInheritable Class StringsFile
 
         Public Const ToolTipSuffix As String = ".ToolTip"
 
         Private Shared ReadOnly oLock As New Object
-        Private Shared oCache As Dictionary(Of String, String)
-        Private Shared dCacheTime As DateTime = DateTime.MinValue
-        Private Shared strCachePath As String = ""
 
         Private Sub New()
         End Sub
@@ -43,20 +39,7 @@ Namespace VestLocalization
 
         ''' <summary>The file's entries (key → text); empty when the file is missing.</summary>
         Public Shared Function Entries() As Dictionary(Of String, String)
-            SyncLock oLock
-                Dim strPath As String = FilePath
-                Dim dTime As DateTime = DateTime.MinValue
-                If File.Exists(strPath) Then dTime = File.GetLastWriteTimeUtc(strPath)
-                If oCache Is Nothing OrElse strPath <> strCachePath OrElse dTime <> dCacheTime Then
-                    oCache = Load(strPath)
-                    strCachePath = strPath
-                    dCacheTime = dTime
-                End If
-                Return oCache
-            End SyncLock
-        End Function
-
-        Private Shared Function Load(ByVal strPath As String) As Dictionary(Of String, String)
+            Dim strPath As String = FilePath
             Dim oResult As New Dictionary(Of String, String)(StringComparer.Ordinal)
             If Not File.Exists(strPath) Then
                 Debug.WriteLine("VestLocalization: strings file not found: " & strPath)
@@ -107,10 +90,7 @@ Namespace VestLocalization
                     oKnown.Add(oPair.Key)
                     nAdded += 1
                 Next
-                If nAdded > 0 Then
-                    oDoc.Save(strPath)
-                    oCache = Nothing
-                End If
+                If nAdded > 0 Then oDoc.Save(strPath)
                 Return nAdded
             End SyncLock
         End Function
