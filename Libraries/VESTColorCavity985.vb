@@ -39,29 +39,22 @@ Namespace VESTColorCavity985
         End Sub
 
         ''' <summary>
-        ''' Colours the cavity Feature. ColorValue: "" for the colour of the cavity's type, or a
-        ''' colour "R,G,B" (0-255). Cavity: the feature's CavityData when the caller has read it
-        ''' (Nothing: read here). ConfigNames: the configurations to colour when AllConfigurations
-        ''' is False (Nothing: the active one).
+        ''' Colours the cavity Feature in every configuration with the colour of its cavity type.
+        ''' Every caller passes ColorValue "", Cavity Nothing, ConfigNames Nothing and
+        ''' AllConfigurations True.
         ''' </summary>
         Public Sub ColorCavityWithCavityObject(ByVal Feature As Feature, ByVal ColorValue As String, ByVal Cavity As Object, ByVal ConfigNames As Object, ByVal AllConfigurations As Boolean)
             If Feature Is Nothing Then Exit Sub
-            Dim oColor As Color
-            If Not TryParseColor(ColorValue, oColor) Then oColor = ColorOfType(CavityTypeOf(Feature, Cavity))
-
+            Dim oColor As Color = ColorOfType(CavityTypeOf(Feature))
             Dim dValues() As Double = {oColor.R / 255.0, oColor.G / 255.0, oColor.B / 255.0, 1.0, 1.0, 0.5, 0.4, 0.0, 0.0}
-            Dim nConfig As Integer = If(AllConfigurations, swInConfigurationOpts_e.swAllConfiguration, swInConfigurationOpts_e.swThisConfiguration)
-            Feature.SetMaterialPropertyValues2(dValues, nConfig, If(AllConfigurations, Nothing, ConfigNames))
+            Feature.SetMaterialPropertyValues2(dValues, swInConfigurationOpts_e.swAllConfiguration, Nothing)
         End Sub
 
         ''' <summary>The cavity type of the feature ("" when it is no cavity).</summary>
-        Private Function CavityTypeOf(ByVal Feature As Feature, ByVal Cavity As Object) As String
+        Private Function CavityTypeOf(ByVal Feature As Feature) As String
             Try
-                Dim oCavity As CavityData = TryCast(Cavity, CavityData)
-                If oCavity Is Nothing Then
-                    oCavity = New CavityData(swApp, Feature, swModel, LengthUnit)
-                    If Not oCavity.PrepareCavityForRead() Then Return ""
-                End If
+                Dim oCavity As New CavityData(swApp, Feature, swModel, LengthUnit)
+                If Not oCavity.PrepareCavityForRead() Then Return ""
                 Return Trim(oCavity.CavityType)
             Catch ex As Exception
                 Return ""
@@ -72,19 +65,6 @@ Namespace VESTColorCavity985
             Dim oColor As Color
             If strType IsNot Nothing AndAlso TypeColors.TryGetValue(strType, oColor) Then Return oColor
             Return DefaultColor
-        End Function
-
-        ''' <summary>Reads "R,G,B" (0-255 each).</summary>
-        Private Shared Function TryParseColor(ByVal strValue As String, ByRef oColor As Color) As Boolean
-            If strValue Is Nothing Then Return False
-            Dim strParts() As String = strValue.Split(","c)
-            If strParts.Length <> 3 Then Return False
-            Dim n(2) As Integer
-            For i As Integer = 0 To 2
-                If Not Integer.TryParse(strParts(i).Trim, n(i)) OrElse n(i) < 0 OrElse n(i) > 255 Then Return False
-            Next
-            oColor = Color.FromArgb(n(0), n(1), n(2))
-            Return True
         End Function
 
     End Class
