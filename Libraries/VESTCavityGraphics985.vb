@@ -158,41 +158,30 @@ Namespace VESTCavityGraphics985
         End Property
 
         ''' <summary>
-        ''' Sets the frame on a planar face. NearPoint (a MathPoint or three numbers, Nothing for
-        ''' the model origin) chooses the corner. With AtCorner False the origin is NearPoint
-        ''' projected onto the face (the face's middle without one) and only the axes come from
-        ''' the corner. A face with no straight edges gets axes perpendicular to its normal.
+        ''' Sets the frame on a planar face at its corner nearest NearPoint (a MathPoint or three
+        ''' numbers, Nothing for the model origin), with the corner's edges as axes. A face with no
+        ''' straight-edged corner gets a point of its plane as origin and axes perpendicular to its
+        ''' normal. Every caller passes AtCorner True.
         ''' </summary>
         Public Sub GetCoordinateSystemFromFace(ByVal Face As Face2, ByVal NearPoint As Object, ByVal AtCorner As Boolean)
             If Face Is Nothing Then Exit Sub
             Dim n As Double() = Vec.Unit(Vec.Of3(Face.Normal))
             If Vec.Length(n) = 0 Then Exit Sub
-            Dim oNear As Double() = PointOf(NearPoint)
-            Dim oPlanePoint As Double() = PlanePoint(Face)
-
             Dim oCorner As Double() = Nothing, x As Double() = Nothing, y As Double() = Nothing
-            FindCorner(Face, n, If(oNear, New Double() {0, 0, 0}), oCorner, x, y)
+            FindCorner(Face, n, If(PointOf(NearPoint), New Double() {0, 0, 0}), oCorner, x, y)
             If oCorner Is Nothing Then
+                oCorner = PlanePoint(Face)
                 x = Vec.Perpendicular(n)
                 y = Vec.Cross(n, x)
             End If
-
-            Dim o As Double()
-            If AtCorner AndAlso oCorner IsNot Nothing Then
-                o = oCorner
-            ElseIf oNear IsNot Nothing Then
-                o = Vec.Sub(oNear, Vec.Mul(n, Vec.Dot(Vec.Sub(oNear, oPlanePoint), n)))
-            Else
-                o = FaceMiddle(Face, n, oPlanePoint)
-            End If
-            SetFrame(o, x, y, n)
+            SetFrame(oCorner, x, y, n)
         End Sub
 
         ''' <summary>
         ''' Sets the frame on the block face of a side letter (A-F). With NearPoint the face of
         ''' that side whose plane passes nearest the point is taken, else the outermost one (the
         ''' block's own face rather than the floor of a cut); the frame is then set as by
-        ''' GetCoordinateSystemFromFace with its corner.
+        ''' GetCoordinateSystemFromFace.
         ''' </summary>
         Public Sub GetCoordinateSystemFromFaceName(ByVal FaceName As String, ByVal NearPoint As Object)
             Dim oNear As Double() = PointOf(NearPoint)
@@ -320,13 +309,6 @@ Namespace VESTCavityGraphics985
                 Dim oBox As Object = Face.GetBox
                 Return Vec.Mul(Vec.Add(Vec.Part(oBox, 0), Vec.Part(oBox, 3)), 0.5)
             End Try
-        End Function
-
-        ''' <summary>The middle of the face's box, on its plane.</summary>
-        Private Shared Function FaceMiddle(ByVal Face As Face2, ByVal n As Double(), ByVal oPlanePoint As Double()) As Double()
-            Dim oBox As Object = Face.GetBox
-            Dim m As Double() = Vec.Mul(Vec.Add(Vec.Part(oBox, 0), Vec.Part(oBox, 3)), 0.5)
-            Return Vec.Sub(m, Vec.Mul(n, Vec.Dot(Vec.Sub(m, oPlanePoint), n)))
         End Function
 
         ''' <summary>
