@@ -437,7 +437,7 @@ namespace SolidWorks.Interop.sldworks
         public bool Select4(bool Append, SelectData Data)
         {
             if (Owner == null || Owner.Doc == null) return false;
-            return Owner.Doc.SelMgr.Add(this, Append, Data == null ? 0 : Data.Mark, null);
+            return Owner.Doc.SelMgr.Add(this, Append, 0, null);
         }
 
         internal double[] ModelPoint() { return Owner.ToModel(PX, PY); }
@@ -485,7 +485,7 @@ namespace SolidWorks.Interop.sldworks
         public bool Select4(bool Append, SelectData Data)
         {
             if (Owner == null || Owner.Doc == null) return false;
-            return Owner.Doc.SelMgr.Add(this, Append, Data == null ? 0 : Data.Mark, null);
+            return Owner.Doc.SelMgr.Add(this, Append, 0, null);
         }
 
         public string Text
@@ -598,7 +598,7 @@ namespace SolidWorks.Interop.sldworks
         public bool Select3(bool AppendFlag, SelectData Data)
         {
             if (Doc == null) return false;
-            return Doc.SelMgr.Add(Owner ?? this, AppendFlag, Data == null ? 0 : Data.Mark, null);
+            return Doc.SelMgr.Add(Owner ?? this, AppendFlag, 0, null);
         }
     }
 

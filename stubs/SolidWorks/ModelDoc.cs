@@ -735,7 +735,6 @@ namespace SolidWorks.Interop.sldworks
 
     public class SelectData
     {
-        public int Mark { get; set; }
     }
 
     // The selection: 1-based indices as in the API.

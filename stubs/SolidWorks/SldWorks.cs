@@ -2,8 +2,8 @@
 // SldWorks: the application. Host-side entry points (not in the real API, for the example and
 // the tests): New SldWorks(), NewPart() (a part titled "Part1", "Part2", ... that becomes the
 // active document), OpenDoc(FileName, Type) (reads the stand-in's XML part format, see PartXml.cs),
-// Visible (True shows the graphics window, the Frame; see Frame.cs), AddIns (objects that
-// GetAddInObject answers by name; empty, so the maker's other add-ins answer Nothing).
+// Visible (True shows the graphics window, the Frame; see Frame.cs). No other add-in is loaded:
+// GetAddInObject answers Nothing.
 // Selection filters: SetSelectionFilter(s) switch types on or off, SetApplySelectionFilter turns
 // filtering on; they only restrict the user's picks (Frame.Pick), not selections made by code.
 using System;
@@ -16,7 +16,6 @@ namespace SolidWorks.Interop.sldworks
     {
         internal ModelDoc2 Active;
         internal Dictionary<int, bool> Toggles = new Dictionary<int, bool>();
-        internal Dictionary<int, int> IntegerPrefs = new Dictionary<int, int>();
         internal HashSet<int> Filters = new HashSet<int>();
         internal bool ApplyFilter;
         internal Dictionary<string, AttributeDef> AttributeDefs = new Dictionary<string, AttributeDef>();
@@ -32,8 +31,6 @@ namespace SolidWorks.Interop.sldworks
         }
 
         // ---- host-side entry points ----
-
-        public Dictionary<string, object> AddIns { get; } = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
 
         public object NewPart()
         {
@@ -146,11 +143,8 @@ namespace SolidWorks.Interop.sldworks
 
         public void SetUserPreferenceToggle(int UserPreferenceValue, bool OnFlag) { Toggles[UserPreferenceValue] = OnFlag; }
 
-        public int GetUserPreferenceIntegerValue(int UserPreferenceValue)
-        {
-            int v;
-            return IntegerPrefs.TryGetValue(UserPreferenceValue, out v) ? v : 0;
-        }
+        // The application's integer settings are all 0 (the stand-in keeps none).
+        public int GetUserPreferenceIntegerValue(int UserPreferenceValue) { return 0; }
 
         public void AllowFailedFeatureCreation(bool YesNo) { }
 
@@ -163,10 +157,6 @@ namespace SolidWorks.Interop.sldworks
             return new AttributeDef { App = this, DefName = Name ?? "" };
         }
 
-        public object GetAddInObject(string Clsid)
-        {
-            object o;
-            return Clsid != null && AddIns.TryGetValue(Clsid, out o) ? o : null;
-        }
+        public object GetAddInObject(string Clsid) { return null; }
     }
 }
