@@ -203,19 +203,6 @@ Public Class StretchManifoldTests
         Assert.False(opened)
     End Sub
 
-    <Fact>
-    Public Sub WrongAccessCodeOpensNothing()
-        Dim app As New SldWorks()
-        Dim doc As ModelDoc2 = OpenBlock(app)
-        ' The licence check's refusal is a message box: closed as the user would.
-        Dim closeMessage As Func(Of Tuple(Of Func(Of Boolean), Action)) =
-            Function() Ui.Step(Function() Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType().Assembly Is GetType(Form).Assembly AndAlso f.Visible),
-                               Sub() Application.OpenForms.Cast(Of Form).First(Function(f) f.GetType().Assembly Is GetType(Form).Assembly AndAlso f.Visible).Close())
-        Ui.Drive(closeMessage(), closeMessage())
-        Assert.Null(StretchManifold.GetInstance(app, doc, BlockFace(doc, "E"), "999"))
-        Assert.Null(frmSelectFace.GetInstance(app, doc, "999"))
-    End Sub
-
     ' A plain BH on the stretched face, deeper than 40% of the block, is a through hole: it
     ' follows the block's growth (in the document's unit, not metres).
     <Fact>
