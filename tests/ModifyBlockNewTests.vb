@@ -360,7 +360,13 @@ Public Class ModifyBlockNewTests
     Public Sub AllowanceTakenFromTheDialogSetsTheNetSize()
         Dim app As New SldWorks()
         Dim doc As ModelDoc2 = app.OpenDoc(BlockFile, swDocumentTypes_e.swDocPART)
-        RunTool(app, doc, Ui.Step(AddressOf Shown, Sub() Click("btnMachinngAllowance")),
+        ' The dialog runs its own loop, in which the next step types into it: OK waits until the
+        ' tool has taken the allowances, after the dialog's loop has returned.
+        Dim taken As Boolean = False
+        RunTool(app, doc, Ui.Step(AddressOf Shown, Sub()
+                                                      Click("btnMachinngAllowance")
+                                                      taken = True
+                                                  End Sub),
                 Ui.Step(Function() Ui.OpenForm("FMachiningAllowance") IsNot Nothing, Sub()
                                                                                         Dim allowance As Form = Ui.OpenForm("FMachiningAllowance")
                                                                                         Ui.Ctl(Of TextBox)(allowance, "txtMALength").Text = "5"
@@ -368,7 +374,7 @@ Public Class ModifyBlockNewTests
                                                                                         Ui.Ctl(Of TextBox)(allowance, "txtMAHeight").Text = "1"
                                                                                         Ui.Ctl(Of Button)(allowance, "btnOK").PerformClick()
                                                                                     End Sub),
-                Ui.Step(Function() Ui.OpenForm("FMachiningAllowance") Is Nothing, Sub() Click("btnOK")))
+                Ui.Step(Function() taken, Sub() Click("btnOK")))
         Assert.Equal(0.097, DimValue(doc, "D1@Sketch1"), 6)
         Assert.Equal(0.05, DimValue(doc, "D1@Boss-Extrude1"), 6)
         Assert.Equal("5", Param(doc, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", "MachiningAllowanceLength"))

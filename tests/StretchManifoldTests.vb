@@ -178,14 +178,20 @@ Public Class StretchManifoldTests
         ' A cavity's flat floor faces side A, but is no block face: the pick is ignored.
         Dim floor As Face2 = CType(doc.FeatureByName("RevCut1").GetFaces(), Object())(1)
         Dim waited As Boolean = False
+        ' The stretch dialog's Load runs the message loop while the pick opens it: the drag waits
+        ' until the pick, and so the Load, has returned.
+        Dim loaded As Boolean = False
         frmSelectFace.SetResourceManager(New VestLocalization.ResManager())
         frmSelectFace.GetInstance(app, doc, "1000").Show()
         RunUntilClosed(Ui.Step(Function() Ui.OpenForm("frmSelectFace") IsNot Nothing, Sub()
                                                                                          app.Frame().Pick(floor)
                                                                                          waited = Dialog() Is Nothing AndAlso Ui.OpenForm("frmSelectFace") IsNot Nothing
                                                                                      End Sub),
-                       Ui.Step(Function() waited, Sub() app.Frame().Pick(BlockFace(doc, "E"))),
-                       Ui.Step(Function() Dialog() IsNot Nothing, Sub() app.Frame().Drag(0.021)),
+                       Ui.Step(Function() waited, Sub()
+                                                      app.Frame().Pick(BlockFace(doc, "E"))
+                                                      loaded = True
+                                                  End Sub),
+                       Ui.Step(Function() loaded AndAlso Dialog() IsNot Nothing, Sub() app.Frame().Drag(0.021)),
                        Ui.Step(Function() True, Click("btnOK")))
         Assert.True(waited)
         Dim part As XElement = Saved(doc)
