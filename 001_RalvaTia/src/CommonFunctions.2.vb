@@ -72,7 +72,7 @@ Partial Public Module CommonFunctions
         ' When SW Main window is maximized then the form would be placed at 100, 0 coordinate
         'If SW Main window is restored down or no model window is opened then the form would be placed at 0, 0 coordinate
         'Exception: When in Main window properyty area is shown then Form would be shown 10 pixels left to left of property area 
-        If Not (FormObj Is Nothing) And Not (SWAppObj Is Nothing) Then
+        If Not (FormObj Is Nothing) AndAlso Not (SWAppObj Is Nothing) AndAlso Not (SWAppObj.ActiveDoc Is Nothing) Then
             Dim visBox = SWAppObj.ActiveDoc.ActiveView.GetVisibleBox     'Property is zero based
             Dim WindowRect As RECT
             GetWindowRect(SWAppObj.Frame.GetHWnd(), WindowRect)
@@ -100,7 +100,7 @@ Partial Public Module CommonFunctions
                 End If
             End If
         Else
-            ' With no application object, the form goes to 0, 30, the same fallback
+            ' With no application object or no active document, the form goes to 0, 30, the same fallback
             ' GetDialogPosition uses.
             If Not (FormObj Is Nothing) Then
                 FormObj.Left = 0
@@ -113,7 +113,7 @@ Partial Public Module CommonFunctions
         ' When SW Main window is maximized then the form would be placed at 100, 0 coordinate
         'If SW Main window is restored down or no model window is opened then the form would be placed at 0, 0 coordinate
         'Exception: When in Main window properyty area is shown then Form would be shown 10 pixels left to left of property area 
-        If Not (SWAppObj Is Nothing) Then
+        If Not (SWAppObj Is Nothing) AndAlso Not (SWAppObj.ActiveDoc Is Nothing) Then
             Dim visBox = SWAppObj.ActiveDoc.ActiveView.GetVisibleBox     'Property is zero based
             If positionTopOnly = True Then      'Takes only top parameter of the Visible box
                 If SWAppObj.FrameState = 0 Then
@@ -158,7 +158,7 @@ Partial Public Module CommonFunctions
                 End If
             End If
         Else
-            ' Same fallback position as SetDialogPosition when there is no application object.
+            ' Same fallback position as SetDialogPosition when there is no application object or no active document.
             xPos = 0
             yPos = 30
         End If
@@ -172,7 +172,7 @@ Partial Public Module CommonFunctions
                 If oTxtBox.SelectionStart <> 0 Then
                     OSWIntegerE8 = 0
                 End If
-            ElseIf Not IsNumeric(oTxtBox.Text & Chr(OSWIntegerE8) & "1") Or OSWIntegerE8 = 101 Or OSWIntegerE8 = 45 Then
+            ElseIf Not IsNumeric(oTxtBox.Text & Chr(OSWIntegerE8) & "1") Or OSWIntegerE8 = 101 Or OSWIntegerE8 = 69 Or OSWIntegerE8 = 45 Then
                 OSWIntegerE8 = 0
             End If
         End If
@@ -193,7 +193,7 @@ Partial Public Module CommonFunctions
                 If oTxtBox.SelectionStart <> 0 Then
                     OSWIntegerE8 = 0
                 End If
-            ElseIf ((Not IsNumeric(oTxtBox.Text & Chr(OSWIntegerE8) & "1") Or OSWIntegerE8 = 101 Or OSWIntegerE8 = 45) And (OSWIntegerE8 <> 46)) Then
+            ElseIf ((Not IsNumeric(oTxtBox.Text & Chr(OSWIntegerE8) & "1") Or OSWIntegerE8 = 101 Or OSWIntegerE8 = 69 Or OSWIntegerE8 = 45) And (OSWIntegerE8 <> 46)) Or (OSWIntegerE8 = 46 And oTxtBox.Text.Contains(".")) Then
                 OSWIntegerE8 = 0
             End If
         End If
@@ -212,7 +212,7 @@ Partial Public Module CommonFunctions
                 If ComboBox.SelectionStart <> 0 Then
                     OSWIntegerE8 = 0
                 End If
-            ElseIf Not IsNumeric(ComboBox.Text & Chr(OSWIntegerE8) & "1") Or OSWIntegerE8 = 101 Or OSWIntegerE8 = 45 Then
+            ElseIf Not IsNumeric(ComboBox.Text & Chr(OSWIntegerE8) & "1") Or OSWIntegerE8 = 101 Or OSWIntegerE8 = 69 Or OSWIntegerE8 = 45 Then
                 OSWIntegerE8 = 0
             End If
         End If
