@@ -128,7 +128,12 @@ Partial Public Module CommonFunctions
                 ' registration, which are added before the instance is tried again.
                 swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
                 If swAtt Is Nothing Then
-                    swAttDef.AddParameter(ATTBName, swParamType_e.swParamTypeDouble, 0, 0)
+                    swAttDef.AddParameter(ATTB_VESTVIRTUALCAVITIES, swParamType_e.swParamTypeDouble, 0, 0)
+                    swAttDef.AddParameter(ATTB_VESTVIRTUALENVELOPES, swParamType_e.swParamTypeDouble, 0, 0)
+                    swAttDef.AddParameter(ATTB_VESTVIRTUALSLOTS, swParamType_e.swParamTypeDouble, 0, 0)
+                    swAttDef.AddParameter(ATTB_VESTVIRTUALUNDERCUTS, swParamType_e.swParamTypeDouble, 0, 0)
+                    swAttDef.AddParameter(ATTB_VESTVIRTUALORING, swParamType_e.swParamTypeDouble, 0, 0)
+                    swAttDef.AddParameter("Virtual", swParamType_e.swParamTypeDouble, 0, 0)
                     swAttDef.Register()
                     swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
                     swAttParameter = swAtt.GetParameter(ATTBName)
@@ -253,6 +258,7 @@ Partial Public Module CommonFunctions
         Else
             ' An attribute already found by name keeps its stored lists.
             swAtt = vfeat2.GetSpecificFeature2()
+            swAttDef = SwApp.DefineAttribute(ATTB_SET_VESTMDTOOLSVIRTUALPART)
 
             cutAttparams = swAtt.GetParameter(ATTB_VESTVIRTUALCAVITIES)
             If cutAttparams Is Nothing Then
