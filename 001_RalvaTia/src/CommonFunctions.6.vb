@@ -48,7 +48,7 @@ Partial Public Module CommonFunctions
                     ' definition.
                     Attribute.Delete(True)
 
-                    AttributeDef.AddParameter(ATTB_VESTVIRTUALCAVITIES, _
+                    AttributeDef.AddParameter(ATTBName, _
                      swParamType_e.swParamTypeInteger, 0, 0)
                     AttributeDef.Register()
                     Attribute = AttributeDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, _
@@ -267,7 +267,7 @@ Partial Public Module CommonFunctions
             ElseIf Diameter = "$STEP0" And Not IsDiaColumn And Not IsDepthColumn Then
                 Return Diameter
             ElseIf Diameter = "$WIDTH" Then
-                Return GetSlotWidth(PartDocumentObj, oCavityData)
+                Return GetSlotDimValues(PartDocumentObj, Diameter, oCavityData, False, False, False, TrailingZero, DecimalValue, FormattedString)
             ElseIf InStr(Diameter, "$DIA") > 0 Or InStr(Diameter, "$WIDTH") > 0 Or InStr(Diameter, "$DEPTH") > 0 Or InStr(Diameter, "$STEP0") > 0 Then
                 Dim tempVal As String = ""
                 ' Splitting on "$" leaves the keyword at the start of each piece. Example: "$DIA X
