@@ -57,7 +57,7 @@ Partial Public Module CommonFunctions
     Private Function GetCavity(oApp As SolidWorks.Interop.sldworks.SldWorks, oPartDoc As SolidWorks.Interop.sldworks.ModelDoc2, ByVal oParentCavityID As String) As VESTReadCavityData985.Extensions.classes.CavityData
 
         Dim oTempCavityData As VESTReadCavityData985.Extensions.classes.CavityData = New VESTReadCavityData985.Extensions.classes.LayoutVariables(oApp, oPartDoc).GetCavityDataWithGUID(oApp, oPartDoc, oParentCavityID)
-        If oTempCavityData.PrepareCavityForRead Then
+        If Not oTempCavityData Is Nothing AndAlso oTempCavityData.PrepareCavityForRead Then
             GetCavity = oTempCavityData
         End If
 
