@@ -190,6 +190,7 @@ Partial Public Module CommonFunctions
             Dim oGroupBHParameter As Parameter = Nothing
             Dim pFace As Face2
             oGroupBHDef = oApplication.DefineAttribute(ATTSET_GROUPBH)
+            Dim oGroupBHOldDef As AttributeDef = oGroupBHDef
 
             ' The definition declares eight string parameters. Only HoleFootprintID and
             ' HoleCavityID are read here.
@@ -215,7 +216,7 @@ Partial Public Module CommonFunctions
                 End Try
 
                 pEntity = pFace
-                oGroupBHAttb = pEntity.FindAttribute(oGroupBHDef, 0)
+                oGroupBHAttb = pEntity.FindAttribute(oGroupBHOldDef, 0)
 
                 ' Faces not found under the ATTSET_GROUPBH definition are looked up again under
                 ' ATTSET_GROUPBHNew, whose definition adds IsDimensionFromThisCavity and Free.
@@ -279,6 +280,7 @@ Partial Public Module CommonFunctions
             Dim oGroupBHParameter As Parameter = Nothing
             Dim pFace As Face2
             oGroupBHDef = oApplication.DefineAttribute(ATTSET_GROUPBH)
+            Dim oGroupBHOldDef As AttributeDef = oGroupBHDef
 
             oGroupBHDef.AddParameter("HoleCavityID", swParamType_e.swParamTypeString, 0, 0)
             oGroupBHDef.AddParameter("PortApplicationName", swParamType_e.swParamTypeString, 0, 0)
@@ -298,7 +300,7 @@ Partial Public Module CommonFunctions
                     Continue For
                 End Try
                 pEntity = pFace
-                oGroupBHAttb = pEntity.FindAttribute(oGroupBHDef, 0)
+                oGroupBHAttb = pEntity.FindAttribute(oGroupBHOldDef, 0)
                 If oGroupBHAttb Is Nothing Then
                     oGroupBHDef = oApplication.DefineAttribute(ATTSET_GROUPBHNew)
                     oGroupBHDef.AddParameter("HoleCavityID", swParamType_e.swParamTypeString, 0, 0)
@@ -365,6 +367,7 @@ Partial Public Module CommonFunctions
             Dim oGroupBHParameter As Parameter = Nothing
             Dim pFace As Face2
             oGroupBHDef = oApplication.DefineAttribute(ATTSET_GROUPBH)
+            Dim oGroupBHOldDef As AttributeDef = oGroupBHDef
 
             oGroupBHDef.AddParameter("HoleCavityID", swParamType_e.swParamTypeString, 0, 0)
             oGroupBHDef.AddParameter("PortApplicationName", swParamType_e.swParamTypeString, 0, 0)
@@ -385,7 +388,7 @@ Partial Public Module CommonFunctions
                 End Try
 
                 pEntity = pFace
-                oGroupBHAttb = pEntity.FindAttribute(oGroupBHDef, 0)
+                oGroupBHAttb = pEntity.FindAttribute(oGroupBHOldDef, 0)
                 If oGroupBHAttb Is Nothing Then
                     oGroupBHDef = oApplication.DefineAttribute(ATTSET_GROUPBHNew)
                     oGroupBHDef.AddParameter("HoleCavityID", swParamType_e.swParamTypeString, 0, 0)
