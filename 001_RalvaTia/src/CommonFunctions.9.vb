@@ -90,6 +90,7 @@ Partial Public Module CommonFunctions
                     ' Faces without an MDToolsGroupBH attribute are looked up under
                     ' MDToolsGroupBH1. Its definition adds IsDimensionFromThisCavity and Free
                     ' after the eight shared parameters.
+                    Dim oGroupBHAttDef As SolidWorks.Interop.sldworks.AttributeDef = oMDToolsAttDef
                     oMDToolsAttDef = oApplication.DefineAttribute(ATTSET_GROUPBHNew)
                     oMDToolsAttDef.AddParameter("HoleCavityID", SolidWorks.Interop.swconst.swParamType_e.swParamTypeString, 0, 0)
                     oMDToolsAttDef.AddParameter("PortApplicationName", SolidWorks.Interop.swconst.swParamType_e.swParamTypeString, 0, 0)
@@ -102,6 +103,7 @@ Partial Public Module CommonFunctions
                     oMDToolsAttDef.AddParameter("IsDimensionFromThisCavity", SolidWorks.Interop.swconst.swParamType_e.swParamTypeString, 0, 0)
                     oMDToolsAttDef.AddParameter("Free", SolidWorks.Interop.swconst.swParamType_e.swParamTypeString, 0, 0)
                     oMDToolsAtt = oEnt.FindAttribute(oMDToolsAttDef, 0)
+                    oMDToolsAttDef = oGroupBHAttDef
                 End If
                 If oMDToolsAtt IsNot Nothing Then
                     oParameter = oMDToolsAtt.GetParameter("HoleFootprintID")
