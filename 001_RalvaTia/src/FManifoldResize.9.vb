@@ -216,11 +216,11 @@ Partial Public Class FManifoldResize
             txtDeltaH.Select(0, Len(txtDeltaH.Text))
 
         ElseIf bFocusLBox = True Then
-            txtDeltaW.Focus()
-            txtDeltaW.Select(0, Len(txtDeltaW.Text))
-        ElseIf bFocusWBox = True Then
             txtDeltaL.Focus()
             txtDeltaL.Select(0, Len(txtDeltaL.Text))
+        ElseIf bFocusWBox = True Then
+            txtDeltaW.Focus()
+            txtDeltaW.Select(0, Len(txtDeltaW.Text))
         Else
             txtBox.Focus()
             txtBox.Select(0, Len(txtBox.Text))
