@@ -153,9 +153,11 @@ Friend Class FShowDimension
             ComboDimension.Items.Add(resManager.GetString("Height"))
             ComboDimension.Text = VB6.GetItemString(ComboDimension, 0)
         Else
-            ' This overwrites the orientation copied from oModifyBlock above, so the dialog always
-            ' opens on the first entry.
-            ComboDimension.Text = VB6.GetItemString(ComboDimension, 0)
+            ' Keeps the orientation copied from oModifyBlock above; when none was copied, the
+            ' dialog opens on the first entry.
+            If Trim(ComboDimension.Text) = "" Then
+                ComboDimension.Text = VB6.GetItemString(ComboDimension, 0)
+            End If
         End If
     End Sub
 
