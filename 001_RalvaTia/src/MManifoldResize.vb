@@ -243,7 +243,7 @@ Module MManifoldResize
                         End If
                     End If
                 End If
-            Case 8, 22, 3, 26 'Backspace and Ctrl+C, Ctrl+V, Ctrl+X, Ctrl+Z
+            Case 8, 22, 3, 24, 26 'Backspace and Ctrl+C, Ctrl+V, Ctrl+X, Ctrl+Z
             Case 45
                 ' Test for hyphen(-)
                 If Chr(KeyAscii) = "-" Then
