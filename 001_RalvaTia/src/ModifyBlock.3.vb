@@ -86,7 +86,7 @@ Partial Public Class ModifyBlock
         If changeBy_mm_h > 999999 Then
             MsgBox(resManager.GetString("BlockHeightIsTooLargeToCreateTheBlock"), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
             Return False
-        ElseIf changeBy_mm_m > 99999 Then
+        ElseIf changeBy_mm_m > 999999 Then
             MsgBox(resManager.GetString("BlockWidthIsTooLargeToCreateTheBlock"), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
             Return False
         ElseIf changeBy_mm_l > 999999 Then
