@@ -171,19 +171,19 @@ Partial Public Class ModifyBlock
         End If
 
         If IsNumeric(txtMAL.Text) And IsNumeric(txtMAW.Text) And IsNumeric(txtMAH.Text) Then
-            ' The checks use > only, so an allowance equal to the raw size passes and gives a
-            ' block size of zero.
-            If CDbl(txtMAL.Text) > currentL Then
+            ' The checks use >=, so an allowance equal to or above the raw size is rejected
+            ' and the block size stays above zero.
+            If CDbl(txtMAL.Text) >= currentL Then
                 MsgBox(resManager.GetString("MachiningAllowanceLengthShouldBeLessThanBlockLength"), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
                 txtMAL.Focus()
                 Exit Sub
             End If
-            If CDbl(txtMAW.Text) > currentW Then
+            If CDbl(txtMAW.Text) >= currentW Then
                 MsgBox(resManager.GetString("MachiningAllowanceWidthShouldBeLessThanBlockWidth"), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
                 txtMAW.Focus()
                 Exit Sub
             End If
-            If CDbl(txtMAH.Text) > currentH Then
+            If CDbl(txtMAH.Text) >= currentH Then
                 MsgBox(resManager.GetString("MachiningAllowanceHeightShouldBeLessThanBlockHeight"), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
                 txtMAH.Focus()
                 Exit Sub
@@ -299,6 +299,7 @@ Partial Public Class ModifyBlock
         ' No FManifoldResize owner is passed. The dialog is shown modally over this form.
         Dim FMS As New FMaterialSize(oFManifoldResize, Me, LengthUnit)
         FMS.ShowDialog(Me)
+        FMS.Dispose()
     End Sub
 
     Private Function getMultiplier(ByVal oRDButton As System.Windows.Forms.RadioButton) As Integer
