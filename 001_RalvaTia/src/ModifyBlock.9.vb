@@ -112,7 +112,7 @@ Partial Public Class ModifyBlock
                                         UpdateData(RemCavity, swApp, oModel, LayoutDetails, LengthUnit)
                                         If Not IsCavityThrough(swApp, RemCavity) Then
                                             ' Make cavity throught by increasing Depth
-                                            RemCavity.SetCircleDepth(CShort(index), Math.Round(EvaluateToDouble(RemCavity.GetCircleDepth(CShort(index))) + InceasedAngleDepth, mdlUCS.nDecimalDepth))
+                                            RemCavity.SetCircleDepth(CShort(index), Math.Round(EvaluateToDouble(RemCavity.GetCircleDepth(CShort(index))) + Math.Abs(InceasedAngleDepth), mdlUCS.nDecimalDepth))
                                             UpdateData(RemCavity, swApp, oModel, LayoutDetails, LengthUnit)
                                         End If
                                     Else
