@@ -120,7 +120,7 @@ Partial Public Class ModifyBlockNew
                             ' Unlike the location tests, these comparisons are not rounded.
                             If UpdateDepth Then
                                 If deltaH <> 0 Then
-                                    If CurrentcavityData.FaceLocation.Trim.ToUpperInvariant() = "A" Then
+                                    If TempFaceLocation.Trim.ToUpperInvariant() = "A" Then
                                         If CavityEndLocation(CurrentcavityData) > posH Then
                                             If CavityStep0Location(CurrentcavityData) > posH Then
                                                 FManifoldResize.UpdateCavityDepth(CurrentcavityData, deltaH, LengthUnit, True)
@@ -167,7 +167,7 @@ Partial Public Class ModifyBlockNew
                             End If
                             If UpdateDepth Then
                                 If deltaW <> 0 Then
-                                    If CurrentcavityData.FaceLocation.Trim.ToUpperInvariant() = "B" Then
+                                    If TempFaceLocation.Trim.ToUpperInvariant() = "B" Then
                                         If CavityEndLocation(CurrentcavityData) > posW Then
                                             If CavityStep0Location(CurrentcavityData) > posW Then
                                                 FManifoldResize.UpdateCavityDepth(CurrentcavityData, deltaW, LengthUnit, True)
@@ -215,7 +215,7 @@ Partial Public Class ModifyBlockNew
                             End If
                             If UpdateDepth Then
                                 If deltaL <> 0 Then
-                                    If CurrentcavityData.FaceLocation.Trim.ToUpperInvariant() = "D" Then
+                                    If TempFaceLocation.Trim.ToUpperInvariant() = "D" Then
                                         If CavityEndLocation(CurrentcavityData) > posL Then
                                             If CavityStep0Location(CurrentcavityData) > posL Then
                                                 FManifoldResize.UpdateCavityDepth(CurrentcavityData, deltaL, LengthUnit, True)
