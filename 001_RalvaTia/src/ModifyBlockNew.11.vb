@@ -262,6 +262,7 @@ Partial Public Class ModifyBlockNew
         ElseIf FaceName.ToUpperInvariant.Trim = "F".ToUpperInvariant Then
             X(2) = X(2) - dDim
         End If
+        FaceName = FaceName.Trim
         Try
             ' One axis stays unrounded per face pair: Y for A and C, Z for B and F, X for D and E.
             If FaceName.ToUpperInvariant = "A".ToUpperInvariant Or _
