@@ -409,7 +409,7 @@ Partial Public Class ModifyBlockNew
                         initialL = BlockL
                         If isDrawBlock = True Then
                             txtL.ReadOnly = True
-                            If dimCurrent <> "Width" Then
+                            If CommonFunctions.UCaseN(dimCurrent) <> CommonFunctions.UCaseN(resManager.GetString("Width")) Then
                                 If IsAllowanceFromLibrary Then
                                     initialMAW = 0
                                 End If
@@ -422,7 +422,7 @@ Partial Public Class ModifyBlockNew
 
 
                             End If
-                            If dimCurrent <> "Height" Then
+                            If CommonFunctions.UCaseN(dimCurrent) <> CommonFunctions.UCaseN(resManager.GetString("Height")) Then
                                 If IsAllowanceFromLibrary Then
                                     initialMAH = 0
                                 End If
@@ -455,7 +455,7 @@ Partial Public Class ModifyBlockNew
                         initialW = BlockW
                         If isDrawBlock = True Then
                             txtW.ReadOnly = True
-                            If dimCurrent <> "Length" Then
+                            If CommonFunctions.UCaseN(dimCurrent) <> CommonFunctions.UCaseN(resManager.GetString("Length")) Then
                                 If IsAllowanceFromLibrary Then
                                     initialMAL = 0
                                 End If
@@ -468,7 +468,7 @@ Partial Public Class ModifyBlockNew
 
 
                             End If
-                            If dimCurrent <> "Height" Then
+                            If CommonFunctions.UCaseN(dimCurrent) <> CommonFunctions.UCaseN(resManager.GetString("Height")) Then
                                 If IsAllowanceFromLibrary Then
                                     initialMAH = 0
                                 End If
@@ -499,7 +499,7 @@ Partial Public Class ModifyBlockNew
                         initialH = BlockH
                         If isDrawBlock = True Then
                             txtH.ReadOnly = True
-                            If dimCurrent <> "Length" Then
+                            If CommonFunctions.UCaseN(dimCurrent) <> CommonFunctions.UCaseN(resManager.GetString("Length")) Then
                                 If IsAllowanceFromLibrary Then
                                     initialMAL = 0
                                 End If
@@ -513,7 +513,7 @@ Partial Public Class ModifyBlockNew
 
 
                             End If
-                            If dimCurrent <> "Width" Then
+                            If CommonFunctions.UCaseN(dimCurrent) <> CommonFunctions.UCaseN(resManager.GetString("Width")) Then
                                 If IsAllowanceFromLibrary Then
                                     initialMAW = 0
                                 End If
