@@ -92,9 +92,9 @@ Partial Public Class ModifyBlockNew
     Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
     If Not (KeyAscii = 8) Then
       ' Appending "1" lets unfinished input such as "12." or "" pass, since "12.1" and "1" are
-      ' numeric. Keys 101 ('e') and 45 ('-') are refused because IsNumeric would accept exponent
+      ' numeric. Keys 101 ('e'), 69 ('E') and 45 ('-') are refused because IsNumeric would accept exponent
       ' and sign forms. Backspace (8) is always let through.
-      If Not IsNumeric(oTxtBox.Text & Chr(KeyAscii) & "1") Or KeyAscii = 101 Or KeyAscii = 45 Then
+      If Not IsNumeric(oTxtBox.Text & Chr(KeyAscii) & "1") Or KeyAscii = 101 Or KeyAscii = 69 Or KeyAscii = 45 Then
         KeyAscii = 0
       End If
     End If
@@ -109,7 +109,7 @@ Partial Public Class ModifyBlockNew
     Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
     If Not (KeyAscii = 8) Then
       ' Same rule as ProcessTextBoxForNumericValue, applied to the text of a NumericUpDown.
-      If Not IsNumeric(oTxtBox.Text & Chr(KeyAscii) & "1") Or KeyAscii = 101 Or KeyAscii = 45 Then
+      If Not IsNumeric(oTxtBox.Text & Chr(KeyAscii) & "1") Or KeyAscii = 101 Or KeyAscii = 69 Or KeyAscii = 45 Then
         KeyAscii = 0
       End If
     End If
