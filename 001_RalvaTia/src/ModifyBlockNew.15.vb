@@ -191,18 +191,24 @@ Partial Public Class ModifyBlockNew
             Call MA_Validate(Cancel, CStr(initialMAH), "Height")
             If Cancel Then
                 initialMAH = 0 : initialMAL = 0 : initialMAW = 0
+                fMachining.Dispose()
                 Exit Sub
             End If
 
             Call MA_Validate(Cancel, CStr(initialMAL), "Length")
             If Cancel Then
                 initialMAH = 0 : initialMAL = 0 : initialMAW = 0
+                Call MA_Validate(False, "0", "Height")
+                fMachining.Dispose()
                 Exit Sub
             End If
 
             Call MA_Validate(Cancel, CStr(initialMAW), "Width")
             If Cancel Then
                 initialMAH = 0 : initialMAL = 0 : initialMAW = 0
+                Call MA_Validate(False, "0", "Height")
+                Call MA_Validate(False, "0", "Length")
+                fMachining.Dispose()
                 Exit Sub
             End If
 
@@ -220,6 +226,7 @@ Partial Public Class ModifyBlockNew
             IsAllowanceFromLibrary = fMachining.IsLibrary
         End If
 
+        fMachining.Dispose()
         fMachining = Nothing
     End Sub
 
