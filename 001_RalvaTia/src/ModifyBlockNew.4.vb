@@ -146,6 +146,9 @@ Partial Public Class ModifyBlockNew
                 oModel.SetDisplayWhenAdded(True)
                 oModel.SetAddToDB(False)
                 oModel.ActiveView.EnableGraphicsUpdate = True
+                swApp.SetUserPreferenceToggle(swUserPreferenceToggle_e.swInputDimValOnCreate, ToggleInputDimValueOnCreate)
+                Me.Enabled = True
+                Me.Cursor = Cursors.Default
                 If (isDrawBlock) Then
 
                     oModel.Extension.FinishRecordingUndoObject(resManager.GetString("DrawBlock"))
@@ -283,7 +286,7 @@ Partial Public Class ModifyBlockNew
             End If
 
 
-            oModel.ActiveView.FrameState = swWindowState_e.swWindowMinimized
+            oModel.ActiveView.FrameState = swWindowState_e.swWindowMaximized
 
             swApp.SetUserPreferenceToggle(swUserPreferenceToggle_e.swInputDimValOnCreate, ToggleInputDimValueOnCreate)
 

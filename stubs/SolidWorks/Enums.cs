@@ -110,6 +110,6 @@ namespace SolidWorks.Interop.swconst
 
     public enum swWindowState_e
     {
-        swWindowMinimized = 2
+        swWindowMaximized = 1
     }
 }
