@@ -299,12 +299,18 @@ Partial Public Class ModifyBlockNew
                 ' again retries the load.
                 VESTMaterial.PopulateXSectionList(strMaterialName, arrValue, arrItemText)
             Catch ex As Exception
+                VESTMaterial.CloseConn()
+                ComboMaterialSize.Items.Clear()
+                MsgBox(ex.Message, , DIALOGBOXCAPTION1)
                 Exit Sub
             End Try
             Try
                 GetMaterialTypeByName(Trim(ComboMaterialName.Text), MaterialType, AllowanceFromLibrary)
 
             Catch ex As Exception
+                VESTMaterial.CloseConn()
+                ComboMaterialSize.Items.Clear()
+                MsgBox(ex.Message, , DIALOGBOXCAPTION1)
                 Exit Sub
             End Try
 
