@@ -169,6 +169,7 @@ Partial Public Class ModifyBlockNew
                 ' Cleared after the copy so that later user edits are handled normally.
                 Toskip = False
             End If
+            oShowDimensionForm.Dispose()
             oShowDimensionForm = Nothing
 
         End If
@@ -315,10 +316,13 @@ Partial Public Class ModifyBlockNew
                 initialL = dblLengthVal
                 initialW = dblWidthVal
                 initialH = dblHeightVal
-                DrawPreviewBody(False)
-                initialL = dblInitialLVal
-                initialW = dblInitialWVal
-                initialH = dblInitialHVal
+                Try
+                    DrawPreviewBody(False)
+                Finally
+                    initialL = dblInitialLVal
+                    initialW = dblInitialWVal
+                    initialH = dblInitialHVal
+                End Try
             End If
         Catch ex As Exception
             'Do Nothing
