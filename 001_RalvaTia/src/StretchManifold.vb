@@ -41,6 +41,7 @@ Public Class StretchManifold
         Height
     End Enum
     Private DimToEdit As mDimension
+    Private bBlockSizeUpdated As Boolean = False
     ''' <summary>
     ''' Metres per document unit: 0.001 for mm, 0.0254 for inches.
     ''' </summary>
@@ -351,6 +352,7 @@ Public Class StretchManifold
                             chkSnapXSection.Enabled = False
                             ' These early returns run after the face and manipulator geometry are
                             ' set, so the dialog still works with snapping disabled.
+                            MatRefObj.CloseConn()
                             Return
                         Else
                             For count As Integer = LBound(vMatList) To UBound(vMatList)
@@ -365,6 +367,7 @@ Public Class StretchManifold
                             MsgBox(resManager.GetString("Material") & " (" & strMaterial & ") " & resManager.GetString("IsNotAvailableInTheLibrary") & vbCrLf & chkSnapXSection.Text & " " & resManager.GetString("OptionWillNotBeAvailable"), MsgBoxStyle.Critical, "MDTools")
                             chkSnapXSection.Checked = False
                             chkSnapXSection.Enabled = False
+                            MatRefObj.CloseConn()
                             Return
                         End If
                     End If
@@ -372,6 +375,7 @@ Public Class StretchManifold
                     MsgBox(resManager.GetString("MaterialIsNotSpecifiedForTheBlock") & vbCrLf & chkSnapXSection.Text & " " & resManager.GetString("OptionWillNotBeAvailable"), MsgBoxStyle.Information, "MDTools")
                     chkSnapXSection.Checked = False
                     chkSnapXSection.Enabled = False
+                    If Not MatRefObj Is Nothing Then MatRefObj.CloseConn()
                     Return
                 End If
             Catch
@@ -776,13 +780,15 @@ Public Class StretchManifold
         Try
             ' Cavities and engravings move only if the block dimensions were written successfully.
             If UpdateBlockSize(newL, newW, newH) Then
+                bBlockSizeUpdated = True
                 RelocateCavitiesV2()
                 Try
                     oUtil.AttachSWEvents(oModelDoc, CType(swAttachSWEvents_e.ATTACH_MODELDOC, Short))
                     RelocateUnAttachedEngarving(MManifoldResize.SWApplication, oModelDoc, LengthUnit)
-                    oUtil.AttachSWEvents(oModelDoc, CType(swAttachSWEvents_e.DETACH_MODELDOC, Short))
                 Catch ex As Exception
 
+                Finally
+                    oUtil.AttachSWEvents(oModelDoc, CType(swAttachSWEvents_e.DETACH_MODELDOC, Short))
                 End Try
 
             End If
@@ -1777,7 +1783,7 @@ Public Class StretchManifold
             End Try
 
             ' Through-hole depths are adjusted after the block and cavity moves have been applied.
-            ResizeCavityAccordingToBlock(ThroughCavityCollection, DeltaDim, DeltaDim, DeltaDim)
+            If bBlockSizeUpdated Then ResizeCavityAccordingToBlock(ThroughCavityCollection, DeltaDim, DeltaDim, DeltaDim)
             DrawingAnnotations.StoreChangeIdentifier(MManifoldResize.SWApplication, oModelDoc, DrawingAnnotations.eChangeInPart.BlockStretch, False, False, False, False, False, False, False, False)
             If Not objMDToolsBrowser Is Nothing Then objMDToolsBrowser.differUpdate = False
             If Not objMDToolsBrowser Is Nothing Then objMDToolsBrowser.UpdateBrowser()
