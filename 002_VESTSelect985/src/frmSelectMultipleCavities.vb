@@ -85,9 +85,9 @@ Friend Class frmSelectMultipleCavities
 
     Private Sub chkCavity_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkCavity.CheckStateChanged
 
-        ' Any failing call here continues with the next statement, so a bad pick does not end the
-        ' picking loop.
-        On Error Resume Next
+        ' A failing call ends the handling of the current pick only; the selection is cleared and
+        ' the picking loop goes on.
+        Try
 
 
         If chkCavity.CheckState = System.Windows.Forms.CheckState.Checked Then
@@ -120,6 +120,7 @@ Friend Class frmSelectMultipleCavities
             ' messages so the OK, Cancel and close handlers can set IsOK or IsCancel, and either
             ' flag ends picking.
             While IsOK = False And IsCancel = False
+                Try
 
                 While IsOK = False And IsCancel = False And swSelMgr.GetSelectedObjectCount = 0
                     System.Windows.Forms.Application.DoEvents()
@@ -314,6 +315,9 @@ Friend Class frmSelectMultipleCavities
                     Model.ClearSelection2(True)
 
                 End If
+                Catch
+                    Model.ClearSelection2(True)
+                End Try
 
             End While
 
@@ -322,6 +326,8 @@ Friend Class frmSelectMultipleCavities
             moFace = Nothing
 
         End If
+        Catch ex As Exception
+        End Try
 
     End Sub
 
@@ -436,7 +442,7 @@ Friend Class frmSelectMultipleCavities
 
                 End If
             End If
-            Me.Dispose()
+            If Not e.Cancel Then Me.Dispose()
 
         Catch ex As Exception
 
