@@ -114,7 +114,9 @@ Friend Class frmSelectCavity
 
         If myInstance Is Nothing Then
             myInstance = New frmSelectCavity(value, oDocument, nLengthUnit)
-            Return myInstance
+            Dim oForm As frmSelectCavity = myInstance
+            If Not myInstance.isInitialised Then myInstance = Nothing
+            Return oForm
         End If
 
         ' Only one dialog may exist at a time. While one is open this returns Nothing, so callers
