@@ -62,9 +62,9 @@ Partial Public Class ModifyBlock
 
         If KeyAscii <> 8 Then
             ' Appending "1" lets partial input such as "" or "2." pass, since ".1" and "2.1" are
-            ' numeric. 'e' (101) and '-' (45) are refused, so lowercase exponents and negative
+            ' numeric. 'e' (101), 'E' (69) and '-' (45) are refused, so exponents and negative
             ' values cannot be typed.
-            If Not IsNumeric(oTxtBox.Text + Chr(KeyAscii) + "1") Or KeyAscii = 101 Or KeyAscii = 45 Then
+            If Not IsNumeric(oTxtBox.Text + Chr(KeyAscii) + "1") Or KeyAscii = 101 Or KeyAscii = 69 Or KeyAscii = 45 Then
                 KeyAscii = 0
             End If
         End If
