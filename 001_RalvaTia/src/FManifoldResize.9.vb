@@ -51,7 +51,7 @@ Partial Public Class FManifoldResize
                 MsgBox((resManager.GetString("MachiningAllowanceWidthShouldBeLessThanBlockWidth")), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
                 Cancel = True
                 Exit Sub
-            ElseIf dw1 + dw2 - dDefaultMachiningAllowanceWidth > 99999 Then
+            ElseIf dw1 + dw2 - dDefaultMachiningAllowanceWidth > 999999 Then
                 MsgBox((resManager.GetString("BlockWidthIsTooLargeToCreateTheBlock")), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
                 Cancel = True
                 Exit Sub
@@ -98,7 +98,7 @@ Partial Public Class FManifoldResize
         ElseIf dw1 + dw2 - dDefaultMachiningAllowanceWidth < 0 Or (IsTendsToZero(dw1 + dw2 - dDefaultMachiningAllowanceWidth) = True) Then
             MsgBox((resManager.GetString("MachiningAllowanceWidthCannotBeGreaterThanOrEqualToBlockWidth")), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
             Exit Sub
-        ElseIf dw1 + dw2 - dDefaultMachiningAllowanceWidth > 99999 Then
+        ElseIf dw1 + dw2 - dDefaultMachiningAllowanceWidth > 999999 Then
             MsgBox((resManager.GetString("BlockWidthIsTooLargeToCreateTheBlock")), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
             Exit Sub
         Else
