@@ -221,6 +221,7 @@ Partial Public Class FManifoldResize
         Dim oForm As New FMaterialSize(Me, Nothing, LengthUnit)
         ' The dialog is modal and owned by the SolidWorks main window.
         oForm.ShowDialog(New SolidWorksWindow(swApp.Frame.GetHWnd))
+        oForm.Dispose()
         ' Pending window messages are processed before focus is handed back to SolidWorks.
         Application.DoEvents()
 
