@@ -226,7 +226,8 @@ Friend Class frmSelectFace
             oPreviewBody = Nothing
             If oApp IsNot Nothing Then
                 oApp.SetUserPreferenceToggle(SWCONST.swUserPreferenceToggle_e.swSketchSelectionThruTransparency, bEnableSelectionThruTransparency)
-                oApp.SetSelectionFilters(vCurrentSelectionFilter, bCurrentSelectionFilterStatus)
+                oApp.SetSelectionFilters(oApp.GetSelectionFilters(), False)
+                oApp.SetSelectionFilters(vCurrentSelectionFilter, True)
             End If
 
             oApp = Nothing

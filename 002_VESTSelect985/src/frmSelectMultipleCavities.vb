@@ -479,7 +479,8 @@ Friend Class frmSelectMultipleCavities
 
                 oApp.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDetailingSelectionThruTransparency, bEnableSelectionThruTransparency)
 
-                oApp.SetSelectionFilters(vCurrentSelectionFilter, bCurrentSelectionFilterStatus)
+                oApp.SetSelectionFilters(oApp.GetSelectionFilters(), False)
+                oApp.SetSelectionFilters(vCurrentSelectionFilter, True)
 
                 Dim oFeat As Feature
 

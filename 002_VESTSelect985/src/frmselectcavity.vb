@@ -262,7 +262,8 @@ Friend Class frmSelectCavity
             If Not oApp Is Nothing Then
                 SetForegroundWindow(oApp.Frame().GetHwnd())
                 oApp.SetUserPreferenceToggle(swUserPreferenceToggle_e.swEnableSelectThruTransparency, bEnableSelectionThruTransparency)
-                oApp.SetSelectionFilters(vCurrentSelectionFilter, bCurrentSelectionFilterStatus)
+                oApp.SetSelectionFilters(oApp.GetSelectionFilters(), False)
+                oApp.SetSelectionFilters(vCurrentSelectionFilter, True)
                 oApp.SetApplySelectionFilter(False)
             End If
 
