@@ -63,6 +63,8 @@ Public Class CommonFunctionsTests
         Dim face As Face2 = CType(doc.FeatureByName("Boss-Extrude1"), Feature).GetFaces()(0)
         Dim edge As Edge = face.GetEdges()(0)
         app.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplaySelectionThrough, True)
+        ' The user's own filter list (edges, not applied) comes back with the reset.
+        app.SetSelectionFilter(swSelectType_e.swSelEDGES, True)
 
         CommonFunctions.SetFaceSelectionFilters(app)
         Assert.False(app.Frame().Pick(edge))
@@ -71,6 +73,7 @@ Public Class CommonFunctionsTests
         CommonFunctions.ResetSelectionFilters(app)
         Assert.True(app.Frame().Pick(edge))
         Assert.True(app.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplaySelectionThrough))
+        Assert.Equal({CInt(swSelectType_e.swSelEDGES)}, CType(app.GetSelectionFilters(), Integer()))
 
         ' With sketches allowed a sketch can be picked too, an edge still not.
         CommonFunctions.SetFaceSelectionFilters(app, True)
@@ -237,17 +240,33 @@ Public Class CommonFunctionsTests
         Assert.Equal("", CommonFunctions.GetStoredVirtualCavAttribute(app, doc, doc.FeatureByName("Sketch1"), CommonFunctions.ATTB_ENTITYTYPE))
     End Sub
 
+    ' Removing an ID before the part attribute exists makes it with every list, so the others can
+    ' be stored later.
+    <Fact>
+    Public Sub RemovingAnIdFirstLeavesRoomForEveryVirtualList()
+        Dim app As New SldWorks()
+        Dim doc As ModelDoc2 = Block(app)
+        CommonFunctions.VirtualPartAttributeRemoveCavID(app, doc, CommonFunctions.ATTB_VESTVIRTUALCAVITIES, "9")
+        CommonFunctions.SetVirtualPartAttribute(app, doc, CommonFunctions.ATTB_VESTVIRTUALSLOTS, "3")
+        Assert.Equal("3", CommonFunctions.GetStoredVirtualPartAttribute(app, doc, CommonFunctions.ATTB_VESTVIRTUALSLOTS))
+    End Sub
+
+    ' A pocket in the top face groups the body holes: its walls carry the holes' attributes.
+    Private Shared Function GroupBH(ByVal app As SldWorks, ByVal doc As ModelDoc2, ByRef walls() As Face2) As Feature
+        doc.Extension.SelectByID2("", "FACE", 0.05, 0, -0.025, False, 0, Nothing, 0)
+        doc.InsertSketch2(True)
+        doc.SketchRectangle(-0.06, -0.03, 0, -0.04, -0.02, 0, False)
+        GroupBH = doc.FeatureManager.FeatureCut(True, False, False, 0, 0, 0.01, 0, False, False, False, False, 0, 0, False, False, False, False, False, False, False)
+        AddAttribute(app, doc, GroupBH, "MDToolsFeatureCavity", "FeatureCavity-" & GroupBH.Name, CommonFunctions.ATTB_FEATURECAVITYSTRUCTURE, "<Cavity><FootPrintID>{FP1}</FootPrintID></Cavity>")
+        walls = CType(GroupBH.GetFaces(), Object()).Cast(Of Face2).ToArray()
+    End Function
+
     <Fact>
     Public Sub GroupBHFacesAreFoundByCavityAndFootprint()
         Dim app As New SldWorks()
         Dim doc As ModelDoc2 = Block(app)
-        ' A pocket in the top face groups the body holes: its walls carry the holes' attributes.
-        doc.Extension.SelectByID2("", "FACE", 0.05, 0, -0.025, False, 0, Nothing, 0)
-        doc.InsertSketch2(True)
-        doc.SketchRectangle(-0.06, -0.03, 0, -0.04, -0.02, 0, False)
-        Dim group As Feature = doc.FeatureManager.FeatureCut(True, False, False, 0, 0, 0.01, 0, False, False, False, False, 0, 0, False, False, False, False, False, False, False)
-        AddAttribute(app, doc, group, "MDToolsFeatureCavity", "FeatureCavity-" & group.Name, CommonFunctions.ATTB_FEATURECAVITYSTRUCTURE, "<Cavity><FootPrintID>{FP1}</FootPrintID></Cavity>")
-        Dim walls() As Face2 = CType(group.GetFaces(), Object()).Cast(Of Face2).ToArray()
+        Dim walls() As Face2 = Nothing
+        Dim group As Feature = GroupBH(app, doc, walls)
         AddAttribute(app, doc, walls(0), CommonFunctions.ATTSET_GROUPBH, "GroupBH1", "HoleCavityID", "C1", "HoleFootprintID", "{FP1}", "HoleMachiningID", "M1")
         AddAttribute(app, doc, walls(1), CommonFunctions.ATTSET_GROUPBH, "GroupBH2", "HoleCavityID", "C1", "HoleFootprintID", "{fp1}", "HoleMachiningID", "M1")
         AddAttribute(app, doc, walls(2), CommonFunctions.ATTSET_GROUPBH, "GroupBH3", "HoleCavityID", "C2", "HoleFootprintID", "{FP2}", "HoleMachiningID", "M1")
@@ -271,6 +290,25 @@ Public Class CommonFunctionsTests
         CommonFunctions.UpdateBHMachIDForGroupBH(app, group, "", "C3")
         Dim mach = Function(f As Face2) CType(f.FindAttribute(app.DefineAttribute(If(f Is walls(3), CommonFunctions.ATTSET_GROUPBHNew, CommonFunctions.ATTSET_GROUPBH)), 0), SolidWorks.Interop.sldworks.Attribute).GetParameter("HoleMachiningID").GetStringValue()
         Assert.Equal({"M7", "M7", "M1", " "}, walls.Take(4).Select(mach).ToArray())
+    End Sub
+
+    ' A face with only the newer set does not hide the faces of the older set after it.
+    <Fact>
+    Public Sub GroupBHFacesOfTheOlderSetAreFoundAfterOneOfTheNewer()
+        Dim app As New SldWorks()
+        Dim doc As ModelDoc2 = Block(app)
+        Dim walls() As Face2 = Nothing
+        Dim group As Feature = GroupBH(app, doc, walls)
+        AddAttribute(app, doc, walls(0), CommonFunctions.ATTSET_GROUPBHNew, "GroupBH1", "HoleCavityID", "C1", "HoleFootprintID", "{FP1}", "HoleMachiningID", "M1")
+        Dim older As SolidWorks.Interop.sldworks.Attribute = AddAttribute(app, doc, walls(1), CommonFunctions.ATTSET_GROUPBH, "GroupBH2", "HoleCavityID", "C2", "HoleFootprintID", "{FP1}", "HoleMachiningID", "M1")
+
+        Assert.Same(walls(1), CommonFunctions.GetUniqueCavitiesFaceFromGroupBHFeature(app, group)("C2"))
+        Assert.Equal({walls(1)}, CommonFunctions.GetAllCavityFacesOfBHFromGroupBHFeature(app, group, "C2").Cast(Of Face2).ToArray())
+        Dim bhFace As Face2 = Nothing
+        CommonFunctions.GetBHCavityFaceFromGroupBHFeature(app, group, "C2", bhFace)
+        Assert.Same(walls(1), bhFace)
+        CommonFunctions.UpdateBHMachIDForGroupBH(app, group, "M7", "C2")
+        Assert.Equal("M7", older.GetParameter("HoleMachiningID").GetStringValue())
     End Sub
 
     Private Shared Sub SortBy(ByVal labels As List(Of String), ByVal greater As Func(Of String, String, Boolean))

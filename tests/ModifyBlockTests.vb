@@ -288,6 +288,25 @@ Public Class ModifyBlockTests
         Assert.Equal(1.5, Param(doc, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", "MachiningAllowanceWidth").GetDoubleValue())
     End Sub
 
+    ' An allowance as long as the raw stock (102) would leave no block: Apply refuses it.
+    <Fact>
+    Public Sub AnAllowanceAsLongAsTheRawStockIsRefused()
+        Dim app As New SldWorks()
+        Dim doc As ModelDoc2 = OpenBlock(app)
+        Dim message As String = Nothing
+        Run(app, doc, OnTool(Sub(f)
+                                 Ui.Ctl(Of TextBox)(f, "txtMAL").Text = "102"
+                                 Click(f, "CommandApply")
+                             End Sub),
+                      Ui.Step(Function() MessageBox() IsNot Nothing, Sub()
+                                                                         message = MessageText(MessageBox())
+                                                                         MessageBox().Close()
+                                                                     End Sub),
+                      OnTool(Sub(f) Click(f, "btnOK")))
+        Assert.Equal("Machining allowance length should be less than the block length.", message.Trim())
+        Assert.Equal(0.1, Value(doc, "D1@Sketch1@Block1"), 9)
+    End Sub
+
     <Fact>
     Public Sub AStockSizeFromTheLibraryResizesTheBlock()
         Dim app As New SldWorks()
