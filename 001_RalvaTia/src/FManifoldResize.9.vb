@@ -51,7 +51,7 @@ Partial Public Class FManifoldResize
                 MsgBox((resManager.GetString("MachiningAllowanceWidthShouldBeLessThanBlockWidth")), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
                 Cancel = True
                 Exit Sub
-            ElseIf dw1 + dw2 - dDefaultMachiningAllowanceWidth > 99999 Then
+            ElseIf dw1 + dw2 - dDefaultMachiningAllowanceWidth > 999999 Then
                 MsgBox((resManager.GetString("BlockWidthIsTooLargeToCreateTheBlock")), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
                 Cancel = True
                 Exit Sub
@@ -98,7 +98,7 @@ Partial Public Class FManifoldResize
         ElseIf dw1 + dw2 - dDefaultMachiningAllowanceWidth < 0 Or (IsTendsToZero(dw1 + dw2 - dDefaultMachiningAllowanceWidth) = True) Then
             MsgBox((resManager.GetString("MachiningAllowanceWidthCannotBeGreaterThanOrEqualToBlockWidth")), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
             Exit Sub
-        ElseIf dw1 + dw2 - dDefaultMachiningAllowanceWidth > 99999 Then
+        ElseIf dw1 + dw2 - dDefaultMachiningAllowanceWidth > 999999 Then
             MsgBox((resManager.GetString("BlockWidthIsTooLargeToCreateTheBlock")), MsgBoxStyle.Information, DIALOGBOXCAPTION1)
             Exit Sub
         Else
@@ -216,11 +216,11 @@ Partial Public Class FManifoldResize
             txtDeltaH.Select(0, Len(txtDeltaH.Text))
 
         ElseIf bFocusLBox = True Then
-            txtDeltaW.Focus()
-            txtDeltaW.Select(0, Len(txtDeltaW.Text))
-        ElseIf bFocusWBox = True Then
             txtDeltaL.Focus()
             txtDeltaL.Select(0, Len(txtDeltaL.Text))
+        ElseIf bFocusWBox = True Then
+            txtDeltaW.Focus()
+            txtDeltaW.Select(0, Len(txtDeltaW.Text))
         Else
             txtBox.Focus()
             txtBox.Select(0, Len(txtBox.Text))
