@@ -96,7 +96,7 @@ Public Class ModifyBlockNewTests
         File.Delete(name)
     End Function
 
-    ' Job 1: on an empty part, the typed size, the material and the mounting face make the block.
+    ' On an empty part, the typed size, the material and the mounting face make the block.
     <Fact>
     Public Sub DrawsTheTypedBlockWithItsMaterialAndMountingFace()
         Dim app As New SldWorks()
@@ -139,7 +139,7 @@ Public Class ModifyBlockNewTests
                                                             End Sub))
         Assert.Equal(chosen, opened)
     End Sub
-    ' Job 2: length added at a position moves the cavities beyond it (a footprint with its parent
+    ' Length added at a position moves the cavities beyond it (a footprint with its parent
     ' cavity, the engraving with its cavity), height added on top deepens and recolours the
     ' cavities of the top face, and the part is marked as changed.
     <Fact>
@@ -226,7 +226,7 @@ Public Class ModifyBlockNewTests
         Assert.Equal("Please enter a valid value.", message)
         Assert.Equal(0.1, DimValue(doc, "D1@Sketch1"), 6)
     End Sub
-    ' Job 5: the increment steps the change, the expand button collapses the dialog, Enter is OK.
+    ' The increment steps the change, the expand button collapses the dialog, Enter is OK.
     <Fact>
     Public Sub IncrementStepsTheChangeAndEnterAppliesIt()
         Dim app As New SldWorks()
@@ -282,7 +282,7 @@ Public Class ModifyBlockNewTests
         Assert.Equal("Dimension increment should be greater than 0.", message)
         Assert.True(kept)
     End Sub
-    ' Job 3: a stock size used as Height x Length gives the new block's height and length less the
+    ' A stock size used as Height x Length gives the new block's height and length less the
     ' library's allowances, kept in the block attribute with the stock size.
     <Fact>
     Public Sub StockSizeAndOrientationGiveTheNewBlock()
@@ -354,7 +354,7 @@ Public Class ModifyBlockNewTests
         Assert.StartsWith("60 x 80  used as Width x Height", message)
     End Sub
 
-    ' Job 4: allowances typed in the Machining Allowance dialog keep the raw stock, so the block
+    ' Allowances typed in the Machining Allowance dialog keep the raw stock, so the block
     ' follows: 102 mm of stock less 5 mm leaves a 97 mm block.
     <Fact>
     Public Sub AllowanceTakenFromTheDialogSetsTheNetSize()

@@ -9,17 +9,12 @@ Partial Public Class ModifyBlockNew
 
   '' To handle xx.xx1 when + click
 
-  ''PMPE-38098
-  ''PMPE-38098
-
-  'PMPE-127
-
   ''' <summary>
   ''' KeyPress carries no key code, so the code and the Shift state are stored here for
   ''' ModifyBlock_KeyPress.
   ''' </summary>
   Private Sub From_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-    KeyPressKeyCode = e.KeyCode 'PMPE-38098
+    KeyPressKeyCode = e.KeyCode
     ' Passed to ProcessTabKey: True moves forward, False moves backward.
     notShift = Not e.Shift
     isKeyDown = True
@@ -215,7 +210,6 @@ Partial Public Class ModifyBlockNew
       Exit Sub
     End If
 
-#Region "PMPE-106431"
     Dim to_compare As Double
     If optAddW.Checked Then
       to_compare = initialW
@@ -228,7 +222,6 @@ Partial Public Class ModifyBlockNew
     Else
       txtPosW.ForeColor = Color.Red
     End If
-#End Region
   End Sub
 
   Private Sub ModifyBlock_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
@@ -325,14 +318,12 @@ Partial Public Class ModifyBlockNew
   Private Sub NumericUpDownH_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDownH.ValueChanged
     Dim tempL As Double = 0, tempW As Double = 0, TempH As Double = 0
 
-    ''PMPE-1479
     If Not (CDbl(NumericUpDownH.Value) < Me.BlockH) And (optRemoveH.Checked = True) Then
       Me.NumericUpDownH.ForeColor = System.Drawing.Color.Red
       Exit Sub
     Else
       Me.NumericUpDownH.ForeColor = Me.ForeColor
     End If
-    ''PMPE-1479
     Try
       ' The initial sizes are swapped for the Block sizes only for the DrawPreviewBody call. They
       ' are restored before PopulateCurrentDim and the delta bodies are built, so keep this order.
@@ -348,7 +339,6 @@ Partial Public Class ModifyBlockNew
       initialL = tempL
       initialW = tempW
       initialH = TempH
-      ''PMPE1479
       Try
         Dim dCurrentL As Double, dCurrentW As Double, dCurrentH As Double
         PopulateCurrentDim(dCurrentL, dCurrentW, dCurrentH)
@@ -360,7 +350,6 @@ Partial Public Class ModifyBlockNew
           ' A position past the new limit is clamped to it, rounded to 4 decimals, and the thumb
           ' moves to the last reachable value.
           If (EvaluateToDouble(txtPosH.Text) > BlockH - CDbl(NumericUpDownH.Value)) Then
-            'PMPE-106902
             Me.txtPosH.Text = Math.Round(BlockH - CDbl(NumericUpDownH.Value), 4)
             Me.ScrollBarH.Value = Me.ScrollBarH.Maximum - Me.ScrollBarH.LargeChange + 1
           End If
@@ -376,31 +365,26 @@ Partial Public Class ModifyBlockNew
           deltaLBody = CreateDeltaBody(ManifoldDirection.AlongLength, EvaluateToDouble(txtPosL.Text), CDbl(NumericUpDownL.Value), dCurrentL, dCurrentW, dCurrentH, False)
         End If
 
-        'PMPE-106906
         currentH = NumericUpDownCurrentH + CDbl(NumericUpDownH.Value) * getMultiplier(optAddH) + currentMAH
         Me.txtH.Text = currentH - Me.currentMAH
         lbRawStockValue.Text = getRawStackLabel()
-        'PMPE-106906
 
 
       Catch ex As Exception
 
       End Try
-      ''PMPE1479
     Catch ex As Exception
     End Try
   End Sub
 
   Private Sub NumericUpDownL_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDownL.ValueChanged
     Dim tempL As Double = 0, tempW As Double = 0, TempH As Double = 0
-    '' PMPE-79566
     If Not (CDbl(NumericUpDownL.Value) < Me.BlockL) And (optRemoveL.Checked = True) Then
       Me.NumericUpDownL.ForeColor = System.Drawing.Color.Red
       Exit Sub
     Else
       Me.NumericUpDownL.ForeColor = Me.ForeColor
     End If
-    '' PMPE-79566
     Try
       tempL = initialL
       tempW = initialW
@@ -414,15 +398,12 @@ Partial Public Class ModifyBlockNew
       initialL = tempL
       initialW = tempW
       initialH = TempH
-      ''PMPE1479
       Try
         Dim dCurrentL As Double, dCurrentW As Double, dCurrentH As Double
         PopulateCurrentDim(dCurrentL, dCurrentW, dCurrentH)
         If (optRemoveL.Checked = True) Then
-          ''PMPE1479
           Me.ScrollBarL.Maximum = CInt((BlockL - CDbl(NumericUpDownL.Value)) / scrollIncrement + Me.ScrollBarL.LargeChange - 1)
           If (EvaluateToDouble(txtPosL.Text) > BlockL - CDbl(NumericUpDownL.Value)) Then
-            'PMPE-106902
             Me.txtPosL.Text = Math.Round(BlockL - CDbl(NumericUpDownL.Value), 4)
             Me.ScrollBarL.Value = Me.ScrollBarL.Maximum - Me.ScrollBarL.LargeChange + 1
           End If
@@ -437,17 +418,14 @@ Partial Public Class ModifyBlockNew
         End If
 
 
-        'PMPE-106906
         currentL = NumericUpDownCurrentL + CDbl(NumericUpDownL.Value) * getMultiplier(optAddL) + currentMAL
         Me.txtL.Text = currentL - Me.currentMAL
         lbRawStockValue.Text = getRawStackLabel()
-        'PMPE-106906
 
 
       Catch ex As Exception
 
       End Try
-      ''PMPE1479
     Catch ex As Exception
 
     End Try
@@ -455,14 +433,12 @@ Partial Public Class ModifyBlockNew
 
   Private Sub NumericUpDownW_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDownW.ValueChanged
     Dim tempL As Double = 0, tempW As Double = 0, TempH As Double = 0
-    ''PMPE-1479
     If Not (CDbl(NumericUpDownW.Value) < Me.BlockW) And (optRemoveW.Checked = True) Then
       Me.NumericUpDownW.ForeColor = System.Drawing.Color.Red
       Exit Sub
     Else
       Me.NumericUpDownW.ForeColor = Me.ForeColor
     End If
-    ''PMPE-1479
     Try
       tempL = initialL
       tempW = initialW
@@ -476,7 +452,6 @@ Partial Public Class ModifyBlockNew
       initialL = tempL
       initialW = tempW
       initialH = TempH
-      ''PMPE1479
       Try
         Dim dCurrentL As Double, dCurrentW As Double, dCurrentH As Double
         PopulateCurrentDim(dCurrentL, dCurrentW, dCurrentH)
@@ -485,7 +460,6 @@ Partial Public Class ModifyBlockNew
           ' the removal.
           Me.ScrollBarW.Maximum = CInt((BlockW - CDbl(NumericUpDownW.Value)) / scrollIncrement + Me.ScrollBarW.LargeChange - 1)
           If (EvaluateToDouble(txtPosW.Text) > BlockW - CDbl(NumericUpDownW.Value)) Then
-            'PMPE-106902
             Me.txtPosW.Text = Math.Round(BlockW - CDbl(NumericUpDownW.Value), 4)
             Me.ScrollBarW.Value = Me.ScrollBarW.Maximum - Me.ScrollBarW.LargeChange + 1
           End If
@@ -500,17 +474,14 @@ Partial Public Class ModifyBlockNew
         End If
 
 
-        'PMPE-106906
         currentW = NumericUpDownCurrentW + CDbl(NumericUpDownW.Value) * getMultiplier(optAddW) + currentMAW
         Me.txtW.Text = currentW - Me.currentMAW
         lbRawStockValue.Text = getRawStackLabel()
-        'PMPE-106906
 
 
       Catch ex As Exception
 
       End Try
-      ''PMPE1479
     Catch ex As Exception
 
     End Try
@@ -577,7 +548,6 @@ Partial Public Class ModifyBlockNew
 
   End Sub
 
-  ''PMPE-38098
   Private Sub ModifyBlock_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
     ' Enter confirms, and Tab moves focus backwards when Shift is held. Escape cancels only once
     ' the form has been shown.
@@ -594,7 +564,6 @@ Partial Public Class ModifyBlockNew
       End If
     End If
   End Sub
-  ''PMPE-38098
   ''' <summary>
   ''' Set resource manager
   ''' </summary>
@@ -631,7 +600,6 @@ Partial Public Class ModifyBlockNew
   End Sub
 
   Private Function ChangeValueAccToDPI(ByVal InpVal As Double) As Double
-    'PMPE-72910
     Return CavityData.ChangeDimValueAccordingToDPI(InpVal, Me)
   End Function
 End Class

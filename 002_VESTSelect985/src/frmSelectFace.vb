@@ -213,7 +213,7 @@ Friend Class frmSelectFace
         'this should run if we are closing the form without clicking on Cancel button
         'IsCancel must be set as True if the user clicks on Cancel button
         Try
-            'To prevent error report, because sometimes this form is pre loaded before opening any part file. RC936108 
+            'To prevent error report, because sometimes this form is pre loaded before opening any part file. 
             IsCancel = True
             IsLoaded = False
 
