@@ -164,75 +164,75 @@ Partial Public Module CommonFunctions
         End If
     End Sub
     Public Sub ProcessTextBoxForNumericValue(ByRef oTxtBox As TextBox, ByRef e As System.Windows.Forms.KeyPressEventArgs, Optional ByVal AllowNegative As Boolean = False)
-        Dim OSWIntegerE8 As Short
-        OSWIntegerE8 = Asc(e.KeyChar)
-        If OSWIntegerE8 <> 8 Then
-            If OSWIntegerE8 = 45 And AllowNegative Then ' to allow negative values
+        Dim KeyAscii As Short
+        KeyAscii = Asc(e.KeyChar)
+        If KeyAscii <> 8 Then
+            If KeyAscii = 45 And AllowNegative Then ' to allow negative values
                 ' minus can only be the first character
                 If oTxtBox.SelectionStart <> 0 Then
-                    OSWIntegerE8 = 0
+                    KeyAscii = 0
                 End If
-            ElseIf Not IsNumeric(oTxtBox.Text & Chr(OSWIntegerE8) & "1") Or OSWIntegerE8 = 101 Or OSWIntegerE8 = 69 Or OSWIntegerE8 = 45 Then
-                OSWIntegerE8 = 0
+            ElseIf Not IsNumeric(oTxtBox.Text & Chr(KeyAscii) & "1") Or KeyAscii = 101 Or KeyAscii = 69 Or KeyAscii = 45 Then
+                KeyAscii = 0
             End If
         End If
         ' Chr(0) together with Handled = True stops the key from reaching the box. Backspace (8)
         ' always passes through unchanged.
-        e.KeyChar = Chr(OSWIntegerE8)
-        If OSWIntegerE8 = 0 Then
+        e.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
         oTxtBox.GetFirstCharIndexOfCurrentLine()
     End Sub
     Public Sub ProcessTextBoxForNumericValueNew(ByRef oTxtBox As TextBox, ByRef e As System.Windows.Forms.KeyPressEventArgs, ByVal nDecimal As Integer, Optional ByVal AllowNegative As Boolean = False)
-        Dim OSWIntegerE8 As Short
-        OSWIntegerE8 = Asc(e.KeyChar)
-        If OSWIntegerE8 <> 8 Then
-            If OSWIntegerE8 = 45 And AllowNegative Then ' to allow negative values
+        Dim KeyAscii As Short
+        KeyAscii = Asc(e.KeyChar)
+        If KeyAscii <> 8 Then
+            If KeyAscii = 45 And AllowNegative Then ' to allow negative values
                 ' minus can only be the first character
                 If oTxtBox.SelectionStart <> 0 Then
-                    OSWIntegerE8 = 0
+                    KeyAscii = 0
                 End If
-            ElseIf ((Not IsNumeric(oTxtBox.Text & Chr(OSWIntegerE8) & "1") Or OSWIntegerE8 = 101 Or OSWIntegerE8 = 69 Or OSWIntegerE8 = 45) And (OSWIntegerE8 <> 46)) Or (OSWIntegerE8 = 46 And oTxtBox.Text.Contains(".")) Then
-                OSWIntegerE8 = 0
+            ElseIf ((Not IsNumeric(oTxtBox.Text & Chr(KeyAscii) & "1") Or KeyAscii = 101 Or KeyAscii = 69 Or KeyAscii = 45) And (KeyAscii <> 46)) Or (KeyAscii = 46 And oTxtBox.Text.Contains(".")) Then
+                KeyAscii = 0
             End If
         End If
-        e.KeyChar = Chr(OSWIntegerE8)
-        If OSWIntegerE8 = 0 Then
+        e.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
     End Sub
 
     Public Sub ProcessComboBoxForNumericValue(ByRef ComboBox As ComboBox, ByRef e As System.Windows.Forms.KeyPressEventArgs, Optional ByVal AllowNegative As Boolean = False)
-        Dim OSWIntegerE8 As Short
-        OSWIntegerE8 = Asc(e.KeyChar)
-        If OSWIntegerE8 <> 8 Then
-            If OSWIntegerE8 = 45 And AllowNegative Then ' to allow negative values
+        Dim KeyAscii As Short
+        KeyAscii = Asc(e.KeyChar)
+        If KeyAscii <> 8 Then
+            If KeyAscii = 45 And AllowNegative Then ' to allow negative values
                 ' minus can only be the first character
                 If ComboBox.SelectionStart <> 0 Then
-                    OSWIntegerE8 = 0
+                    KeyAscii = 0
                 End If
-            ElseIf Not IsNumeric(ComboBox.Text & Chr(OSWIntegerE8) & "1") Or OSWIntegerE8 = 101 Or OSWIntegerE8 = 69 Or OSWIntegerE8 = 45 Then
-                OSWIntegerE8 = 0
+            ElseIf Not IsNumeric(ComboBox.Text & Chr(KeyAscii) & "1") Or KeyAscii = 101 Or KeyAscii = 69 Or KeyAscii = 45 Then
+                KeyAscii = 0
             End If
         End If
-        e.KeyChar = Chr(OSWIntegerE8)
-        If OSWIntegerE8 = 0 Then
+        e.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
     End Sub
     Public Sub ProcessTextBoxForIntegerValue(ByRef oTxtBox As TextBox, ByRef e As System.Windows.Forms.KeyPressEventArgs)
-        Dim OSWIntegerE8 As Short
-        OSWIntegerE8 = Asc(e.KeyChar)
-        If OSWIntegerE8 <> 8 Then
+        Dim KeyAscii As Short
+        KeyAscii = Asc(e.KeyChar)
+        If KeyAscii <> 8 Then
             ' Only backspace and characters that Char.IsNumber accepts pass here. '-' and '.' are
             ' always rejected.
             If Not Char.IsNumber(e.KeyChar) Then
-                OSWIntegerE8 = 0
+                KeyAscii = 0
             End If
         End If
-        e.KeyChar = Chr(OSWIntegerE8)
-        If OSWIntegerE8 = 0 Then
+        e.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
             e.Handled = True
         End If
     End Sub
