@@ -46,11 +46,11 @@ Partial Public Module CommonFunctions
 
                         swAttDef = SwApp.DefineAttribute(ATTB_SET_VESTMDTOOLSVIRTUALPART)
 
-                        swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                        swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                         If swAtt Is Nothing Then
                             swAttDef.AddParameter(ATTBName, swParamType_e.swParamTypeDouble, 0, 0)
                             swAttDef.Register()
-                            swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                            swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                             swAttParameter = swAtt.GetParameter(ATTBName)
                             Exit Do
                         Else
@@ -60,7 +60,7 @@ Partial Public Module CommonFunctions
 
                                 swAttDef.AddParameter(ATTB_VESTVIRTUALCAVITIES, swParamType_e.swParamTypeDouble, 0, 0)
                                 swAttDef.Register()
-                                swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                                swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                                 swAttParameter = swAtt.GetParameter(ATTBName)
                                 Exit Do
                             End If
@@ -126,7 +126,7 @@ Partial Public Module CommonFunctions
                 swAttDef = SwApp.DefineAttribute(ATTB_SET_VESTMDTOOLSVIRTUALPART)
                 ' A Nothing result is taken to mean the definition still needs its parameters and
                 ' registration, which are added before the instance is tried again.
-                swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                 If swAtt Is Nothing Then
                     swAttDef.AddParameter(ATTB_VESTVIRTUALCAVITIES, swParamType_e.swParamTypeDouble, 0, 0)
                     swAttDef.AddParameter(ATTB_VESTVIRTUALENVELOPES, swParamType_e.swParamTypeDouble, 0, 0)
@@ -135,7 +135,7 @@ Partial Public Module CommonFunctions
                     swAttDef.AddParameter(ATTB_VESTVIRTUALORING, swParamType_e.swParamTypeDouble, 0, 0)
                     swAttDef.AddParameter("Virtual", swParamType_e.swParamTypeDouble, 0, 0)
                     swAttDef.Register()
-                    swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                    swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                     swAttParameter = swAtt.GetParameter(ATTBName)
                 Else
                     swAttParameter = swAtt.GetParameter(ATTBName)
@@ -145,7 +145,7 @@ Partial Public Module CommonFunctions
                         swAtt.Delete(True)
                         swAttDef.AddParameter(ATTB_VESTVIRTUALCAVITIES, swParamType_e.swParamTypeDouble, 0, 0)
                         swAttDef.Register()
-                        swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                        swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                     End If
                 End If
             Else
@@ -197,7 +197,7 @@ Partial Public Module CommonFunctions
         Dim swAtt As Attribute
         If vfeat2 Is Nothing Then
             swAttDef = SwApp.DefineAttribute(ATTB_SET_VESTMDTOOLSVIRTUALPART)
-            swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+            swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
             If swAtt Is Nothing Then
 
                 swAttDef.AddParameter(ATTB_VESTVIRTUALCAVITIES, swParamType_e.swParamTypeDouble, 0, 0)
@@ -208,7 +208,7 @@ Partial Public Module CommonFunctions
                 ' The marker parameter is set to the text "Virtual" rather than left empty.
                 swAttDef.AddParameter("Virtual", swParamType_e.swParamTypeDouble, 0, 0)
                 swAttDef.Register()
-                swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                 cutAttparams = swAtt.GetParameter(ATTB_VESTVIRTUALCAVITIES)
                 ' Initial values go to the active configuration only, while
                 ' VirtualPartAttributeRemoveCavID writes to all configurations.
@@ -238,7 +238,7 @@ Partial Public Module CommonFunctions
                     swAttDef.AddParameter(ATTB_VESTVIRTUALORING, swParamType_e.swParamTypeDouble, 0, 0)
                     swAttDef.AddParameter("Virtual", swParamType_e.swParamTypeDouble, 0, 0)
                     swAttDef.Register()
-                    swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                    swAtt = swAttDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                     cutAttparams = swAtt.GetParameter(ATTB_VESTVIRTUALCAVITIES)
                 End If
                 ' An instance that CreateInstance5 returned is reset here, so every stored list is
@@ -327,7 +327,7 @@ Partial Public Module CommonFunctions
             swAttDef = SwApp.DefineAttribute(keyStr)
             ' The definition and instance share the same per-feature name, so each feature has its
             ' own definition.
-            swAtt = swAttDef.CreateInstance5(oModel, swEnt, keyStr, 1, 1)
+            swAtt = swAttDef.CreateInstance5(oModel, swEnt, keyStr, 1, swInConfigurationOpts_e.swThisConfiguration)
             If swAtt Is Nothing Then
 
                 ' Lite mode stores the structure under "VirtualCavityStructureL". An attribute
@@ -344,7 +344,7 @@ Partial Public Module CommonFunctions
                 swAttDef.AddParameter(ATTB_PARENTFEATUREID, swParamType_e.swParamTypeDouble, 0, 0)
                 swAttDef.AddParameter(ATTB_ENTITYTYPE, swParamType_e.swParamTypeDouble, 0, 0)
                 swAttDef.Register()
-                swAtt = swAttDef.CreateInstance5(oModel, swEnt, keyStr, 1, 1)
+                swAtt = swAttDef.CreateInstance5(oModel, swEnt, keyStr, 1, swInConfigurationOpts_e.swThisConfiguration)
                 If CavityData.IsMDToolsLite Then
                     swAttParameter = swAtt.GetParameter("VirtualCavityStructureL")
                 Else
@@ -386,7 +386,7 @@ Partial Public Module CommonFunctions
                     swAttDef.AddParameter(ATTB_PARENTFEATUREID, swParamType_e.swParamTypeDouble, 0, 0)
                     swAttDef.AddParameter(ATTB_ENTITYTYPE, swParamType_e.swParamTypeDouble, 0, 0)
                     swAttDef.Register()
-                    swAtt = swAttDef.CreateInstance5(oModel, swEnt, keyStr, 1, 1)
+                    swAtt = swAttDef.CreateInstance5(oModel, swEnt, keyStr, 1, swInConfigurationOpts_e.swThisConfiguration)
                     If CavityData.IsMDToolsLite Then
                         swAttParameter = swAtt.GetParameter("VirtualCavityStructureL")
                     Else

@@ -227,7 +227,7 @@ Partial Public Module CommonFunctions
                     ' The offset stays 0 when the dimension name is empty or no selection sketch
                     ' is found.
                     If Desc <> "" AndAlso GetSelectionSketch(UCData, Sketch) Then
-                        Diameter = CType(CType(Sketch, SolidWorks.Interop.sldworks.Feature).Parameter(Desc), SolidWorks.Interop.sldworks.Dimension).GetSystemValue3(1, "")
+                        Diameter = CType(CType(Sketch, SolidWorks.Interop.sldworks.Feature).Parameter(Desc), SolidWorks.Interop.sldworks.Dimension).GetSystemValue3(SolidWorks.Interop.swconst.swInConfigurationOpts_e.swThisConfiguration, "")
 
                         ' return offset distance here.
                         If Math.Abs((2 * oUtility.GetValueFromInternalUnit(Diameter(0), LengthUnit)) - EvaluateToDoubleT(Str1)) < 0.0001 Then

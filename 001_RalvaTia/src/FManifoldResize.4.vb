@@ -184,7 +184,7 @@ Partial Public Class FManifoldResize
             oModel.Extension.FinishRecordingUndoObject("ModifyBlock")
         End If
 
-        oModel.ActiveView.FrameState = 1
+        oModel.ActiveView.FrameState = swWindowState_e.swWindowMaximized
         ' Sets the input-dimension-on-create preference to the value held in
         ' ToggleInputDimValueOnCreate.
         swApp.SetUserPreferenceToggle(swUserPreferenceToggle_e.swInputDimValOnCreate, ToggleInputDimValueOnCreate)

@@ -288,7 +288,7 @@ Partial Public Class FManifoldResize
         swModeler = swApp.GetModeler()
         PreviewBody = swModeler.CreateBodyFromBox(coord)
         If Not PreviewBody Is Nothing Then
-            Call PreviewBody.Display2(oModel, RGB(252, 254, 192), 0)
+            Call PreviewBody.Display2(oModel, RGB(252, 254, 192), swTempBodySelectOptions_e.swTempBodySelectOptionNone)
             Dim MaterialValues As Object = PreviewBody.MaterialPropertyValues2
             ' Index 7 of the material values is transparency. Setting it to 0.85 makes the preview
             ' mostly see-through, so the block can still be seen behind it.

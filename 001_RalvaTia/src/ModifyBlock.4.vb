@@ -57,7 +57,7 @@ Partial Public Class ModifyBlock
             ' are only added and registered when that returns Nothing, and then the instance is
             ' created again.
             attDef = CType(swApp.DefineAttribute("VESTSWMDTOOLSBLOCKATTRIBUTESET_1"), AttributeDef)
-            oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, 1)
+            oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, swInConfigurationOpts_e.swThisConfiguration)
 
             If oAttrib Is Nothing Then
 
@@ -76,29 +76,29 @@ Partial Public Class ModifyBlock
 
                 attDef.Register()
 
-                oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, 1)
+                oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, swInConfigurationOpts_e.swThisConfiguration)
                 oParam = oAttrib.GetParameter("MachiningAllowanceWidth")
-                oParam.SetDoubleValue2(dMAW, 1, "")
+                oParam.SetDoubleValue2(dMAW, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("MachiningAllowanceHeight")
-                oParam.SetDoubleValue2(dMAH, 1, "")
+                oParam.SetDoubleValue2(dMAH, swInConfigurationOpts_e.swThisConfiguration, "")
                 oParam = oAttrib.GetParameter("MachiningAllowanceLength")
-                oParam.SetDoubleValue2(dMAL, 1, "")
+                oParam.SetDoubleValue2(dMAL, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("MaterialOption")
-                oParam.SetStringValue2(sMaterialName, 1, "")
+                oParam.SetStringValue2(sMaterialName, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("MountingFace")
-                oParam.SetStringValue2(strMountingFace, 1, "")
+                oParam.SetStringValue2(strMountingFace, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("BlockLength")
-                oParam.SetStringValue2(strBlockLengthDimnName, 1, "")
+                oParam.SetStringValue2(strBlockLengthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("BlockWidth")
-                oParam.SetStringValue2(strBlockWidthDimnName, 1, "")
+                oParam.SetStringValue2(strBlockWidthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("BlockHeight")
-                oParam.SetStringValue2(strBlockHeightDimnName, 1, "")
+                oParam.SetStringValue2(strBlockHeightDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
             Else
                 ' An existing instance without this parameter is deleted and rebuilt with the full
                 ' parameter list. Only this parameter is checked; the others are assumed present
@@ -116,30 +116,30 @@ Partial Public Class ModifyBlock
                     attDef.AddParameter("BlockWidth", 1, 0, 0)
                     attDef.Register()
 
-                    oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, 1)
+                    oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, swInConfigurationOpts_e.swThisConfiguration)
                     oParam = oAttrib.GetParameter("MachiningAllowanceWidth")
                 End If
-                oParam.SetDoubleValue2(dMAW, 1, "")
+                oParam.SetDoubleValue2(dMAW, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("MachiningAllowanceHeight")
-                oParam.SetDoubleValue2(dMAH, 1, "")
+                oParam.SetDoubleValue2(dMAH, swInConfigurationOpts_e.swThisConfiguration, "")
                 oParam = oAttrib.GetParameter("MachiningAllowanceLength")
-                oParam.SetDoubleValue2(dMAL, 1, "")
+                oParam.SetDoubleValue2(dMAL, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("MaterialOption")
-                oParam.SetStringValue2(sMaterialName, 1, "")
+                oParam.SetStringValue2(sMaterialName, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("MountingFace")
-                oParam.SetStringValue2(strMountingFace, 1, "")
+                oParam.SetStringValue2(strMountingFace, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("BlockLength")
-                oParam.SetStringValue2(strBlockLengthDimnName, 1, "")
+                oParam.SetStringValue2(strBlockLengthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("BlockWidth")
-                oParam.SetStringValue2(strBlockWidthDimnName, 1, "")
+                oParam.SetStringValue2(strBlockWidthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 oParam = oAttrib.GetParameter("BlockHeight")
-                oParam.SetStringValue2(strBlockHeightDimnName, 1, "")
+                oParam.SetStringValue2(strBlockHeightDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
             End If
 
         Else
@@ -147,27 +147,27 @@ Partial Public Class ModifyBlock
             oAttrib = CType(oFeat.GetSpecificFeature2(), Attribute)
 
             oParam = oAttrib.GetParameter("MachiningAllowanceWidth")
-            oParam.SetDoubleValue2(dMAW, 1, "")
+            oParam.SetDoubleValue2(dMAW, swInConfigurationOpts_e.swThisConfiguration, "")
 
             oParam = oAttrib.GetParameter("MachiningAllowanceHeight")
-            oParam.SetDoubleValue2(dMAH, 1, "")
+            oParam.SetDoubleValue2(dMAH, swInConfigurationOpts_e.swThisConfiguration, "")
             oParam = oAttrib.GetParameter("MachiningAllowanceLength")
-            oParam.SetDoubleValue2(dMAL, 1, "")
+            oParam.SetDoubleValue2(dMAL, swInConfigurationOpts_e.swThisConfiguration, "")
 
             oParam = oAttrib.GetParameter("MaterialOption")
-            oParam.SetStringValue2(sMaterialName, 1, "")
+            oParam.SetStringValue2(sMaterialName, swInConfigurationOpts_e.swThisConfiguration, "")
             oParam = oAttrib.GetParameter("MountingFace")
 
-            oParam.SetStringValue2(strMountingFace, 1, "")
+            oParam.SetStringValue2(strMountingFace, swInConfigurationOpts_e.swThisConfiguration, "")
             oParam = oAttrib.GetParameter("BlockLength")
 
-            oParam.SetStringValue2(strBlockLengthDimnName, 1, "")
+            oParam.SetStringValue2(strBlockLengthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
 
             oParam = oAttrib.GetParameter("BlockWidth")
-            oParam.SetStringValue2(strBlockWidthDimnName, 1, "")
+            oParam.SetStringValue2(strBlockWidthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
             oParam = oAttrib.GetParameter("BlockHeight")
 
-            oParam.SetStringValue2(strBlockHeightDimnName, 1, "")
+            oParam.SetStringValue2(strBlockHeightDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
 
         End If
 
@@ -183,13 +183,13 @@ Partial Public Class ModifyBlock
 
             If oFeat Is Nothing Then
                 attDef = CType(swApp.DefineAttribute("VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT"), AttributeDef)
-                oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, 1)
+                oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, swInConfigurationOpts_e.swThisConfiguration)
                 If oAttrib Is Nothing Then
                     attDef.AddParameter("PartPressureUnit", 1, 0, 0)
                     attDef.Register()
-                    oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, 1)
+                    oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, swInConfigurationOpts_e.swThisConfiguration)
                     oParam = oAttrib.GetParameter("PartPressureUnit")
-                    oParam.SetStringValue2(strPresureUnit, 1, "")
+                    oParam.SetStringValue2(strPresureUnit, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 Else
                     oParam = oAttrib.GetParameter("PartPressureUnit")
@@ -197,16 +197,16 @@ Partial Public Class ModifyBlock
                         oAttrib.Delete(True)
                         attDef.AddParameter("PartPressureUnit", 1, 0, 0)
                         attDef.Register()
-                        oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, 1)
+                        oAttrib = attDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, swInConfigurationOpts_e.swThisConfiguration)
                         oParam = oAttrib.GetParameter("PartPressureUnit")
                     End If
-                    oParam.SetStringValue2(strPresureUnit, 1, "")
+                    oParam.SetStringValue2(strPresureUnit, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 End If
             Else
                 oAttrib = CType(oFeat.GetSpecificFeature2(), Attribute)
                 oParam = oAttrib.GetParameter("PartPressureUnit")
-                oParam.SetStringValue2(strPresureUnit, 1, "")
+                oParam.SetStringValue2(strPresureUnit, swInConfigurationOpts_e.swThisConfiguration, "")
 
             End If
 

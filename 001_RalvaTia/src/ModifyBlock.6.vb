@@ -45,7 +45,7 @@ Partial Public Class ModifyBlock
                         UpdatedSolidworksGraphicRedraw(oModel)
                     End If
                 Else
-                    deltaHBody.Display2(CType(oModel, PartDoc), HBodyColor, 0)
+                    deltaHBody.Display2(oModel, HBodyColor, swTempBodySelectOptions_e.swTempBodySelectOptionNone)
                     Dim matProps As Object
                     matProps = deltaHBody.MaterialPropertyValues2
                     ' Index 7 of the material property array is transparency; 0.75 draws the slice
@@ -72,7 +72,7 @@ Partial Public Class ModifyBlock
                         UpdatedSolidworksGraphicRedraw(oModel)
                     End If
                 Else
-                    deltaLBody.Display2(CType(oModel, PartDoc), LBodyColor, 0)
+                    deltaLBody.Display2(oModel, LBodyColor, swTempBodySelectOptions_e.swTempBodySelectOptionNone)
                     Dim matProps As Object
                     matProps = deltaLBody.MaterialPropertyValues2
                     matProps(7) = 0.75
@@ -97,7 +97,7 @@ Partial Public Class ModifyBlock
                         UpdatedSolidworksGraphicRedraw(oModel)
                     End If
                 Else
-                    deltaWBody.Display2(CType(oModel, PartDoc), WBodyColor, 0)
+                    deltaWBody.Display2(oModel, WBodyColor, swTempBodySelectOptions_e.swTempBodySelectOptionNone)
                     Dim matProps As Object
                     matProps = deltaWBody.MaterialPropertyValues2
                     matProps(7) = 0.75

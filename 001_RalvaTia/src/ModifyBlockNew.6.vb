@@ -31,7 +31,7 @@ Partial Public Class ModifyBlockNew
             ' A Nothing instance is taken to mean the definition has no parameters yet. They are
             ' added and registered, then the instance is created again. AddParameter must come
             ' before Register.
-            blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, 1)
+            blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, swInConfigurationOpts_e.swThisConfiguration)
             If blockAtt Is Nothing Then
                 attAttDef.AddParameter("MachiningAllowanceWidth", swParamType_e.swParamTypeDouble, 0, 0)
                 attAttDef.AddParameter("MachiningAllowanceHeight", swParamType_e.swParamTypeDouble, 0, 0)
@@ -46,32 +46,32 @@ Partial Public Class ModifyBlockNew
                 attAttDef.AddParameter("MachiningAllowanceFromLibrary", swParamType_e.swParamTypeString, 0, 0)
                 attAttDef.AddParameter("MaterialType", swParamType_e.swParamTypeString, 0, 0)
                 attAttDef.Register()
-                blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, 1)
+                blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, swInConfigurationOpts_e.swThisConfiguration)
                 attParam = blockAtt.GetParameter("MachiningAllowanceWidth")
-                attParam.SetDoubleValue2(dMAW, 1, "")
+                attParam.SetDoubleValue2(dMAW, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MachiningAllowanceHeight")
-                attParam.SetDoubleValue2(dMAH, 1, "")
+                attParam.SetDoubleValue2(dMAH, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MachiningAllowanceLength")
-                attParam.SetDoubleValue2(dMAL, 1, "")
+                attParam.SetDoubleValue2(dMAL, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MaterialOption")
-                attParam.SetStringValue2(sMaterialName, 1, "")
+                attParam.SetStringValue2(sMaterialName, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MountingFace")
-                attParam.SetStringValue2(strMountingFace, 1, "")
+                attParam.SetStringValue2(strMountingFace, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("BlockLength")
-                attParam.SetStringValue2(strBlockLengthDimnName, 1, "")
+                attParam.SetStringValue2(strBlockLengthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("BlockWidth")
-                attParam.SetStringValue2(strBlockWidthDimnName, 1, "")
+                attParam.SetStringValue2(strBlockWidthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("BlockHeight")
-                attParam.SetStringValue2(strBlockHeightDimnName, 1, "")
+                attParam.SetStringValue2(strBlockHeightDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MATERIALCROSS_SECTION")
-                attParam.SetStringValue2(MaterialCrossSection, 1, "")
+                attParam.SetStringValue2(MaterialCrossSection, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MATERIALCROSS_SECTIONVALUES")
-                attParam.SetStringValue2(MaterialCrossSectionValues, 1, "")
+                attParam.SetStringValue2(MaterialCrossSectionValues, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MachiningAllowanceFromLibrary")
                 ' The Boolean is stored as the text "True" or "False" through implicit conversion.
-                attParam.SetStringValue2(isAllowanceFromLibrary, 1, "")
+                attParam.SetStringValue2(isAllowanceFromLibrary, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MaterialType")
-                attParam.SetStringValue2(MaterialType, 1, "")
+                attParam.SetStringValue2(MaterialType, swInConfigurationOpts_e.swThisConfiguration, "")
             Else
                 attParam = blockAtt.GetParameter("MachiningAllowanceWidth")
                 ' The definition exists but lacks the width parameter. The partial instance is
@@ -92,73 +92,73 @@ Partial Public Class ModifyBlockNew
                     attAttDef.AddParameter("MachiningAllowanceFromLibrary", swParamType_e.swParamTypeString, 0, 0)
                     attAttDef.AddParameter("MaterialType", swParamType_e.swParamTypeString, 0, 0)
                     attAttDef.Register()
-                    blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, 1)
+                    blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESET_1", 1, swInConfigurationOpts_e.swThisConfiguration)
                     attParam = blockAtt.GetParameter("MachiningAllowanceWidth")
                 End If
-                attParam.SetDoubleValue2(dMAW, 1, "")
+                attParam.SetDoubleValue2(dMAW, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 attParam = blockAtt.GetParameter("MachiningAllowanceHeight")
-                attParam.SetDoubleValue2(dMAH, 1, "")
+                attParam.SetDoubleValue2(dMAH, swInConfigurationOpts_e.swThisConfiguration, "")
 
                 attParam = blockAtt.GetParameter("MachiningAllowanceLength")
-                attParam.SetDoubleValue2(dMAL, 1, "")
+                attParam.SetDoubleValue2(dMAL, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MaterialOption")
-                attParam.SetStringValue2(sMaterialName, 1, "")
+                attParam.SetStringValue2(sMaterialName, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MountingFace")
-                attParam.SetStringValue2(strMountingFace, 1, "")
+                attParam.SetStringValue2(strMountingFace, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("BlockLength")
-                attParam.SetStringValue2(strBlockLengthDimnName, 1, "")
+                attParam.SetStringValue2(strBlockLengthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("BlockWidth")
-                attParam.SetStringValue2(strBlockWidthDimnName, 1, "")
+                attParam.SetStringValue2(strBlockWidthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("BlockHeight")
-                attParam.SetStringValue2(strBlockHeightDimnName, 1, "")
+                attParam.SetStringValue2(strBlockHeightDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MATERIALCROSS_SECTION")
-                attParam.SetStringValue2(MaterialCrossSection, 1, "")
+                attParam.SetStringValue2(MaterialCrossSection, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MATERIALCROSS_SECTIONVALUES")
-                attParam.SetStringValue2(MaterialCrossSectionValues, 1, "")
+                attParam.SetStringValue2(MaterialCrossSectionValues, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MachiningAllowanceFromLibrary")
-                attParam.SetStringValue2(isAllowanceFromLibrary, 1, "")
+                attParam.SetStringValue2(isAllowanceFromLibrary, swInConfigurationOpts_e.swThisConfiguration, "")
                 attParam = blockAtt.GetParameter("MaterialType")
-                attParam.SetStringValue2(MaterialType, 1, "")
+                attParam.SetStringValue2(MaterialType, swInConfigurationOpts_e.swThisConfiguration, "")
             End If
         Else
             blockAtt = blockSelectOption.GetSpecificFeature2()
             attParam = blockAtt.GetParameter("MachiningAllowanceWidth")
-            attParam.SetDoubleValue2(dMAW, 1, "")
+            attParam.SetDoubleValue2(dMAW, swInConfigurationOpts_e.swThisConfiguration, "")
 
             attParam = blockAtt.GetParameter("MachiningAllowanceHeight")
-            attParam.SetDoubleValue2(dMAH, 1, "")
+            attParam.SetDoubleValue2(dMAH, swInConfigurationOpts_e.swThisConfiguration, "")
 
             attParam = blockAtt.GetParameter("MachiningAllowanceLength")
-            attParam.SetDoubleValue2(dMAL, 1, "")
+            attParam.SetDoubleValue2(dMAL, swInConfigurationOpts_e.swThisConfiguration, "")
             attParam = blockAtt.GetParameter("MaterialOption")
-            attParam.SetStringValue2(sMaterialName, 1, "")
+            attParam.SetStringValue2(sMaterialName, swInConfigurationOpts_e.swThisConfiguration, "")
 
             attParam = blockAtt.GetParameter("MountingFace")
-            attParam.SetStringValue2(strMountingFace, 1, "")
+            attParam.SetStringValue2(strMountingFace, swInConfigurationOpts_e.swThisConfiguration, "")
             attParam = blockAtt.GetParameter("BlockLength")
-            attParam.SetStringValue2(strBlockLengthDimnName, 1, "")
+            attParam.SetStringValue2(strBlockLengthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
             attParam = blockAtt.GetParameter("BlockWidth")
-            attParam.SetStringValue2(strBlockWidthDimnName, 1, "")
+            attParam.SetStringValue2(strBlockWidthDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
             attParam = blockAtt.GetParameter("BlockHeight")
-            attParam.SetStringValue2(strBlockHeightDimnName, 1, "")
+            attParam.SetStringValue2(strBlockHeightDimnName, swInConfigurationOpts_e.swThisConfiguration, "")
             attParam = blockAtt.GetParameter("MATERIALCROSS_SECTION")
             ' Existing attribute features may lack the last four parameters, so those are written
             ' only when present. The first seven are assumed to exist and would throw if absent.
             If Not attParam Is Nothing Then
-                attParam.SetStringValue2(MaterialCrossSection, 1, "")
+                attParam.SetStringValue2(MaterialCrossSection, swInConfigurationOpts_e.swThisConfiguration, "")
             End If
             attParam = blockAtt.GetParameter("MATERIALCROSS_SECTIONVALUES")
             If Not attParam Is Nothing Then
-                attParam.SetStringValue2(MaterialCrossSectionValues, 1, "")
+                attParam.SetStringValue2(MaterialCrossSectionValues, swInConfigurationOpts_e.swThisConfiguration, "")
             End If
             attParam = blockAtt.GetParameter("MachiningAllowanceFromLibrary")
             If Not attParam Is Nothing Then
-                attParam.SetStringValue2(isAllowanceFromLibrary, 1, "")
+                attParam.SetStringValue2(isAllowanceFromLibrary, swInConfigurationOpts_e.swThisConfiguration, "")
             End If
             attParam = blockAtt.GetParameter("MaterialType")
             If Not attParam Is Nothing Then
-                attParam.SetStringValue2(MaterialType, 1, "")
+                attParam.SetStringValue2(MaterialType, swInConfigurationOpts_e.swThisConfiguration, "")
             End If
         End If
         ' References are cleared so that nothing from the block attribute set leaks into the
@@ -175,28 +175,28 @@ Partial Public Class ModifyBlockNew
             blockSelectOption = oModel.FeatureByName("VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT")
             If blockSelectOption Is Nothing Then
                 attAttDef = swApp.DefineAttribute("VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT")
-                blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, 1)
+                blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, swInConfigurationOpts_e.swThisConfiguration)
                 If blockAtt Is Nothing Then
                     attAttDef.AddParameter("PartPressureUnit", swParamType_e.swParamTypeString, 0, 0)
                     attAttDef.Register()
-                    blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, 1)
+                    blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, swInConfigurationOpts_e.swThisConfiguration)
                     attParam = blockAtt.GetParameter("PartPressureUnit")
-                    attParam.SetStringValue2(strPresureUnit, 1, "")
+                    attParam.SetStringValue2(strPresureUnit, swInConfigurationOpts_e.swThisConfiguration, "")
                 Else
                     attParam = blockAtt.GetParameter("PartPressureUnit")
                     If attParam Is Nothing Then
                         blockAtt.Delete(True)
                         attAttDef.AddParameter("PartPressureUnit", swParamType_e.swParamTypeString, 0, 0)
                         attAttDef.Register()
-                        blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, 1)
+                        blockAtt = attAttDef.CreateInstance5(oModel, oModel, "VESTSWMDTOOLSBLOCKATTRIBUTESETPUNIT", 1, swInConfigurationOpts_e.swThisConfiguration)
                         attParam = blockAtt.GetParameter("PartPressureUnit")
                     End If
-                    attParam.SetStringValue2(strPresureUnit, 1, "")
+                    attParam.SetStringValue2(strPresureUnit, swInConfigurationOpts_e.swThisConfiguration, "")
                 End If
             Else
                 blockAtt = blockSelectOption.GetSpecificFeature2()
                 attParam = blockAtt.GetParameter("PartPressureUnit")
-                attParam.SetStringValue2(strPresureUnit, 1, "")
+                attParam.SetStringValue2(strPresureUnit, swInConfigurationOpts_e.swThisConfiguration, "")
             End If
         Catch ex As Exception
 

@@ -253,7 +253,7 @@ Partial Public Class ModifyBlockNew
         Dim oBody As Body2 = swModeler.CreateBodyFromBox(lBoxData)
 
         If Not oBody Is Nothing And showgraphics Then
-            oBody.Display2(oModel, bodyColor, 0)
+            oBody.Display2(oModel, bodyColor, swTempBodySelectOptions_e.swTempBodySelectOptionNone)
             Dim varPropArr = oBody.MaterialPropertyValues2
             ' Index 7 of MaterialPropertyValues2 is transparency, and 0.75 makes the preview
             ' see-through.
@@ -399,7 +399,7 @@ Partial Public Class ModifyBlockNew
             If Not oBody Is Nothing Then
                 oBody.ApplyTransform(xForm)
                 If ShowGraphics = True Then
-                    oBody.Display2(oModel, colorVal, 0)
+                    oBody.Display2(oModel, colorVal, swTempBodySelectOptions_e.swTempBodySelectOptionNone)
                     Dim varPropArr = oBody.MaterialPropertyValues2
                     varPropArr(7) = 0.75
                     oBody.MaterialPropertyValues2 = varPropArr

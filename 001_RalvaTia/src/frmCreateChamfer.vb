@@ -380,7 +380,7 @@ Public Class frmCreateChamfer
             If swSelMgr.GetSelectedObjectCount > 0 Then
                 ' Only the last selected item is looked at (indexes are 1-based). Type 1 is an
                 ' edge; any other pick is cleared silently.
-                If swSelMgr.GetSelectedObjectType2(swSelMgr.GetSelectedObjectCount) = 1 Then
+                If swSelMgr.GetSelectedObjectType2(swSelMgr.GetSelectedObjectCount) = swSelectType_e.swSelEDGES Then
                     Dim swEdge As Edge = swSelMgr.GetSelectedObject5(swSelMgr.GetSelectedObjectCount)
                     ' Preview and feature math use only the two end points, so curved edges are
                     ' rejected.
@@ -414,7 +414,7 @@ Public Class frmCreateChamfer
         Try
             If swSelMgr.GetSelectedObjectCount > 0 Then
                 ' Type 2 is a face; none is taken before an edge is.
-                If swSelMgr.GetSelectedObjectType2(swSelMgr.GetSelectedObjectCount) = 2 And SelectedEdge IsNot Nothing Then
+                If swSelMgr.GetSelectedObjectType2(swSelMgr.GetSelectedObjectCount) = swSelectType_e.swSelFACES And SelectedEdge IsNot Nothing Then
                     Dim swFace As Face2 = swSelMgr.GetSelectedObject5(swSelMgr.GetSelectedObjectCount)
                     Dim vFaces As Object = SelectedEdge.GetTwoAdjacentFaces2
                     If swFace.IsSame(vFaces(0)) Or swFace.IsSame(vFaces(1)) Then
@@ -982,7 +982,7 @@ Public Class frmCreateChamfer
         swAttribDef.AddParameter("FeatureID", swParamType_e.swParamTypeString, 0, 0)
         swAttribDef.Register()
         swAttrib = swAttribDef.CreateInstance5(oModelDoc, swFeature, Attname, 1, swInConfigurationOpts_e.swThisConfiguration)
-        swAttrib.GetParameter("FeatureID").SetStringValue2(Guid.NewGuid.ToString, 2, "")
+        swAttrib.GetParameter("FeatureID").SetStringValue2(Guid.NewGuid.ToString, swInConfigurationOpts_e.swAllConfiguration, "")
     End Sub
 
     ''' <summary>

@@ -868,7 +868,7 @@ Public Class frmCreateCutout
                         objx(6) = 1
                         objx(7) = 1
                         objx(8) = 1
-                        swFeature.SetMaterialPropertyValues2(objx, 2, "")
+                        swFeature.SetMaterialPropertyValues2(objx, SolidWorks.Interop.swconst.swInConfigurationOpts_e.swAllConfiguration, "")
                         Try
                             Dim VesproAttName As String
 
