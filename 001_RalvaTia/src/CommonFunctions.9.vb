@@ -121,7 +121,7 @@ Partial Public Module CommonFunctions
                                     ' An empty NewMachID is stored as a single space, so the
                                     ' parameter is never set to an empty string. The value is
                                     ' written for all configurations.
-                                    oParameter.SetStringValue2(IIf(NewMachID = "", " ", NewMachID), CInt(SolidWorks.Interop.swconst.swInConfigurationOpts_e.swAllConfiguration), "")
+                                    oParameter.SetStringValue2(IIf(NewMachID = "", " ", NewMachID), SolidWorks.Interop.swconst.swInConfigurationOpts_e.swAllConfiguration, "")
                                 End If
                             End If
                         End If

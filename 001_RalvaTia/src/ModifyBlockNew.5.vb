@@ -236,7 +236,7 @@ Partial Public Class ModifyBlockNew
             'Get dimension for block
             swDim = oModel.Parameter(strBlockLengthDimnName)
             If Not swDim Is Nothing Then
-                If swDim.SetSystemValue3(CDbl(dz), CInt(swSetValueInConfiguration_e.swSetValue_InThisConfiguration), "") <> 0 Then
+                If swDim.SetSystemValue3(CDbl(dz), swSetValueInConfiguration_e.swSetValue_InThisConfiguration, "") <> 0 Then
                     MsgBox(resManager.GetString("ErrorWhileUpdating") & resManager.GetString("BlockLength1"), MsgBoxStyle.Critical, DIALOGBOXCAPTION1)
                     Return False
                 End If
@@ -244,7 +244,7 @@ Partial Public Class ModifyBlockNew
 
             swDim = oModel.Parameter(strBlockWidthDimnName)
             If Not swDim Is Nothing Then
-                If swDim.SetSystemValue3(CDbl(dx), CInt(swSetValueInConfiguration_e.swSetValue_InThisConfiguration), "") <> 0 Then
+                If swDim.SetSystemValue3(CDbl(dx), swSetValueInConfiguration_e.swSetValue_InThisConfiguration, "") <> 0 Then
                     MsgBox(resManager.GetString("ErrorWhileUpdating") & resManager.GetString("BlockWidth1"), MsgBoxStyle.Critical, DIALOGBOXCAPTION1)
                     Return False
                 End If
@@ -252,7 +252,7 @@ Partial Public Class ModifyBlockNew
 
             swDim = oModel.Parameter(strBlockHeightDimnName)
             If Not swDim Is Nothing Then
-                If swDim.SetSystemValue3(CDbl(dy), CInt(swSetValueInConfiguration_e.swSetValue_InThisConfiguration), "") <> 0 Then
+                If swDim.SetSystemValue3(CDbl(dy), swSetValueInConfiguration_e.swSetValue_InThisConfiguration, "") <> 0 Then
                     MsgBox(resManager.GetString("ErrorWhileUpdating") & resManager.GetString("BlockHeight1"), MsgBoxStyle.Critical, DIALOGBOXCAPTION1)
                     Return False
                 End If
@@ -334,7 +334,7 @@ Partial Public Class ModifyBlockNew
         ' swSketchBlockFeat is set only when this call extruded a new block. A resize leaves the
         ' material values of the existing block unchanged.
         If Not swSketchBlockFeat Is Nothing Then
-            swSketchBlockFeat.SetMaterialPropertyValues2((matPropertyValues), CInt(swInConfigurationOpts_e.swAllConfiguration), "")
+            swSketchBlockFeat.SetMaterialPropertyValues2((matPropertyValues), swInConfigurationOpts_e.swAllConfiguration, "")
 
         End If
 
