@@ -634,13 +634,11 @@ Partial Public Class FManifoldResize
         DrawBlockLines()
     End Sub
     ''' <summary>
-    ''' Here a true ocancel puts focus back in the box with its text selected, whereas the H and
-    ''' allowance handlers simply do nothing in that case.
+    ''' A true ocancel (the Cancel button holds focus) does nothing, as in the H and allowance
+    ''' handlers, so the dialog can be cancelled.
     ''' </summary>
     Private Sub txtDeltaL_Validated(ByRef ocancel As Boolean)
         If ocancel Then
-            txtDeltaL.Focus()
-            txtDeltaL.Select(0, txtDeltaL.Text.Length)
             Exit Sub
         End If
         If (txtDeltaL.Text <> "") Then

@@ -114,15 +114,13 @@ Partial Public Class FManifoldResize
     End Sub
 
     ''' <summary>
-    ''' The ocancel parameter hides the ocancel field of the form. When it is True, focus goes back
-    ''' to txtDeltaW and nothing is recalculated.
+    ''' The ocancel parameter hides the ocancel field of the form. When it is True (the Cancel
+    ''' button holds focus), nothing is done, so the dialog can be cancelled.
     ''' </summary>
     Private Sub txtDeltaW_Validated(ByRef ocancel As Boolean)
 
         Dim Cancel As Boolean
         If ocancel = True Then
-            txtDeltaW.Focus()
-            txtDeltaW.Select(0, Len(txtDeltaW.Text))
             Exit Sub
         End If
 
