@@ -140,11 +140,12 @@ Public Class CommonFunctionsTests
         Dim unit As String = ""
         Assert.Equal(10.0, CommonFunctions.ConvertPressureToCurrentUnit(app, "145.038 psi", unit, False, ""), 2)
         Assert.Equal("bar", unit)
-        ' A value kept in psi gets the new value in psi, tagged psi, and reads back as it was.
+        ' A value kept in psi (either form) gets the new value in psi, tagged psi, and reads back as it was.
         Dim stored As String = CommonFunctions.ConvertCurrentUnitPressureToOtherUnits(app, "3000 psi", "10")
         Assert.Equal("psi", stored.Split(";"c)(1))
         Assert.Equal(145.038, CDbl(stored.Split(";"c)(0)), 3)
         Assert.Equal(10.0, CommonFunctions.ConvertPressureToCurrentUnit(app, stored, unit, False, ""), 2)
+        Assert.Equal(stored, CommonFunctions.ConvertCurrentUnitPressureToOtherUnits(app, "3000;psi", "10"))
         ' A bare number from an inch schematic is psi.
         Assert.Equal(6.894757, CommonFunctions.ConvertPressureToCurrentUnit(app, "100", unit, True, "Inch"), 6)
 

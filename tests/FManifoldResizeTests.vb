@@ -199,6 +199,30 @@ Public Class FManifoldResizeTests
     End Sub
 
     <Fact>
+    Public Sub AMissingLibraryIsReportedAndShutsTheMaterialFrame()
+        Environment.SetEnvironmentVariable("VEST_MDTOOLS_LIBRARYPATH", Path.Combine(Path.GetTempPath(), "no-library-" & Guid.NewGuid().ToString("N")))
+        Try
+            Dim app As New SldWorks()
+            Dim doc As ModelDoc2 = OpenBlock(app)
+            Dim said(0) As String
+            Dim shut As Boolean = False
+            Ui.Drive(CloseMessage(said))
+            Dim f As FManifoldResize = Open(app, doc)
+            Drive(f, Ui.Step(Function() f.Visible AndAlso MessageBox() Is Nothing,
+                             Sub()
+                                 shut = Not f.ComboMaterialName.Enabled
+                                 f.CmdShowNearestXSection.PerformClick()
+                                 f.CmdCancel.PerformClick()
+                             End Sub))
+            Assert.Equal("Could not find the library database. Please specify the correct path.", said(0))
+            Assert.True(shut)
+            Assert.True(f.IsDisposed)
+        Finally
+            Environment.SetEnvironmentVariable("VEST_MDTOOLS_LIBRARYPATH", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GrowingRightLeavesTheCavitiesWhereTheyAre()
         Dim app As New SldWorks()
         Dim doc As ModelDoc2 = OpenBlock(app)
